@@ -1,0 +1,127 @@
+Imports Gofer
+Imports System.IO
+Public Class MirrorFileManager
+    Private gofer As New GoferTools()
+
+    Public Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' The mirror's own FileName is the target path. Any existing file there is deleted first
+    ''' and then recreated.
+    ''' </summary>
+    Public Sub SaveMirror(ByRef mir As Mirror)
+        Dim filestr As FileStream = Nothing
+        Try
+            Dim filename As String = mir.FileName
+            If File.Exists(filename) Then
+                File.Delete(filename)
+            End If
+
+            ' FileShare.None keeps other handles off the file while the mirror is being
+            ' written.
+            filestr = New FileStream(filename, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            gofer.SaveObjectToFile(filestr, mir)
+        Catch e As Exception
+            gofer.HandleError(e.ToString())
+        Finally
+            ' The stream is closed here whether or not the save succeeded.
+            If filestr IsNot Nothing Then
+                filestr.Close()
+            End If
+        End Try
+    End Sub
+
+    Public Sub SaveMirrorAs(ByRef mir As Mirror, ByVal filename As String)
+        Dim filestr As FileStream = Nothing
+        Try
+            If File.Exists(filename) Then
+                File.Delete(filename)
+            End If
+
+            ' FileName is updated before writing, so later SaveMirror calls go to this path.
+            ' It stays changed even if the write below fails.
+            mir.FileName = filename
+
+            filestr = New FileStream(filename, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            gofer.SaveObjectToFile(filestr, mir)
+        Catch e As Exception
+            gofer.HandleError(e.ToString())
+        Finally
+            If filestr IsNot Nothing Then
+                filestr.Close()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Returns Nothing when the file does not exist or loading throws.
+    ''' </summary>
+    Public Function LoadMirror(ByVal filename As String) As Mirror
+        Dim filestr As FileStream = Nothing
+        Try
+            If File.Exists(filename) Then
+                filestr = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Dim newmir As Mirror = gofer.LoadObjectFromFile(filestr)
+                ' These fields are set again on every load, so the loaded mirror gets its own
+                ' helper, an empty event queue and inUse False.
+                newmir.gofer = New GoferTools()
+                newmir.eventQueue = New Queue()
+                newmir.inUse = False
+
+                ' Each reflection in the mirror also gets its own helper.
+                For Each mRef As MirrorReflection In newmir.Reflections.Values
+                    mRef.gofer = New GoferTools()
+                Next
+                Return newmir
+            End If
+        Catch e As Exception
+            gofer.HandleError(e.ToString())
+        Finally
+            If filestr IsNot Nothing Then
+                filestr.Close()
+            End If
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Removes the nine characters Windows forbids in file names. Because "\" and "/" are
+    ''' removed too, pass a bare name, not a path. For example, "a/b:c?.mir" becomes "abc.mir".
+    ''' </summary>
+    Public Function SanitizeFileName(ByVal filename As String) As String
+        Try
+            filename = filename.Replace("\", "")
+            filename = filename.Replace("/", "")
+            filename = filename.Replace(":", "")
+            filename = filename.Replace("*", "")
+            filename = filename.Replace("?", "")
+            filename = filename.Replace("""", "")
+            filename = filename.Replace("<", "")
+            filename = filename.Replace(">", "")
+            filename = filename.Replace("|", "")
+
+            Return filename
+        Catch e As Exception
+            gofer.HandleError(e.ToString())
+        End Try
+    End Function
+End Class
+
+<Serializable()> Public Class MirrorFileInfo
+    Public name As String = ""
+    Public fullname As String = ""
+    Public size As Long = 0
+    ''' <summary>
+    ''' Nothing here means DateTime.MinValue.
+    ''' </summary>
+    Public lastWriteTime As DateTime = Nothing
+End Class
+
+<Serializable()> Public Class MirrorDirInfo
+    Public info As DirectoryInfo = Nothing
+    Public isDrive As Boolean = False
+    Public srcDirPath As String = ""
+    Public subDirectories As ArrayList = New ArrayList()
+    Public files As Hashtable = New Hashtable()
+End Class
