@@ -27,6 +27,8 @@ Partial Public Class frmMain
                         ' Trial needs to be activated
                         ' Exit program
                         quitWithPrompt = False
+                        ' Mono sets the menu on the form's window after Load, which is gone once closed
+                        Menu = Nothing
                         Close()
                     End If
                 Else

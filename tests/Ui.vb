@@ -1,0 +1,133 @@
+Imports System.Threading
+Imports System.Collections.Generic
+
+''' <summary>
+''' Runs the program's forms for the tests on one thread, as the program runs them, and answers
+''' the modal dialogs that open on the way: each one goes to the next handler given, or is closed.
+''' </summary>
+Public Module Ui
+
+    Private uiThread As Thread
+    Private work As New System.Collections.Concurrent.BlockingCollection(Of Action)
+    Private pending As New Queue(Of Action(Of Form))
+    Private seen As New List(Of Form)
+    Public Dialogs As New List(Of String)
+    Private ticksOpen As Integer
+
+    Public ReadOnly Property Folder() As String
+        Get
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Get
+    End Property
+
+    ''' <summary>Runs act on the forms' thread; handlers answer the dialogs it opens, in order.</summary>
+    Public Sub Run(ByVal act As Action, ByVal ParamArray handlers() As Action(Of Form))
+        If uiThread Is Nothing Then
+            uiThread = New Thread(Sub()
+                                      For Each a As Action In work.GetConsumingEnumerable()
+                                          a()
+                                      Next
+                                  End Sub)
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.IsBackground = True
+            uiThread.Start()
+        End If
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEvent(False)
+        work.Add(Sub()
+                     Dim timer As New System.Windows.Forms.Timer()
+                     Try
+                         Dialogs.Clear()
+                         pending = New Queue(Of Action(Of Form))(handlers)
+                         AddHandler timer.Tick, AddressOf Answer
+                         timer.Interval = 50
+                         timer.Start()
+                         act()
+                         Application.DoEvents()
+                     Catch ex As Exception
+                         failure = ex
+                     Finally
+                         timer.Dispose()
+                         done.Set()
+                     End Try
+                 End Sub)
+        done.WaitOne()
+        If failure IsNot Nothing Then Throw New Exception("On the forms' thread", failure)
+    End Sub
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms
+            ' A dialog that its handler left open is closed after about ten seconds, so no run hangs
+            If f.Modal AndAlso f.Visible AndAlso seen.Contains(f) AndAlso seen.IndexOf(f) = seen.Count - 1 Then
+                ticksOpen += 1
+                If ticksOpen > 200 Then f.Close()
+            End If
+            If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then
+                ticksOpen = 0
+                seen.Add(f)
+                Dialogs.Add(f.GetType().Name & ": " & TextOf(f))
+                If pending.Count > 0 Then
+                    pending.Dequeue()(f)
+                Else
+                    f.Close()
+                End If
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>A dialog's title and message (a message box keeps its text in a field).</summary>
+    Public Function TextOf(ByVal f As Form) As String
+        Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return f.Text & If(field Is Nothing, "", " | " & CStr(field.GetValue(f)))
+    End Function
+
+    ''' <summary>Clicks the button of a dialog whose text is caption.</summary>
+    Public Function Click(ByVal caption As String) As Action(Of Form)
+        Return Sub(f As Form) FindButton(f, caption).PerformClick()
+    End Function
+
+    Private Function FindButton(ByVal parent As Control, ByVal caption As String) As Button
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = caption Then Return CType(c, Button)
+            Dim inner As Button = FindButton(c, caption)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Starts the program's main form as a fresh machine would: no settings file, no trial count.
+    ''' The trial welcome is answered with OK.
+    ''' </summary>
+    Public Function StartFresh() As frmMain
+        Run(Sub()
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\wellaren", False)
+                If File.Exists(Path.Combine(Folder, "Data", "settings.dat")) Then File.Delete(Path.Combine(Folder, "Data", "settings.dat"))
+                If File.Exists(Path.Combine(Folder, "errors.txt")) Then File.Delete(Path.Combine(Folder, "errors.txt"))
+            End Sub)
+        Return Start()
+    End Function
+
+    ''' <summary>Starts the main form with what is on disk now.</summary>
+    Public Function Start() As frmMain
+        Dim main As frmMain = Nothing
+        Run(Sub()
+                main = New frmMain()
+                main.Show()
+            End Sub)
+        Return main
+    End Function
+
+    ''' <summary>File > Exit, answering "Are you sure?" with Yes.</summary>
+    Public Sub Quit(ByVal main As frmMain)
+        If main.IsDisposed Then Return
+        Run(Sub() main.Close(), Click("Yes"))
+    End Sub
+
+    Public Function Errors() As String
+        Dim p As String = Path.Combine(Folder, "errors.txt")
+        Return If(File.Exists(p), File.ReadAllText(p), "")
+    End Function
+
+End Module
