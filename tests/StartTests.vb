@@ -39,6 +39,22 @@ Public Class StartTests
         End Try
     End Sub
 
+    <Fact()> Public Sub HelpActivateRefusesAWrongCodeAndStaysATrial()
+        Dim main As frmMain = StartFresh()
+        Try
+            Run(Sub() main.mnuHelpActivate.PerformClick(),
+                Sub(f)
+                    CType(f, frmActivateProduct).txtActivationCode.Text = "not a key"
+                    Click("Activate Now")(f)
+                    Click("Activate Later")(f)
+                End Sub)
+            Assert.StartsWith("frmActivateProduct", Dialogs(0))
+            Assert.Contains("The activation key is not valid", Dialogs(1))
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
     <Fact()> Public Sub HandleErrorAppendsToErrorsFileAndShowsDialog()
         StartFresh()
         Run(Sub()

@@ -67,7 +67,7 @@ Public Module Ui
                 seen.Add(f)
                 Dialogs.Add(f.GetType().Name & ": " & TextOf(f))
                 If pending.Count > 0 Then
-                    pending.Dequeue()(f)
+                    f.BeginInvoke(pending.Dequeue(), f) ' after this tick, so a dialog it opens is answered too
                 Else
                     f.Close()
                 End If
