@@ -501,15 +501,15 @@ Public Class Zip
         ' Both paths are made absolute first, so "." and ".." segments in the entry name are
         ' resolved before the comparison.
         Dim basePath As String = System.IO.Path.GetFullPath(destDirPath)
-        ' Appending the backslash to the base first means a sibling such as "C:\out2\a.txt" is not
+        ' Appending the separator to the base first means a sibling such as "C:\out2\a.txt" is not
         ' taken as lying inside "C:\out". The second test accepts an entry that resolves to the
         ' destination folder itself.
         Dim fullPath As String = System.IO.Path.GetFullPath(destDirPath & "\" & entryFilePath)
-        If Not basePath.EndsWith("\") Then
-            basePath = basePath & "\"
+        If Not basePath.EndsWith(System.IO.Path.DirectorySeparatorChar) Then
+            basePath = basePath & System.IO.Path.DirectorySeparatorChar
         End If
         If fullPath.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) OrElse _
-        String.Equals(fullPath & "\", basePath, StringComparison.OrdinalIgnoreCase) Then
+        String.Equals(fullPath & System.IO.Path.DirectorySeparatorChar, basePath, StringComparison.OrdinalIgnoreCase) Then
             Return fullPath
         End If
         Return Nothing

@@ -289,9 +289,10 @@ Imports System.IO
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
-                ' The first segment is the drive part without a backslash: "D:\Data" gives "D:".
+                ' The first segment is the drive part without a separator: "D:\Data" gives "D:",
+                ' and "/tmp/src", on the root drive, gives "".
                 ' The duplicate check below compares exactly, so "d:" and "D:" are both kept.
-                Dim drivePathSplit() As String = dir.srcDirPath.Split(CChar("\"))
+                Dim drivePathSplit() As String = dir.srcDirPath.Split(Path.DirectorySeparatorChar)
 
                 If drivePathSplit.Length > 0 Then
                     Dim drivePath As String = drivePathSplit(0)
@@ -365,11 +366,11 @@ Imports System.IO
                         Dim parent As MirrorDirInfo
                         For Each parent In items
 
-                            ' A candidate is excluded when an entry already chosen starts with its
-                            ' path, that is, when it equals or is a textual prefix of that entry.
-                            ' A deeper directory under a chosen one passes this test and is added
-                            ' on a later pass.
-                            If parent.srcDirPath.StartsWith(dir.srcDirPath) Then
+                            ' A candidate is excluded when it is an entry already chosen or a
+                            ' folder above one; a sibling such as "D:\Data" beside "D:\Data2" is
+                            ' not. A deeper directory under a chosen one passes this test and is
+                            ' added on a later pass.
+                            If (parent.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                                 parentExist = True
                             End If
 
@@ -379,7 +380,7 @@ Imports System.IO
                             ' Depth is the number of backslash-separated segments. "D:\Data" gives
                             ' 2 and "D:\Data\Bin" gives 3. A trailing backslash adds one empty
                             ' segment, so "D:\" also gives 2.
-                            Dim count As Integer = dir.srcDirPath.Split(CChar("\")).Length
+                            Dim count As Integer = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                             If count <= shallowestPath Then
                                 shallowestPath = count
@@ -400,7 +401,7 @@ Imports System.IO
                         Dim parent As MirrorDirInfo
                         For Each parent In items
 
-                            If parent.srcDirPath.StartsWith(dir2.srcDirPath) Then
+                            If (parent.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(dir2.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                                 parentExist = True
                             End If
 
@@ -408,7 +409,7 @@ Imports System.IO
 
 
                         If Not parentExist Then
-                            Dim count2 As Integer = dir2.srcDirPath.Split(CChar("\")).Length
+                            Dim count2 As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                             If count2 = shallowestPath Then
                                 items.Add(dir2)
@@ -448,7 +449,7 @@ Imports System.IO
         Try
 
             ' The trailing backslash on both sides keeps "D:\Dev" from matching "D:\Devices\".
-            If Not parentPath.EndsWith("\") Then parentPath += "\"
+            If Not parentPath.EndsWith(Path.DirectorySeparatorChar) Then parentPath += Path.DirectorySeparatorChar
 
             Dim items As New ArrayList
 
@@ -456,14 +457,14 @@ Imports System.IO
             For Each dir In Directories.Values
 
                 Dim dirPath As String = dir.srcDirPath
-                If Not dirPath.EndsWith("\") Then dirPath += "\"
+                If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
                 ' This prefix test is case-sensitive, unlike the lookups below, which compare in
                 ' lower case.
                 If dirPath.StartsWith(parentPath) Then
 
-                    Dim parentSplitLength() As String = parentPath.Split(CChar("\"))
-                    Dim dirPathSplit() As String = dirPath.Split(CChar("\"))
+                    Dim parentSplitLength() As String = parentPath.Split(Path.DirectorySeparatorChar)
+                    Dim dirPathSplit() As String = dirPath.Split(Path.DirectorySeparatorChar)
 
                     ' Example: parentPath "D:\Dev\" splits into 3 segments, the last one empty,
                     ' while "D:\Dev\OTHER\Download\" splits into 5, so index 2 gives "OTHER". A
@@ -495,13 +496,13 @@ Imports System.IO
 
         Try
 
-            If Not dirPath.EndsWith("\") Then dirPath += "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
                 Dim currSrcDirPath As String = dir.srcDirPath
-                If Not currSrcDirPath.EndsWith("\") Then currSrcDirPath += "\"
+                If Not currSrcDirPath.EndsWith(Path.DirectorySeparatorChar) Then currSrcDirPath += Path.DirectorySeparatorChar
                 ' A case-insensitive exact match after both sides end with a backslash, so
                 ' "d:\data" finds "D:\Data\".
                 If currSrcDirPath.ToLower = dirPath.ToLower Then Return True
@@ -524,13 +525,13 @@ Imports System.IO
 
         Try
 
-            If Not dirPath.EndsWith("\") Then dirPath += "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
                 Dim currSrcDirPath As String = dir.srcDirPath
-                If Not currSrcDirPath.EndsWith("\") Then currSrcDirPath += "\"
+                If Not currSrcDirPath.EndsWith(Path.DirectorySeparatorChar) Then currSrcDirPath += Path.DirectorySeparatorChar
                 ' True when any stored path equals dirPath or lies beneath it. Appending a
                 ' backslash to both sides keeps "D:\My" from matching "D:\MyFolder\".
                 If currSrcDirPath.ToLower.StartsWith(dirPath.ToLower) Then Return True
@@ -549,13 +550,13 @@ Imports System.IO
 
         Try
 
-            If Not dirPath.EndsWith("\") Then dirPath += "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
                 Dim currSrcDirPath As String = dir.srcDirPath
-                If Not currSrcDirPath.EndsWith("\") Then currSrcDirPath += "\"
+                If Not currSrcDirPath.EndsWith(Path.DirectorySeparatorChar) Then currSrcDirPath += Path.DirectorySeparatorChar
                 ' Uses the same comparison as DoesContainSourceDirectory; the result is Nothing
                 ' when nothing matches or after a handled exception.
                 If currSrcDirPath.ToLower = dirPath.ToLower Then Return dir
@@ -575,13 +576,13 @@ Imports System.IO
 
         Try
 
-            If Not dirPath.EndsWith("\") Then dirPath += "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
                 Dim currSrcDirPath As String = dir.srcDirPath
-                If Not currSrcDirPath.EndsWith("\") Then currSrcDirPath += "\"
+                If Not currSrcDirPath.EndsWith(Path.DirectorySeparatorChar) Then currSrcDirPath += Path.DirectorySeparatorChar
                 ' This test runs the opposite way from DoesContainParentOfSourceDirectory: it
                 ' returns the first entry whose path is dirPath itself or one of its ancestors.
                 ' Hashtable order is not defined, so when several ancestors are stored, which one
@@ -604,13 +605,13 @@ Imports System.IO
 
             Dim parentOfSrcDirs As New ArrayList
 
-            If Not dirPath.EndsWith("\") Then dirPath += "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath += Path.DirectorySeparatorChar
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
 
                 Dim currSrcDirPath As String = dir.srcDirPath
-                If Not currSrcDirPath.EndsWith("\") Then currSrcDirPath += "\"
+                If Not currSrcDirPath.EndsWith(Path.DirectorySeparatorChar) Then currSrcDirPath += Path.DirectorySeparatorChar
                 ' Collects every entry equal to or beneath dirPath. The result is an empty list
                 ' when none match, and Nothing after a handled exception.
                 If currSrcDirPath.ToLower.StartsWith(dirPath.ToLower) Then parentOfSrcDirs.Add(dir)
@@ -914,9 +915,8 @@ Imports System.IO
 
                     Dim dir As MirrorDirInfo
                     For Each dir In Directories.Values
-                        ' The prefix test is textual, so restoring "D:\Data" also restores entries
-                        ' under "D:\Data2".
-                        If dir.srcDirPath.StartsWith(restoreDir.srcDirPath) Then
+                        ' The folder and the entries below it; "D:\Data2" is not under "D:\Data".
+                        If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                             RestoreDirectoryAndContentsToOriginalLocation(dir)
                         End If
                     Next
@@ -934,7 +934,7 @@ Imports System.IO
 
                         Dim dir As MirrorDirInfo
                         For Each dir In Directories.Values
-                            If dir.srcDirPath.StartsWith(restoreDir.srcDirPath) Then
+                            If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                                 RestoreDirectoryAndContentsToLocation(dir, parentPath, Me.myMirror.RestoreToAnotherLocationPath)
                             End If
                         Next
@@ -965,7 +965,7 @@ Imports System.IO
 
                     Dim dir As MirrorDirInfo
                     For Each dir In Directories.Values
-                        If dir.srcDirPath.StartsWith(restoreDir) Then
+                        If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                             RestoreDirectoryAndContentsToOriginalLocation(dir)
                         End If
                     Next
@@ -982,7 +982,7 @@ Imports System.IO
 
                         Dim dir As MirrorDirInfo
                         For Each dir In Directories.Values
-                            If dir.srcDirPath.StartsWith(restoreDir) Then
+                            If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                                 RestoreDirectoryAndContentsToLocation(dir, parentPath, Me.myMirror.RestoreToAnotherLocationPath)
                             End If
                         Next
@@ -1124,8 +1124,8 @@ Imports System.IO
                                 ' Both variables hold segment counts, not character lengths. With
                                 ' driveStr "D:" (1 segment) and "D:\Data\Work" (3 segments), the
                                 ' drive-relative part "Data\Work" is kept below.
-                                maxSrcDriveLen = driveStr.Split(CChar("\")).Length
-                                maxDestDriveLen = dir.srcDirPath.Split(CChar("\")).Length
+                                maxSrcDriveLen = driveStr.Split(Path.DirectorySeparatorChar).Length
+                                maxDestDriveLen = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                                 newSrcDirPath = dir.srcDirPath
 
@@ -1305,23 +1305,22 @@ Imports System.IO
                             '-------------------------------------
                             Dim fullDestLocationPath As String = ""
                             ' The relative layout applies only when original paths are not kept
-                            ' and a rootPath is given. The empty check also keeps String.Replace
-                            ' from receiving an empty search string. With rootPath "D:\" and
+                            ' and a rootPath is given; only the leading rootPath is cut, so a
+                            ' rootPath "/" leaves the other separators. With rootPath "D:\" and
                             ' source "D:\Data\Sub", the target is "<dest>\Data\Sub\".
                             If Not myMirror.RestoreKeepOriginalPaths And Not rootPath = "" Then
 
-                                fullDestLocationPath = destLocationPath + dir.srcDirPath.Replace(rootPath, "")
+                                fullDestLocationPath = destLocationPath + dir.srcDirPath.Substring(rootPath.Length)
 
                             Else
 
                                 ' Otherwise the drive letter becomes a folder: "D:\Data" splits
                                 ' into "D" and "\Data", giving "<dest>\D\Data\". A source path
-                                ' without a colon has no second element. The resulting
-                                ' IndexOutOfRangeException is not one of the I/O types caught
-                                ' here, so it reaches HandleError.
+                                ' without a colon is on the root drive and keeps its whole path:
+                                ' "/tmp/src" gives "<dest>/tmp/src/".
                                 Dim srcPathSplit() As String = dir.srcDirPath.Split(CChar(":"))
-                                Dim driveName As String = srcPathSplit(0)
-                                Dim drivePath As String = srcPathSplit(1)
+                                Dim driveName As String = If(srcPathSplit.Length > 1, srcPathSplit(0), "")
+                                Dim drivePath As String = srcPathSplit(srcPathSplit.Length - 1)
 
                                 fullDestLocationPath = destLocationPath + driveName + drivePath
 
@@ -1429,8 +1428,8 @@ Imports System.IO
                             Else
 
                                 Dim srcPathSplit() As String = dir.srcDirPath.Split(CChar(":"))
-                                Dim driveName As String = srcPathSplit(0)
-                                Dim drivePath As String = srcPathSplit(1)
+                                Dim driveName As String = If(srcPathSplit.Length > 1, srcPathSplit(0), "")
+                                Dim drivePath As String = srcPathSplit(srcPathSplit.Length - 1)
 
                                 fullDestLocationPath = destLocationPath + driveName + drivePath
 
@@ -1732,7 +1731,7 @@ Imports System.IO
                             '-------------------------------------
                             Dim fullDestLocationPath As String = ""
                             If Not myMirror.RestoreKeepOriginalPaths And Not rootPath = "" Then
-                                If Not rootPath.EndsWith("\") Then rootPath += "\"
+                                If Not rootPath.EndsWith(Path.DirectorySeparatorChar) Then rootPath += Path.DirectorySeparatorChar
                                 ' Unlike the directory restores, the relative part comes from the
                                 ' reflection-side folder dir.info, not from srcDirPath. With
                                 ' rootPath "F:\Refl" and dir.info "F:\Refl\Data", the target is
@@ -1741,8 +1740,8 @@ Imports System.IO
                             Else
 
                                 Dim srcPathSplit() As String = dir.srcDirPath.Split(CChar(":"))
-                                Dim driveName As String = srcPathSplit(0)
-                                Dim drivePath As String = srcPathSplit(1)
+                                Dim driveName As String = If(srcPathSplit.Length > 1, srcPathSplit(0), "")
+                                Dim drivePath As String = srcPathSplit(srcPathSplit.Length - 1)
 
                                 fullDestLocationPath = destLocationPath + driveName + drivePath
 
@@ -2004,7 +2003,7 @@ Imports System.IO
                                 'srcDirToBeZipped must not end with "\" 
                                 '(or else Zip will set the ZipEntry.FileName = "\filename.ext" for files in directories
                                 '(directories will be fine though (ZipEntry.FileName = "\content\session.txt" ... as it should be))
-                                If srcDirToBeZipped.EndsWith("\") Then srcDirToBeZipped = srcDirToBeZipped.TrimEnd(CChar("\"))
+                                If srcDirToBeZipped.EndsWith(Path.DirectorySeparatorChar) Then srcDirToBeZipped = srcDirToBeZipped.TrimEnd(Path.DirectorySeparatorChar)
 
 
                                 'default archive path and name: <reflectionParendDir>\<reflectionFolderName>.zip

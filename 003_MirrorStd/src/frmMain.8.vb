@@ -621,11 +621,11 @@ Partial Public Class frmMain
                 StatusBarPanelInfo.Text = "Restoring a reflection. Please wait..."
                 stsbMain.Refresh()
 
-                ' The chosen path is split on backslashes to decide what to restore. For example,
+                ' The chosen path is split on separators to decide what to restore. For example,
                 ' "C:" gives one part and is restored as a whole drive. "C:\Data\Docs" gives three
                 ' parts and is treated as a directory. Split always returns at least one element,
                 ' so the Length > 1 branch covers every other case.
-                Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split("\"c)
+                Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
                 If breakOpReflecToRestore.Length = 1 Then
 
                     Me.currentSelectedReflection.RestoreDrive(Me.reflectionDriveOrDirectoryToRestore)
@@ -724,7 +724,7 @@ Partial Public Class frmMain
 
                     ' Same drive or directory split as the tree menu handler. "C:" gives one part
                     ' and means a drive; "C:\Data" gives two parts and means a directory.
-                    Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split("\"c)
+                    Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
                     If breakOpReflecToRestore.Length = 1 Then
                         Me.currentSelectedReflection.RestoreDrive(Me.reflectionDriveOrDirectoryToRestore)
                     ElseIf breakOpReflecToRestore.Length > 1 Then

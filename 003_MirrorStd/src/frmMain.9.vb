@@ -40,7 +40,7 @@ Partial Public Class frmMain
                                     ' This is a plain string prefix test, so it matches the
                                     ' selected directory itself as well as every directory stored
                                     ' below it.
-                                    If compareDirectory.srcDirPath.StartsWith(mirrorDirectory.srcDirPath) Then
+                                    If (compareDirectory.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(mirrorDirectory.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
                                         ' The destination is the restore folder plus the selected
                                         ' folder's name, e.g. "D:\Restore\" and a folder named
                                         ' "Photos" give "D:\Restore\Photos".
@@ -66,7 +66,7 @@ Partial Public Class frmMain
                                     'if the subdirectory's path starts with the path of the matched parent directory path
                                     'start copying that directory and its contents to the omitted path
                                     For Each subDirectory As MirrorDirInfo In currentSelectedReflection.Directories.Values
-                                        If subDirectory.srcDirPath.StartsWith(mirrorParentDirectory.srcDirPath) Then
+                                        If (subDirectory.srcDirPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar).StartsWith(mirrorParentDirectory.srcDirPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar) Then
                                             'copy the subdirectory to the location, omitting the already-existing parent path
                                             currentSelectedReflection.CopyDirectoryAndContentsToLocation(subDirectory, mirrorParentDirectory.srcDirPath, destinationPath & path.Name & "\" & mirrorParentDirectory.info.Name)
                                         End If
@@ -165,8 +165,8 @@ Partial Public Class frmMain
                 key = CType(selectedNode.Tag, String)
                 ' The key must end with "\" so that key & name forms a full child path, e.g.
                 ' "C:\Data\" & "Logs" gives "C:\Data\Logs".
-                If key.EndsWith("\") = False Then
-                    key += "\"
+                If key.EndsWith(Path.DirectorySeparatorChar) = False Then
+                    key += Path.DirectorySeparatorChar
                 End If
                 Dim subDirectories As ArrayList
                 subDirectories = Me.currentSelectedReflection.GetAllSubDirectoriesOf(key)
@@ -266,8 +266,8 @@ Partial Public Class frmMain
                     Dim key As String
                     key = CType(expandedNode.Tag, String)
                     'add \ if necessary
-                    If key.EndsWith("\") = False Then
-                        key += "\"
+                    If key.EndsWith(Path.DirectorySeparatorChar) = False Then
+                        key += Path.DirectorySeparatorChar
                     End If
                     Dim subDirectories As ArrayList
                     subDirectories = currentSelectedReflection.GetAllSubDirectoriesOf(key)
