@@ -1220,7 +1220,8 @@ Imports System.IO
 
                                 Try
 
-                                    If afile.exists Then
+                                    ' Asks the disk: a FileInfo read back from a .mir under Mono keeps Exists False.
+                                    If File.Exists(afile.FullName) Then
                                         If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
                                             Dim destDirPath As String = dir.srcDirPath
@@ -1344,7 +1345,7 @@ Imports System.IO
 
                                 Try
 
-                                    If afile.exists Then
+                                    If File.Exists(afile.FullName) Then
                                         If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
                                             afile.CopyTo(fullDestLocationPath + afile.Name, False)
@@ -1454,7 +1455,7 @@ Imports System.IO
 
                                 Try
 
-                                    If afile.exists Then
+                                    If File.Exists(afile.FullName) Then
                                         If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
                                             afile.CopyTo(fullDestLocationPath + afile.Name, False)
@@ -1570,7 +1571,7 @@ Imports System.IO
 
                                 Try
 
-                                    If afile.exists Then
+                                    If File.Exists(afile.FullName) Then
                                         afile.CopyTo(fullDestLocationPath + afile.Name, True)
                                     End If
 
@@ -1647,7 +1648,7 @@ Imports System.IO
                                     ' match, even when that backup copy no longer exists.
                                     If afile.FullName = fileToRestore.FullName Then
 
-                                        If afile.exists Then
+                                        If File.Exists(afile.FullName) Then
 
                                             If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
@@ -1767,7 +1768,7 @@ Imports System.IO
 
                                     If afile.FullName = fileToRestore.FullName Then
 
-                                        If afile.exists Then
+                                        If File.Exists(afile.FullName) Then
 
                                             If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 

@@ -81,7 +81,7 @@ Partial Public Class frmMain
                             ' The file is overwritten if it exists at the destination. Path, IO
                             ' and access errors are dropped for this file only, so the rest of the
                             ' list is still restored.
-                            If singleFile.Exists Then singleFile.CopyTo(destinationPath + singleFile.Name, True)
+                            If File.Exists(singleFile.FullName) Then singleFile.CopyTo(destinationPath + singleFile.Name, True)
                         Catch pathEx As PathTooLongException
                         Catch ioEx As IOException
                         Catch ae As UnauthorizedAccessException
