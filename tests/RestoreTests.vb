@@ -214,8 +214,8 @@ Public Class RestoreTests
 
     ''' <summary>
     ''' Makes the sources and a reflection of them laid out as Reflect Now lays out original paths,
-    ''' "dest/M (1)/path without the root/", and adds it to a new mirror in the tree, as the
-    ''' program registers them; then selects the reflection.
+    ''' "dest/M (1)/path without the root/" (a folder ending in a separator), and adds it to a new
+    ''' mirror in the tree, as the program registers them; then selects the reflection.
     ''' </summary>
     Private Function MakeReflection(ByVal main As frmMain, ByVal ParamArray notCopied() As String) As MirrorReflection
         root = Path.Combine(Path.GetTempPath(), "i5-" & Guid.NewGuid().ToString("N"))
@@ -225,11 +225,11 @@ Public Class RestoreTests
         For Each pair As String() In New String()() {New String() {"src", "a"}, New String() {"src/sub", "b"}, New String() {"src2", "c"}}
             Dim mDir As New MirrorDirInfo
             mDir.srcDirPath = root & "/" & pair(0)
-            mDir.info = New DirectoryInfo(reflDir & mDir.srcDirPath.TrimStart("/"c))
+            mDir.info = New DirectoryInfo(reflDir & mDir.srcDirPath.TrimStart("/"c) & "\")
             mDir.info.Create()
             Directory.CreateDirectory(mDir.srcDirPath)
             File.WriteAllText(mDir.srcDirPath & "/" & pair(1) & ".txt", pair(1))
-            Dim copy As FileInfo = New FileInfo(mDir.srcDirPath & "/" & pair(1) & ".txt").CopyTo(mDir.info.FullName & "/" & pair(1) & ".txt")
+            Dim copy As FileInfo = New FileInfo(mDir.srcDirPath & "/" & pair(1) & ".txt").CopyTo(mDir.info.FullName & pair(1) & ".txt")
             mDir.files.Add(copy.FullName, copy)
             refl.AddFile(copy)
             refl.Directories.Add(mDir.info.FullName, mDir)

@@ -1018,13 +1018,13 @@ Imports System.IO
                         Dim dir As MirrorDirInfo
                         ' restoreFile lies inside the reflection, so it is matched against each
                         ' entry's reflection-side folder dir.info, not against srcDirPath. Both
-                        ' sides get a trailing backslash and are then compared case-sensitively,
+                        ' sides get a trailing separator and are then compared case-sensitively,
                         ' and only the first matching entry is used.
                         For Each dir In Directories.Values
                             Dim dirFullName As String = dir.info.FullName
                             Dim fileDirName As String = restoreFile.DirectoryName
-                            If Not dirFullName.EndsWith("\") Then dirFullName += "\"
-                            If Not fileDirName.EndsWith("\") Then fileDirName += "\"
+                            If Not dirFullName.EndsWith(Path.DirectorySeparatorChar) Then dirFullName += Path.DirectorySeparatorChar
+                            If Not fileDirName.EndsWith(Path.DirectorySeparatorChar) Then fileDirName += Path.DirectorySeparatorChar
 
 
                             If dirFullName = fileDirName Then
@@ -1048,8 +1048,8 @@ Imports System.IO
                             For Each dir In Directories.Values
                                 Dim dirFullName As String = dir.info.FullName
                                 Dim fileDirName As String = restoreFile.DirectoryName
-                                If Not dirFullName.EndsWith("\") Then dirFullName += "\"
-                                If Not fileDirName.EndsWith("\") Then fileDirName += "\"
+                                If Not dirFullName.EndsWith(Path.DirectorySeparatorChar) Then dirFullName += Path.DirectorySeparatorChar
+                                If Not fileDirName.EndsWith(Path.DirectorySeparatorChar) Then fileDirName += Path.DirectorySeparatorChar
 
                                 If dirFullName = fileDirName Then
                                     RestoreDirectoryAndFileToLocation(dir, parentPath, Me.myMirror.RestoreToAnotherLocationPath, restoreFile)
