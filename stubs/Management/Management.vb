@@ -95,12 +95,6 @@ Namespace System.Management
             items.Add(obj)
         End Sub
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return items.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return items.GetEnumerator()
         End Function
