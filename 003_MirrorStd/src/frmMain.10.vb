@@ -708,12 +708,14 @@ Partial Public Class frmMain
             programSettings.ShowInfoPopup Then
                 infoDlg = New frmInfoPopup
                 infoDlg.lblInfoText.Text = info
-                infoPopupThread = New System.Threading.Thread( _
-                    New ThreadStart(AddressOf DisplayInfoPopup))
-                infoPopupThread.Priority = ThreadPriority.Normal
-                ' A background thread does not keep the process alive after the main form closes.
-                infoPopupThread.IsBackground = True
-                infoPopupThread.Start()
+                ' A Windows Forms timer ticks on this thread, so the popup is shown and moved here
+                ' while the message loop keeps the main window responsive.
+                infoPopupStep = 0
+                infoPopupTimer = New System.Windows.Forms.Timer
+                infoPopupTimer.Interval = 50
+                AddHandler infoPopupTimer.Tick, AddressOf DisplayInfoPopup
+                DisplayInfoPopup(Nothing, Nothing)
+                infoPopupTimer.Start()
             End If
         Catch ex As Exception
             gofer.HandleError(ex.ToString)

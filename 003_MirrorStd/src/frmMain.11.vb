@@ -33,29 +33,26 @@ Partial Public Class frmMain
         Public hProcess As Integer
     End Class
 
-    Private Sub DisplayInfoPopup()
+    Private Sub DisplayInfoPopup(ByVal sender As Object, ByVal e As EventArgs)
         Try
             If Not infoDlg Is Nothing Then
-                If Not infoPopupThread Is Nothing Then
-                    infoDlgShown = True
+                If Not infoPopupTimer Is Nothing Then
+                    If infoPopupStep = 0 Then
+                        infoDlgShown = True
 
-                    infoDlg.Location = New System.Drawing.Point((Screen.PrimaryScreen.WorkingArea.Width - infoDlg.Width), Screen.PrimaryScreen.WorkingArea.Height)
-                    infoDlg.Show()
+                        infoDlg.Location = New System.Drawing.Point((Screen.PrimaryScreen.WorkingArea.Width - infoDlg.Width), Screen.PrimaryScreen.WorkingArea.Height)
+                        infoDlg.Show()
+                    End If
 
-                    For i As Integer = 0 To 10
-                        ' x moves in steps of a tenth of the width. For a 300-pixel-wide popup, x
-                        ' goes from the right edge in 30-pixel steps until the whole popup is
-                        ' visible. The 11 steps at 50 ms each take about 0.55 s.
-                        infoDlg.Location = New System.Drawing.Point(CInt(Screen.PrimaryScreen.WorkingArea.Width - (infoDlg.Width / 10) * i), (Screen.PrimaryScreen.WorkingArea.Height - infoDlg.Height))
-                        infoDlg.Refresh()
-                        Threading.Thread.Sleep(50)
-                    Next
+                    ' One step per 50 ms tick. x moves in steps of a tenth of the width. For a
+                    ' 300-pixel-wide popup, steps 0 to 10 slide it in from the right edge in
+                    ' 30-pixel steps (about 0.55 s), it then holds about 4 s, and steps 91 to
+                    ' 101 slide it out the same way.
+                    Dim i As Integer = Math.Min(infoPopupStep, Math.Min(10, 101 - infoPopupStep))
+                    infoDlg.Location = New System.Drawing.Point(CInt(Screen.PrimaryScreen.WorkingArea.Width - (infoDlg.Width / 10) * i), (Screen.PrimaryScreen.WorkingArea.Height - infoDlg.Height))
+                    infoPopupStep += 1
 
-                    ' The calling thread is blocked for the hold time and both slides, about 5 s
-                    ' in all.
-                    Threading.Thread.Sleep(4000)
-
-                    HideInfoPopup()
+                    If infoPopupStep > 101 Then HideInfoPopup()
 
                 End If
             End If
@@ -67,15 +64,8 @@ Partial Public Class frmMain
     Private Sub HideInfoPopup()
         Try
             If Not infoDlg Is Nothing Then
-                ' Without the thread, the slide-out is skipped but the dialog is still closed.
-                If Not infoPopupThread Is Nothing Then
-
-                    For i As Integer = 10 To 0 Step -1
-                        infoDlg.Location = New System.Drawing.Point(CInt(Screen.PrimaryScreen.WorkingArea.Width - (infoDlg.Width / 10) * i), (Screen.PrimaryScreen.WorkingArea.Height - infoDlg.Height))
-                        infoDlg.Refresh()
-                        Threading.Thread.Sleep(50)
-                    Next
-                End If
+                ' The slide-out has run in DisplayInfoPopup's last steps; the timer stops here.
+                If Not infoPopupTimer Is Nothing Then infoPopupTimer.Dispose()
 
                 infoDlg.Hide()
                 infoDlg.Close()
@@ -96,6 +86,7 @@ Partial Public Class frmMain
     Private Sub HideInfoPopupNow()
         Try
             If Not infoDlg Is Nothing Then
+                If Not infoPopupTimer Is Nothing Then infoPopupTimer.Dispose()
                 infoDlg.Close()
                 infoDlg = Nothing
             End If

@@ -383,10 +383,13 @@ Partial Public Class frmMain
                 End If
             Next
             ' profindex stays at -999 when oldName is not in the list, and nothing changes.
-            ' Only the name list is updated here; tree node text and each mirror's ProfileName
-            ' are not touched by this method.
+            ' The tree node text is left to the label edit; each mirror of the profile takes the
+            ' new name and is saved, so a rebuild from the files keeps it under the profile.
             If profindex >= 0 Then
                 Me.programSettings.ProfilesNameList.Item(profindex) = newName
+                For Each mir As Mirror In Me.programSettings.IncludedMirrorList
+                    If mir.ProfileName = oldName Then mir.ProfileName = newName : Me.mirFileMan.SaveMirror(mir)
+                Next
             End If
         Catch generatedExceptionName As System.Exception
             gofer.HandleError(generatedExceptionName.ToString)

@@ -160,10 +160,11 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Windows Forms binds a form to the thread that creates its window handle. This form must be
-    ''' shown and updated only from that one thread, even when infoPopupThread is involved.
+    ''' shown and updated only from that one thread; infoPopupTimer ticks on it.
     ''' </summary>
     Private infoDlg As New frmInfoPopup
-    Private infoPopupThread As System.Threading.Thread = Nothing
+    Private infoPopupTimer As System.Windows.Forms.Timer = Nothing
+    Private infoPopupStep As Integer = 0
 
     Private infoDlgShown As Boolean = False
 

@@ -153,7 +153,6 @@ Partial Public Class frmSelectMirror
                             mirrorNode.ImageIndex = 1
                             mirrorNode.SelectedImageIndex = 1
                             mirrorNode.Tag = theMirror
-                            theMirror.myTreeNode = mirrorNode
                             profileNode.Nodes.Add(mirrorNode)
                             ' If two profiles share a name, only the first one gets the mirrors.
                             Exit For
