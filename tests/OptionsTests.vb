@@ -48,28 +48,24 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    <Fact()> Public Sub ShortcutPickedInOptionsLeavesMainTreeWorkingAndReflectsFromTray()
+    <Fact()> Public Sub ShortcutPickedInOptionsReflectsFromTrayIntoMainTreeAlsoAfterRestartAndRename()
         Dim main As frmMain = StartFresh()
+        Dim mir As Mirror = NewMirror(main, "Opt Shortcut")
+        ReadyToReflect(mir)
+        Run(Sub() main.mnuViewProgramOptions.PerformClick(), Later(Sub(f)
+                                                                     CType(f, frmProgramSettings).btnAddShortcut.PerformClick()
+                                                                     CType(f, frmProgramSettings).btnOK.PerformClick()
+                                                                 End Sub), Pick("Opt Shortcut"))
+        Assert.Equal(New String() {"Shortcuts", "-", "Default / Opt Shortcut"}, ReflectFromTray(main, mir))
+        Assert.Equal("Opt Shortcut (1)", main.trvMyMirrors.Nodes(0).Nodes(0).Nodes(0).Text)
+        Quit(main)
+
+        main = Start()
         Try
-            Dim mir As Mirror = NewMirror(main, "Opt Shortcut")
-            ReadyToReflect(mir)
-            Run(Sub() main.mnuViewProgramOptions.PerformClick(), Later(Sub(f)
-                                                                         CType(f, frmProgramSettings).btnAddShortcut.PerformClick()
-                                                                         CType(f, frmProgramSettings).btnOK.PerformClick()
-                                                                     End Sub), Pick("Opt Shortcut"))
-            Assert.Same(main.trvMyMirrors, mir.myTreeNode.TreeView)
-
-            Dim shortcuts As New List(Of String)
-            Run(Sub()
-                    For Each mi As MenuItem In TrayMenu(main, "Reflect Now!").MenuItems
-                        shortcuts.Add(mi.Text)
-                        If mi.Text = "Default / Opt Shortcut" Then mi.PerformClick()
-                    Next
-                    Pump(20, Function() mir.myTreeNode.Nodes.Count > 0)
-                End Sub)
-            Assert.Equal(New String() {"Shortcuts", "-", "Default / Opt Shortcut"}, shortcuts.ToArray())
-            Assert.Equal("Opt Shortcut (1)", main.trvMyMirrors.Nodes(0).Nodes(0).Nodes(0).Text)
-
+            RenameProfile(main, "Work")
+            mir = CType(main.trvMyMirrors.Nodes(0).Nodes(0).Tag, Mirror)
+            Assert.Equal(New String() {"Shortcuts", "-", "Work / Opt Shortcut"}, ReflectFromTray(main, mir))
+            Assert.Equal("Opt Shortcut (2)", main.trvMyMirrors.Nodes(0).Nodes(0).Nodes(1).Text)
             Run(Sub()
                     main.trvMyMirrors.SelectedNode = mir.myTreeNode
                     main.mnuEditRemoveMirror.PerformClick()
@@ -84,14 +80,7 @@ Public Class OptionsTests
     <Fact()> Public Sub RenamedProfileKeepsItsMirrorsAfterRebuildAndRestart()
         Dim main As frmMain = StartFresh()
         NewMirror(main, "Opt Profile")
-        Run(Sub()
-                main.trvMyMirrors.SelectedNode = main.trvMyMirrors.Nodes(0)
-                main.mnuEditProfilesRename.PerformClick()
-                For Each c As Control In main.trvMyMirrors.Controls
-                    If TypeOf c Is TextBox Then c.Text = "Work"
-                Next
-                main.trvMyMirrors.Nodes(0).EndEdit(False)
-            End Sub)
+        RenameProfile(main, "Work")
         ' Adding and removing a profile rebuilds the tree from the mirror files.
         Run(Sub()
                 main.mnuEditProfilesAddNew.PerformClick()
@@ -210,6 +199,32 @@ Public Class OptionsTests
             If n.Text = name Then Return CType(n.Tag, Mirror)
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>Edit > Profiles > Rename on the first profile, typing name into the label editor.</summary>
+    Private Sub RenameProfile(ByVal main As frmMain, ByVal name As String)
+        Run(Sub()
+                main.trvMyMirrors.SelectedNode = main.trvMyMirrors.Nodes(0)
+                main.mnuEditProfilesRename.PerformClick()
+                For Each c As Control In main.trvMyMirrors.Controls
+                    If TypeOf c Is TextBox Then c.Text = name
+                Next
+                main.trvMyMirrors.Nodes(0).EndEdit(False)
+            End Sub)
+    End Sub
+
+    ''' <summary>Clicks the tray's Reflect Now! entry of mir, waits for the reflection and returns the entries.</summary>
+    Private Function ReflectFromTray(ByVal main As frmMain, ByVal mir As Mirror) As String()
+        Dim entries As New List(Of String)
+        Dim reflections As Integer = mir.myTreeNode.Nodes.Count
+        Run(Sub()
+                For Each mi As MenuItem In TrayMenu(main, "Reflect Now!").MenuItems
+                    entries.Add(mi.Text)
+                    If mi.Text.EndsWith(" / " & mir.Name) Then mi.PerformClick()
+                Next
+                Pump(20, Function() mir.myTreeNode.Nodes.Count > reflections)
+            End Sub)
+        Return entries.ToArray()
     End Function
 
     ''' <summary>A source folder with one file and an empty destination, reflected with relative paths.</summary>

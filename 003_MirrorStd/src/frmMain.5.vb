@@ -166,7 +166,7 @@ Partial Public Class frmMain
                     For Each m As Mirror In programSettings.IncludedMirrorList
                         If m.FileName = sm.FileName Then
                             Dim mi As New MenuItem( _
-                                sm.ProfileName & " / " & sm.Name, _
+                                m.ProfileName & " / " & m.Name, _
                                 AddressOf TaskBarContextReflectNow)
                             .MenuItems.Add(mi)
                             Exit For
