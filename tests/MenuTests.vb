@@ -1,0 +1,205 @@
+Public Class MenuTests
+
+    Private dir As String = Path.Combine(Path.GetTempPath(), "menutests-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(dir)
+    End Sub
+
+    ' Raises a control's own event as a click of the user would (link, toolbar button, menu popup).
+    Private Sub Raise(ByVal target As Object, ByVal method As String, ByVal arg As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {arg})
+    End Sub
+
+    ' The tree's context menu as it pops up for the selected node; returns the item with this text.
+    Private Function ContextItem(ByVal main As frmMain, ByVal text As String) As MenuItem
+        Raise(main.trvMyMirrors.ContextMenu, "OnPopup", EventArgs.Empty)
+        For Each item As MenuItem In main.trvMyMirrors.ContextMenu.MenuItems
+            If item.Text = text Then Return item
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub ToolbarClick(ByVal main As frmMain, ByVal tag As String)
+        For Each b As ToolBarButton In main.mainToolBar.tbrButtonsToolbar.Buttons
+            If CStr(b.Tag) = tag Then Raise(main.mainToolBar.tbrButtonsToolbar, "OnButtonClick", New ToolBarButtonClickEventArgs(b))
+        Next
+    End Sub
+
+    ' Answers Mono's open or save file dialog: types the name into its file name box and clicks the button.
+    Private Function FileName(ByVal file As String, ByVal button As String) As Action(Of Form)
+        Return Sub(f As Form)
+                   For Each c As Control In f.Controls
+                       If c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = file
+                   Next
+                   Click(button)(f)
+               End Sub
+    End Function
+
+    ' Clicks a button once the handler has returned, for a click that opens another dialog.
+    Private Function Press(ByVal caption As String) As Action(Of Form)
+        Return Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub() Click(caption)(f)))
+    End Function
+
+    Private Function Node(ByVal main As frmMain, ByVal ParamArray names() As String) As TreeNode
+        Dim nodes As TreeNodeCollection = main.trvMyMirrors.Nodes
+        Dim found As TreeNode = Nothing
+        For Each name As String In names
+            found = Nothing
+            For Each n As TreeNode In nodes
+                If n.Text = name Then found = n
+            Next
+            If found Is Nothing Then Return Nothing
+            nodes = found.Nodes
+        Next
+        Return found
+    End Function
+
+    Private Sub Selected(ByVal main As frmMain, ByVal ParamArray names() As String)
+        Run(Sub() main.trvMyMirrors.SelectedNode = Node(main, names))
+    End Sub
+
+    ' File > New Mirror in the selected profile, saved in this test's folder; the settings dialog that follows gets OK.
+    Private Sub NewMirror(ByVal main As frmMain, ByVal name As String)
+        Run(Sub() main.mnuFileNewMirror.PerformClick(), Sub(f)
+                                                           CType(f, frmNewMirror).txtName.Text = name
+                                                           CType(f, frmNewMirror).txtLocation.Text = dir
+                                                           Click("OK")(f)
+                                                       End Sub, Click("OK"))
+    End Sub
+
+    ' A .mir holding one reflection whose folder holds a file, as Reflect would leave it.
+    Private Function MirrorFileWithReflection(ByVal name As String) As String
+        Dim file As String = Path.Combine(dir, name & ".mir")
+        Run(Sub()
+                Dim mir As New Mirror()
+                mir.Name = name
+                Dim reflec As New MirrorReflection()
+                reflec.Name = name & " (1)"
+                reflec.BackupLocation = Path.Combine(dir, reflec.Name)
+                Directory.CreateDirectory(reflec.BackupLocation)
+                System.IO.File.WriteAllText(Path.Combine(reflec.BackupLocation, "a.txt"), "a")
+                mir.AddReflection(reflec)
+                Dim man As New MirrorFileManager()
+                man.SaveMirrorAs(mir, file)
+            End Sub)
+        Return file
+    End Function
+
+    <Fact()> Public Sub NewMirrorFromMenuToolbarAndProfileMenu()
+        Dim main As frmMain = StartFresh()
+        Try
+            Dim dlg As frmNewMirror = Nothing
+            Dim suggested As String = ""
+            Dim locationsPageShown As Boolean = False
+            Run(Sub() main.mnuFileNewMirror.PerformClick(), Sub(f)
+                                                               dlg = CType(f, frmNewMirror)
+                                                               suggested = dlg.txtName.Text
+                                                               dlg.txtName.Text = ""
+                                                               dlg.txtLocation.Text = dir
+                                                               Press("OK")(f)
+                                                           End Sub, Sub(f)
+                                                                        f.Close()
+                                                                        dlg.txtName.Text = "Alpha"
+                                                                        Press("OK")(dlg)
+                                                                    End Sub, Sub(f)
+                                                                                 Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
+                                                                                 locationsPageShown = s.pnlMirSettingsLocations.Parent.Controls.GetChildIndex(s.pnlMirSettingsLocations) = 0
+                                                                                 Click("Cancel")(f)
+                                                                             End Sub)
+            Assert.Equal("New Mirror", suggested)
+            Assert.EndsWith("Invalid User Input | A mirror name is not provided.", Dialogs(1))
+            Assert.True(locationsPageShown)
+            Assert.True(File.Exists(Path.Combine(dir, "Alpha.mir")))
+            Assert.Equal("Alpha", Node(main, "Default", "Alpha").Text)
+
+            Selected(main, "Default")
+            Run(Sub() ToolbarClick(main, "tbbFileNewMirror"), Click("Cancel"))
+            Assert.StartsWith("frmNewMirror", Dialogs(0))
+            Run(Sub() ContextItem(main, "Add New Mirror").PerformClick(), Click("Cancel"))
+            Assert.StartsWith("frmNewMirror", Dialogs(0))
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+    <Fact()> Public Sub MirrorSettingsKeptOnOkShownAgainAndAfterRestartDroppedOnCancel()
+        Dim main As frmMain = StartFresh()
+        NewMirror(main, "Alpha")
+        Selected(main, "Default", "Alpha")
+        CType(Node(main, "Default", "Alpha").Tag, Mirror).NumberCount = 7
+        Dim at As New DateTime(2026, 12, 15, 13, 45, 0)
+        Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
+                                                            Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
+                                                            s.txtMirName.Text = "Beta"
+                                                            s.txtMirDesc.Text = "my files"
+                                                            s.btnResetNumber.PerformClick()
+                                                            s.rbBackupAuto.Checked = True
+                                                            s.rbAutoBKAtTime.Checked = True
+                                                            s.dtAutoTimeOfDay.Value = at
+                                                            s.chAutoMon.Checked = True
+                                                            s.chAutoWed.Checked = True
+                                                            s.rbBackPathsRelative.Checked = True
+                                                            s.txtPathDest.Text = dir
+                                                            s.chbArcSettingsUse.Checked = True
+                                                            s.trbZipCompressionValue.Value = 8
+                                                            Click("OK")(f)
+                                                        End Sub)
+        Assert.Equal(1, CType(Node(main, "Default", "Beta").Tag, Mirror).NumberCount)
+        ' Cancel drops what was changed; the toolbar opens the same dialog.
+        Run(Sub() ToolbarClick(main, "tlbMirrorSettings"), Sub(f)
+                                                             CType(f, frmMirrorSettings).txtMirDesc.Text = "dropped"
+                                                             CType(f, frmMirrorSettings).rbNamingDate.Checked = True
+                                                             Click("Cancel")(f)
+                                                         End Sub)
+        Dim shown As String = ""
+        Dim read As Action(Of Form) = Sub(f)
+                                          Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
+                                          shown = String.Join(",", s.txtMirName.Text, s.txtMirDesc.Text, s.txtMirFileLocation.Text, s.rbNamingNumber.Checked,
+                                                              s.rbBackupAuto.Checked, s.rbAutoBKAtTime.Checked, s.dtAutoTimeOfDay.Value.ToString("HH:mm"),
+                                                              s.chAutoMon.Checked, s.chAutoTue.Checked, s.chAutoWed.Checked, s.rbBackPathsRelative.Checked,
+                                                              s.txtPathDest.Text, s.chbArcSettingsUse.Checked, s.trbZipCompressionValue.Value)
+                                          Click("Cancel")(f)
+                                      End Sub
+        Dim expected As String = String.Join(",", "Beta", "my files", dir & "\Alpha.mir", True, True, True, "13:45", True, False, True, True, dir, True, 8)
+        Run(Sub() main.mnuEditEditMirror.PerformClick(), read)
+        Assert.Equal(expected, shown)
+        Quit(main)
+
+        main = Start()
+        Try
+            Selected(main, "Default", "Beta")
+            shown = ""
+            Run(Sub() ContextItem(main, "Settings").PerformClick(), read)
+            Assert.Equal(expected, shown)
+            ' Interval and continual sync, and a help link.
+            Dim settings As Form = Nothing
+            Dim seen As New List(Of String)
+            Run(Sub() ContextItem(main, "Settings").PerformClick(), Sub(f)
+                                                                      settings = f
+                                                                      Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
+                                                                      s.rbAutoBKInterval.Checked = True
+                                                                      s.nupAutoTimeInterval.Value = 45
+                                                                      f.BeginInvoke(New MethodInvoker(Sub() Raise(s.lnkHelpWhatIsReflec, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))))
+                                                                  End Sub, Sub(f)
+                                                                               seen.Add(CType(f, frmHelpBox).lblHeader.Text)
+                                                                               f.Close()
+                                                                               Press("OK")(settings)
+                                                                           End Sub)
+            Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
+                                                                Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
+                                                                seen.Add(s.rbAutoBKInterval.Checked & "," & s.nupAutoTimeInterval.Value)
+                                                                s.rbAutoBKWhenChange.Checked = True
+                                                                Click("OK")(f)
+                                                            End Sub)
+            Assert.Equal("What is a reflection?", seen(0))
+            Assert.Equal("True,45", seen(1))
+            Assert.Equal(2, CType(Node(main, "Default", "Beta").Tag, Mirror).AutoBackupMethod)
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+End Class
