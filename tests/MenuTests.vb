@@ -202,4 +202,143 @@ Public Class MenuTests
         End Try
     End Sub
 
+    <Fact()> Public Sub LoadMirrorUnderSelectedProfileWithReflectionsAndRefuseItTwice()
+        Dim file As String = MirrorFileWithReflection("Loaded")
+        Dim main As frmMain = StartFresh()
+        Try
+            Selected(main, "Default")
+            Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(file, "Open"))
+            Assert.Equal("Loaded (1)", Node(main, "Default", "Loaded", "Loaded (1)").Text)
+            Selected(main, "Default")
+            Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(file, "Open"), Click("OK"))
+            Assert.EndsWith("Mirror File Not Loaded | The mirror from file '" & file & "' is already loaded." & vbCrLf & "A mirror file can only be loaded once and belong to only one profile.", Dialogs(1))
+            Assert.Equal(1, Node(main, "Default").Nodes.Count)
+            ' The profile's context menu loads into that profile.
+            Dim other As String = MirrorFileWithReflection("Other")
+            Run(Sub() main.mnuEditProfilesAddNew.PerformClick())
+            Selected(main, "New Profile (1)")
+            Run(Sub() ContextItem(main, "Add Existing Mirror From File").PerformClick(), FileName(other, "Open"))
+            Assert.NotNull(Node(main, "New Profile (1)", "Other", "Other (1)"))
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+    <Fact()> Public Sub SaveMirrorAsWritesNewFileAndLaterSavesGoThereExportCopies()
+        Dim main As frmMain = StartFresh()
+        Try
+            NewMirror(main, "Alpha")
+            Selected(main, "Default", "Alpha")
+            Dim saved As String = Path.Combine(dir, "Saved.mir")
+            Run(Sub() main.mnuFileSaveMirrorAs.PerformClick(), FileName(saved, "Save"))
+            Assert.True(File.Exists(saved))
+            Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
+                                                                CType(f, frmMirrorSettings).txtMirDesc.Text = "after save as"
+                                                                Click("OK")(f)
+                                                            End Sub)
+            Dim exported As String = Path.Combine(dir, "Exported.mir")
+            Run(Sub() main.mnuFileExportMirror.PerformClick(), FileName(exported, "Save"))
+            Dim man As New MirrorFileManager()
+            Assert.Equal("after save as", man.LoadMirror(saved).Description)
+            Assert.Equal("after save as", man.LoadMirror(exported).Description)
+            Assert.Equal("", man.LoadMirror(Path.Combine(dir, "Alpha.mir")).Description)
+            ' The toolbar's save button is Save As too.
+            Dim viaToolbar As String = Path.Combine(dir, "Toolbar.mir")
+            Run(Sub() ToolbarClick(main, "tbbFileSaveMirror"), FileName(viaToolbar, "Save"))
+            Assert.True(File.Exists(viaToolbar))
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+    <Fact()> Public Sub RemoveMirrorLeavesTreeAndSettingsButNotItsFile()
+        Dim main As frmMain = StartFresh()
+        NewMirror(main, "Alpha")
+        NewMirror(main, "Beta")
+        Selected(main, "Default", "Alpha")
+        Run(Sub() main.mnuEditRemoveMirror.PerformClick(), Click("Yes"))
+        Selected(main, "Default", "Beta")
+        Run(Sub() ContextItem(main, "Remove").PerformClick(), Click("Yes"))
+        Assert.Equal(0, Node(main, "Default").Nodes.Count)
+        Quit(main)
+        main = Start()
+        Try
+            Assert.Equal(0, Node(main, "Default").Nodes.Count)
+            Assert.True(File.Exists(Path.Combine(dir, "Alpha.mir")))
+            Assert.True(File.Exists(Path.Combine(dir, "Beta.mir")))
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+    <Fact()> Public Sub AddAndRemoveProfilesFromMenuAndTreeMenu()
+        Dim main As frmMain = StartFresh()
+        Try
+            Run(Sub() main.mnuEditProfilesAddNew.PerformClick())
+            Selected(main, "Default")
+            Run(Sub() ContextItem(main, "Add New Profile").PerformClick())
+            Assert.NotNull(Node(main, "New Profile (1)"))
+            Assert.NotNull(Node(main, "New Profile (2)"))
+            Selected(main, "New Profile (1)")
+            NewMirror(main, "Alpha")
+            Assert.NotNull(Node(main, "New Profile (1)", "Alpha"))
+            Run(Sub() main.mnuEditProfilesRemove.PerformClick(), Click("OK"))
+            Selected(main, "New Profile (2)")
+            Run(Sub() ContextItem(main, "Remove").PerformClick(), Click("OK"))
+            Assert.Equal(1, main.trvMyMirrors.Nodes.Count)
+            Assert.True(File.Exists(Path.Combine(dir, "Alpha.mir")))
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
+    <Fact()> Public Sub ExcludeReflectionLeavesListAndTreeButKeepsFiles()
+        Dim file As String = MirrorFileWithReflection("Loaded")
+        Dim main As frmMain = StartFresh()
+        Selected(main, "Default")
+        Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(file, "Open"))
+        Selected(main, "Default", "Loaded", "Loaded (1)")
+        Run(Sub() ContextItem(main, "Exclude This Reflection").PerformClick())
+        Assert.Equal(0, Node(main, "Default", "Loaded").Nodes.Count)
+        Assert.Equal(0, CType(Node(main, "Default", "Loaded").Tag, Mirror).Reflections.Count)
+        Assert.True(System.IO.File.Exists(Path.Combine(dir, "Loaded (1)", "a.txt")))
+        Quit(main)
+        Assert.Equal(0, New MirrorFileManager().LoadMirror(file).Reflections.Count)
+        Assert.Equal("", Errors())
+    End Sub
+
+    <Fact()> Public Sub ExitNoKeepsProgramOpenYesSavesAndNextStartShowsTheSame()
+        Dim file As String = MirrorFileWithReflection("Loaded")
+        Dim main As frmMain = StartFresh()
+        Run(Sub() main.mnuEditProfilesAddNew.PerformClick())
+        Selected(main, "New Profile (1)")
+        Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(file, "Open"))
+        Selected(main, "New Profile (1)", "Loaded")
+        Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
+                                                            CType(f, frmMirrorSettings).txtMirDesc.Text = "kept"
+                                                            Click("OK")(f)
+                                                        End Sub)
+        CType(Node(main, "New Profile (1)", "Loaded").Tag, Mirror).NumberCount = 3
+        Run(Sub() main.mnuFileExit.PerformClick(), Click("No"))
+        Assert.EndsWith("Quit Mirror 2005 SE | Are you sure?", Dialogs(0))
+        Assert.True(main.Visible)
+        Run(Sub() main.mnuFileExit.PerformClick(), Click("Yes"))
+        Assert.True(main.IsDisposed)
+        main = Start()
+        Try
+            Dim mir As Mirror = CType(Node(main, "New Profile (1)", "Loaded").Tag, Mirror)
+            Assert.Equal("kept", mir.Description)
+            Assert.Equal(3, mir.NumberCount)
+            Assert.NotNull(Node(main, "New Profile (1)", "Loaded", "Loaded (1)"))
+            Assert.Equal("Default", main.trvMyMirrors.Nodes(0).Text)
+            Assert.Equal("", Errors())
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
 End Class
