@@ -225,6 +225,19 @@ Public Class MenuTests
         End Try
     End Sub
 
+    <Fact()> Public Sub LoadingTheFileOfANewMirrorIsRefused()
+        Dim main As frmMain = StartFresh()
+        Try
+            NewMirror(main, "Alpha")
+            Selected(main, "Default")
+            Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(Path.Combine(dir, "Alpha.mir"), "Open"), Click("OK"))
+            Assert.Contains("is already loaded.", Dialogs(1))
+            Assert.Equal(1, Node(main, "Default").Nodes.Count)
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
     <Fact()> Public Sub SaveMirrorAsWritesNewFileAndLaterSavesGoThereExportCopies()
         Dim main As frmMain = StartFresh()
         Try

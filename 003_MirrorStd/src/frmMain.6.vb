@@ -413,7 +413,7 @@ Partial Public Class frmMain
             For Each mir As Mirror In Me.programSettings.IncludedMirrorList
                 ' If enumeration throws, the handler runs and the function returns False, the
                 ' default for Boolean.
-                If mir.FileName = filename Then
+                If Path.GetFullPath(mir.FileName) = Path.GetFullPath(filename) Then
                     Return True
                 End If
             Next
