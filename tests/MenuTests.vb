@@ -36,9 +36,13 @@ Public Class MenuTests
                End Sub
     End Function
 
-    ' Clicks a button once the handler has returned, for a click that opens another dialog.
-    Private Function Press(ByVal caption As String) As Action(Of Form)
-        Return Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub() Click(caption)(f)))
+    ' Clicks buttons in turn once the handler has returned, for a click that opens another dialog.
+    Private Function Press(ByVal ParamArray captions() As String) As Action(Of Form)
+        Return Sub(f As Form) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                  For Each caption As String In captions
+                                                                      Click(caption)(f)
+                                                                  Next
+                                                              End Sub))
     End Function
 
     Private Function Node(ByVal main As frmMain, ByVal ParamArray names() As String) As TreeNode
@@ -97,12 +101,12 @@ Public Class MenuTests
                                                                suggested = dlg.txtName.Text
                                                                dlg.txtName.Text = ""
                                                                dlg.txtLocation.Text = dir
-                                                               Press("OK")(f)
-                                                           End Sub, Sub(f)
-                                                                        f.Close()
-                                                                        dlg.txtName.Text = "Alpha"
-                                                                        Press("OK")(dlg)
-                                                                    End Sub, Sub(f)
+                                                               f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                   Click("OK")(f)
+                                                                                                   dlg.txtName.Text = "Alpha"
+                                                                                                   Click("OK")(f)
+                                                                                               End Sub))
+                                                           End Sub, Click("OK"), Sub(f)
                                                                                  Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
                                                                                  locationsPageShown = s.pnlMirSettingsLocations.Parent.Controls.GetChildIndex(s.pnlMirSettingsLocations) = 0
                                                                                  Click("Cancel")(f)
@@ -144,9 +148,10 @@ Public Class MenuTests
                                                             s.txtPathDest.Text = dir
                                                             s.chbArcSettingsUse.Checked = True
                                                             s.trbZipCompressionValue.Value = 8
-                                                            Click("OK")(f)
-                                                        End Sub)
+                                                            Press("Change...", "OK")(f)
+                                                        End Sub, FileName(Path.Combine(dir, "Moved.mir"), "Save"))
         Assert.Equal(1, CType(Node(main, "Default", "Beta").Tag, Mirror).NumberCount)
+        Assert.Equal("my files", New MirrorFileManager().LoadMirror(Path.Combine(dir, "Moved.mir")).Description)
         ' Cancel drops what was changed; the toolbar opens the same dialog.
         Run(Sub() ToolbarClick(main, "tlbMirrorSettings"), Sub(f)
                                                              CType(f, frmMirrorSettings).txtMirDesc.Text = "dropped"
@@ -162,7 +167,7 @@ Public Class MenuTests
                                                               s.txtPathDest.Text, s.chbArcSettingsUse.Checked, s.trbZipCompressionValue.Value)
                                           Click("Cancel")(f)
                                       End Sub
-        Dim expected As String = String.Join(",", "Beta", "my files", dir & "\Alpha.mir", True, True, True, "13:45", True, False, True, True, dir, True, 8)
+        Dim expected As String = String.Join(",", "Beta", "my files", Path.Combine(dir, "Moved.mir"), True, True, True, "13:45", True, False, True, True, dir, True, 8)
         Run(Sub() main.mnuEditEditMirror.PerformClick(), read)
         Assert.Equal(expected, shown)
         Quit(main)
@@ -174,18 +179,18 @@ Public Class MenuTests
             Run(Sub() ContextItem(main, "Settings").PerformClick(), read)
             Assert.Equal(expected, shown)
             ' Interval and continual sync, and a help link.
-            Dim settings As Form = Nothing
             Dim seen As New List(Of String)
             Run(Sub() ContextItem(main, "Settings").PerformClick(), Sub(f)
-                                                                      settings = f
                                                                       Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
                                                                       s.rbAutoBKInterval.Checked = True
                                                                       s.nupAutoTimeInterval.Value = 45
-                                                                      f.BeginInvoke(New MethodInvoker(Sub() Raise(s.lnkHelpWhatIsReflec, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))))
+                                                                      f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                          Raise(s.lnkHelpWhatIsReflec, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+                                                                                                          Click("OK")(f)
+                                                                                                      End Sub))
                                                                   End Sub, Sub(f)
                                                                                seen.Add(CType(f, frmHelpBox).lblHeader.Text)
                                                                                f.Close()
-                                                                               Press("OK")(settings)
                                                                            End Sub)
             Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
                                                                 Dim s As frmMirrorSettings = CType(f, frmMirrorSettings)
