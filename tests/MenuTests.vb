@@ -271,6 +271,26 @@ Public Class MenuTests
         End Try
     End Sub
 
+    <Fact()> Public Sub ExportedCopyLoadsOnceAndSavesToItself()
+        Dim main As frmMain = StartFresh()
+        Try
+            NewMirror(main, "Alpha")
+            Selected(main, "Default", "Alpha")
+            Dim exported As String = Path.Combine(dir, "Exported.mir")
+            Run(Sub() main.mnuFileExportMirror.PerformClick(), FileName(exported, "Save"))
+            Run(Sub() main.mnuEditProfilesAddNew.PerformClick())
+            Selected(main, "New Profile (1)")
+            Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(exported, "Open"))
+            Selected(main, "New Profile (1)")
+            Run(Sub() main.mnuFileLoadMirror.PerformClick(), FileName(exported, "Open"), Click("OK"))
+            Assert.Contains("is already loaded.", Dialogs(1))
+            Assert.Equal(1, Node(main, "New Profile (1)").Nodes.Count)
+            Assert.Equal(exported, CType(Node(main, "New Profile (1)", "Alpha").Tag, Mirror).FileName)
+        Finally
+            Quit(main)
+        End Try
+    End Sub
+
     <Fact()> Public Sub RemoveMirrorLeavesTreeAndSettingsButNotItsFile()
         Dim main As frmMain = StartFresh()
         NewMirror(main, "Alpha")

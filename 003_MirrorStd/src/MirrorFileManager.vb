@@ -65,7 +65,8 @@ Public Class MirrorFileManager
                 filestr = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
                 Dim newmir As Mirror = gofer.LoadObjectFromFile(filestr)
                 ' These fields are set again on every load, so the loaded mirror gets its own
-                ' helper, an empty event queue and inUse False.
+                ' helper, an empty event queue and inUse False, and is saved to the file it came from.
+                newmir.FileName = filename
                 newmir.gofer = New GoferTools()
                 newmir.eventQueue = New Queue()
                 newmir.inUse = False
