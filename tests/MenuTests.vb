@@ -1,9 +1,14 @@
 Public Class MenuTests
+    Implements IDisposable
 
     Private dir As String = Path.Combine(Path.GetTempPath(), "menutests-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(dir, True)
     End Sub
 
     ' Raises a control's own event as a click of the user would (link, toolbar button, menu popup).
