@@ -480,8 +480,8 @@ Public Class Zip
             Dim _rootPositionLastSlash As Integer
             Dim _relativePath As String
 
-            _rootPositionLastSlash = rootPath.LastIndexOf("\")
-            ' Cuts at the last backslash of rootPath, so the root folder's own name is kept. With
+            _rootPositionLastSlash = rootPath.LastIndexOfAny(New Char() {"\"c, "/"c})
+            ' Cuts at the last "\" or "/" of rootPath, so the root folder's own name is kept. With
             ' rootPath "C:\data\docs" (index 7) and fullPath "C:\data\docs\a.txt", the result is
             ' "docs\a.txt". With rootPath "C:\data\docs\" (index 12), the result is "a.txt".
             ' fullPath must start with rootPath for the cut to land correctly.

@@ -524,9 +524,9 @@ Public Class Mirror
         Try
 
             For Each keyStr As String In IncludedItems.Keys
-                Dim incDirPath As String = keyStr.ToLower
+                Dim incDirPath As String = keyStr.ToLower.Replace("/"c, "\"c)
                 If Not incDirPath.EndsWith("\"c) Then incDirPath &= "\"
-                dirPath = dirPath.ToLower
+                dirPath = dirPath.ToLower.Replace("/"c, "\"c)
                 If Not dirPath.EndsWith("\"c) Then dirPath &= "\"c
 
                 If StrComp(incDirPath, dirPath) = 0 Then
@@ -549,9 +549,9 @@ Public Class Mirror
         Try
 
             For Each keyStr As String In IncludedItems.Keys
-                Dim incDirPath As String = keyStr.ToLower
+                Dim incDirPath As String = keyStr.ToLower.Replace("/"c, "\"c)
                 If Not incDirPath.EndsWith("\"c) Then incDirPath &= "\"
-                dirPath = dirPath.ToLower
+                dirPath = dirPath.ToLower.Replace("/"c, "\"c)
                 If Not dirPath.EndsWith("\"c) Then dirPath &= "\"c
 
                 ' check if dirPath starts with the incDirPath.. if it does then we have a parentDir
@@ -756,7 +756,7 @@ Public Class Mirror
                         Dim drives As ArrayList = GetAllDrivesInInclusionList()
                         For Each dr As String In drives
                             Dim drive As String = dr
-                            If Not drive.EndsWith("\"c) Then drive &= "\"c
+                            If Not drive.EndsWith("\"c) And Not drive.EndsWith("/"c) Then drive &= "\"c
 
                             ' There is one watcher per drive root with IncludeSubdirectories, so
                             ' each watcher sees every change on that drive; the handlers then
@@ -812,7 +812,7 @@ Public Class Mirror
                     Dim drives As ArrayList = GetAllDrivesInInclusionList()
                     For Each dr As String In drives
                         Dim drive As String = dr
-                        If Not drive.EndsWith("\"c) Then drive &= "\"c
+                        If Not drive.EndsWith("\"c) And Not drive.EndsWith("/"c) Then drive &= "\"c
 
                         If Not fileWatchers.ContainsKey(drive) Then
                             ' create new filesystem watcher for a drive
@@ -912,6 +912,9 @@ Public Class Mirror
 
                     ElseIf AutoBackupMethod = 1 Then
                         ' by day of week and time
+                        ' The keys below carry no date, so they are dropped once the chosen minute
+                        ' has passed, and the same weekday and time reflects again the next week.
+                        If DateTime.Now.Hour <> AutoBackupTimeOfDay.Hour Or DateTime.Now.Minute <> AutoBackupTimeOfDay.Minute Then datesReflectedList.Clear()
                         For Each s As String In AutoBackupDaysOfWeek
                             ' Day entries must be exactly "Mon" to "Sun"; any other string in
                             ' AutoBackupDaysOfWeek never matches. Only Hour and Minute of
@@ -1083,7 +1086,7 @@ Public Class Mirror
 
                                 ' this is it, get the correct path by querying parent paths
                                 thePath = GetCorrectPath(dirFile.DirectoryName)
-                                If Not thePath.EndsWith("\"c) Then thePath &= "\"c
+                                If Not thePath.EndsWith(Path.DirectorySeparatorChar) Then thePath &= Path.DirectorySeparatorChar
                                 thePath &= dirFile.Name
                                 Exit For
 
@@ -1179,7 +1182,7 @@ Public Class Mirror
                                                 ' directory. Example: srcDirPath "C:\Docs" and new
                                                 ' file "C:\Docs\New\a.txt" give "New\a.txt", which
                                                 ' is appended to that directory's mirror folder.
-                                                If relPath.StartsWith("\"c) Then relPath = relPath.TrimStart("\"c)
+                                                If relPath.StartsWith("\"c) Or relPath.StartsWith("/"c) Then relPath = relPath.TrimStart("\"c, "/"c)
 
                                                 ' get the dest location
                                                 Dim drDestPath As String = pdir.info.FullName
@@ -1432,7 +1435,7 @@ Public Class Mirror
 
                         ' this is it, get the correct path by querying parent paths
                         thePath = GetCorrectPath(dirFile.DirectoryName)
-                        If Not thePath.EndsWith("\"c) Then thePath &= "\"c
+                        If Not thePath.EndsWith(Path.DirectorySeparatorChar) Then thePath &= Path.DirectorySeparatorChar
                         thePath &= dirFile.Name
                         Exit For
 
@@ -1579,10 +1582,10 @@ Public Class Mirror
     ''' <summary>
     ''' Rebuilds a directory path from the names as stored on disk. It walks up one parent at a time
     ''' and matches each level case-insensitively. Example: "C:\docs\new", with folders "Docs" and
-    ''' "New" on disk, gives "C:\Docs\New\". The result for a directory always ends with a
-    ''' backslash. Returns "" for a path that is not a directory and "" after an unexpected error.
-    ''' Returns Nothing after a path, IO or access error, which includes a path that no longer
-    ''' exists, because those Catch blocks have no Return.
+    ''' "New" on disk, gives "C:\Docs\New\". The result for a directory always ends with the
+    ''' directory separator. Returns "" for a path that is not a directory and "" after an
+    ''' unexpected error. Returns Nothing after a path, IO or access error, which includes a path
+    ''' that no longer exists, because those Catch blocks have no Return.
     ''' </summary>
     Private Function GetCorrectPath(ByVal thePath As String) As String
         Try
@@ -1594,7 +1597,7 @@ Public Class Mirror
                 While Not emp.Parent Is Nothing
                     For Each d As DirectoryInfo In emp.Parent.GetDirectories()
                         If StrComp(d.FullName.ToLower, emp.FullName.ToLower) = 0 Then
-                            msg = d.Name & "\" & msg
+                            msg = d.Name & Path.DirectorySeparatorChar & msg
                             Exit For
                         End If
                     Next
@@ -1614,7 +1617,7 @@ Public Class Mirror
     End Function
 
     ''' <summary>
-    ''' Returns the distinct roots of all included items as given by Path.GetPathRoot; for example
+    ''' Returns the distinct roots of all included items as given by GetWatchRoot; for example
     ''' "C:\Docs\a.txt" gives "C:\". Returns Nothing if enumeration fails.
     ''' </summary>
     Private Function GetAllDrivesInInclusionList() As ArrayList
@@ -1624,13 +1627,13 @@ Public Class Mirror
                 ' get the root drive of each included directory or file
                 If item.GetType Is GetType(System.IO.DirectoryInfo) Then
                     Dim dirinfo As DirectoryInfo = CType(item, DirectoryInfo) ' sets the dirinfo object key
-                    If Not tempList.Contains(Path.GetPathRoot(dirinfo.FullName)) Then
-                        tempList.Add(Path.GetPathRoot(dirinfo.FullName))
+                    If Not tempList.Contains(GetWatchRoot(dirinfo)) Then
+                        tempList.Add(GetWatchRoot(dirinfo))
                     End If
                 ElseIf item.GetType Is GetType(System.IO.FileInfo) Then
                     Dim fInfo As FileInfo = CType(item, FileInfo) ' get the file info
-                    If Not tempList.Contains(Path.GetPathRoot(fInfo.FullName)) Then
-                        tempList.Add(Path.GetPathRoot(fInfo.FullName))
+                    If Not tempList.Contains(GetWatchRoot(fInfo.Directory)) Then
+                        tempList.Add(GetWatchRoot(fInfo.Directory))
                     End If
                 End If
             Next
@@ -1638,6 +1641,19 @@ Public Class Mirror
         Catch ex As Exception
             gofer.HandleError(ex.ToString)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The drive root of a folder, as Path.GetPathRoot gives it. A path with no drive letter is on
+    ''' the root drive "/", which cannot be watched as a whole (it holds /proc), so the outermost
+    ''' folder above it that the mirror includes is given instead, ending in "/".
+    ''' </summary>
+    Private Function GetWatchRoot(ByVal dirinfo As DirectoryInfo) As String
+        If Path.GetPathRoot(dirinfo.FullName) <> "/" Then Return Path.GetPathRoot(dirinfo.FullName)
+        While Not dirinfo.Parent Is Nothing AndAlso IncludedItems.ContainsKey(dirinfo.Parent.FullName)
+            dirinfo = dirinfo.Parent
+        End While
+        Return dirinfo.FullName.TrimEnd("/"c) & "/"
     End Function
 
     ''' <summary>
@@ -1796,11 +1812,11 @@ Public Class Mirror
                             If ReflectOriginalFS Then
 
                                 ' Example: "C:\Home\Docs" splits into "C" and "\Home\Docs", giving
-                                ' "<reflection>\C\Home\Docs". A path with no colon has no
-                                ' locstrs(1), so sources need a drive letter.
+                                ' "<reflection>\C\Home\Docs". A path with no colon is on the
+                                ' root drive: "/tmp/src" gives "<reflection>/tmp/src".
                                 Dim locstrs() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                                Dim locstr1 As String = locstrs(0)
-                                Dim locstr2 As String = locstrs(1)
+                                Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
+                                Dim locstr2 As String = locstrs(locstrs.Length - 1)
                                 If Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
                                 If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
                                 Dim newDirDest As String = reflDirPath & locstr1 & locstr2
@@ -2672,8 +2688,8 @@ Public Class Mirror
                     If ReflectOriginalFS Then
 
                         Dim locstrs() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                        Dim locstr1 As String = locstrs(0)
-                        Dim locstr2 As String = locstrs(1)
+                        Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
+                        Dim locstr2 As String = locstrs(locstrs.Length - 1)
                         If Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
                         If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
                         Dim newDirDest As String = finalDestPath & locstr1 & locstr2
@@ -2929,7 +2945,7 @@ Public Class Mirror
                     AddHandler ziping.zipfileCompleted, AddressOf zipStep
 
                     Dim srcPath As String = dstDir.FullName
-                    If srcPath.EndsWith("\"c) Then srcPath = srcPath.TrimEnd("\"c)
+                    If srcPath.EndsWith("\"c) Or srcPath.EndsWith("/"c) Then srcPath = srcPath.TrimEnd("\"c, "/"c)
                     Dim zipFileName As String = dirs.FullName & "\" & dstDir.Name & ".zip"
 
                     ' zip the directory and it's contents

@@ -493,8 +493,6 @@ Partial Public Class frmMain
                             'Check if the watchers have not been reinitalized.
                             If mir.fileWatchers Is Nothing Then
                                 mir.AutoBackupEnable = True
-                            Else
-                                mir.AutoBackupEnable = False
                             End If
                         End If
                     End If
