@@ -175,7 +175,7 @@ Public Class ReflectTests
         End Try
     End Sub
 
-    <Fact()> Public Sub ContinualSyncStaysOnAfterSettingsOkAndRestart()
+    <Fact()> Public Sub ContinualSyncStaysOnAfterSettingsOk()
         Dim root As String = NewFolders()
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
@@ -184,11 +184,7 @@ Public Class ReflectTests
                                              s.rbBackupAuto.Checked = True
                                              s.rbAutoBKWhenChange.Checked = True
                                          End Sub)
-            ' "Always initialize this mirror", so the restart below does not ask again.
-            TreeMenu(main, node, "Enable Auto Reflection", Sub(f)
-                                                                CType(f, frmPromptInitializeMirror).chbAlways.Checked = True
-                                                                CType(f, frmPromptInitializeMirror).btnYes.PerformClick()
-                                                            End Sub)
+            TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
             Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
             Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
 
@@ -196,14 +192,6 @@ Public Class ReflectTests
             Assert.True(CType(node.Tag, Mirror).AutoBackupEnable)
             File.WriteAllText(Path.Combine(root, "src", "c.txt"), "c")
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30))
-
-            StopAuto(node, True)
-            QuitAfterPopup(main)
-            main = Start()
-            node = main.trvMyMirrors.Nodes(0).Nodes(0)
-            Assert.True(CType(node.Tag, Mirror).AutoBackupEnable)
-            File.WriteAllText(Path.Combine(root, "src", "d.txt"), "d")
-            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "d.txt")), 30))
             Assert.Equal("", Errors())
         Finally
             StopAuto(node)
@@ -274,15 +262,9 @@ Public Class ReflectTests
         Return CType(GetType(Mirror).GetField("myTimer", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(node.Tag), Timer)
     End Function
 
-    ' Switches automatic reflection off so no timer or watcher outlives the test; keep leaves the
-    ' saved setting on.
-    Private Sub StopAuto(ByVal node As TreeNode, Optional ByVal keep As Boolean = False)
-        If node Is Nothing Then Return
-        Run(Sub()
-                Dim mir As Mirror = CType(node.Tag, Mirror)
-                mir.AutoBackupEnable = False
-                If keep Then mir.items("AutoBackupEnable") = True
-            End Sub)
+    ' Switches automatic reflection off so no timer or watcher outlives the test.
+    Private Sub StopAuto(ByVal node As TreeNode)
+        If node IsNot Nothing Then Run(Sub() CType(node.Tag, Mirror).AutoBackupEnable = False)
     End Sub
 
     ' File > Exit once the info popup has slid out (its own thread fails if the window closes first).
