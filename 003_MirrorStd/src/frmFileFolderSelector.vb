@@ -464,8 +464,7 @@ Public Class frmFileFolderSelector
                         Dim dirinfo As DirectoryInfo
                         dirinfo = CType(tNode.Tag, DirectoryInfo)
                         AddDirectory(dirinfo)
-                        ' Only folders added as a whole are recorded in relativePaths. A single
-                        ' file added from the list is stored in userSelectedItems alone.
+                        ' A folder added as a whole is its own relative root.
                         AddRelativeDirectory(dirinfo)
                         ' Force refresh of explorer
                         Dim sNode As TreeNode = trvMyComputer.SelectedNode
@@ -482,6 +481,8 @@ Public Class frmFileFolderSelector
                         ' Adding a file does not refresh the tree, since the tree shows folders
                         ' only.
                         AddFile(selFile)
+                        ' A file added on its own has its folder as relative root.
+                        AddRelativeDirectory(selFile.Directory)
                         lstMyComputer.Refresh()
 
                     End If
@@ -587,18 +588,17 @@ Public Class frmFileFolderSelector
         Try
             ' Recursively remove all files and sub directories.
             Try
-                ' Only userSelectedItems is changed. relativePaths keeps the folder's entry after
-                ' this call.
                 If userSelectedItems.Contains(dirInfo.FullName) Then
                     userSelectedItems.Remove(dirInfo.FullName)
                 End If
+                RemoveRelativeDirectory(dirInfo)
 
                 StatusBar1.Text = "Removing " & dirInfo.FullName
                 StatusBar1.Refresh()
 
-                ' Now remove all files and folders that contain the name of the folder added
-                ' For example if S:\dir1 is added to mirror and S:\dir12 was added in a previous
-                ' For each loop then remove S:\dir12 as will be covered by S:\dir1 now
+                ' Now remove all files and folders below the folder removed. The prefix ends in a
+                ' separator, so removing S:\dir1 leaves S:\dir12.
+                Dim dirPath As String = dirInfo.FullName.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
                 Dim filenamesToRemove As New Hashtable
                 ' Matches are collected first and removed after the loop, because removing from a
                 ' Hashtable while enumerating its Keys throws InvalidOperationException.
@@ -610,16 +610,16 @@ Public Class frmFileFolderSelector
                         If item.GetType Is GetType(DirectoryInfo) Then
                             ' This is a folder or sub directory name
                             dirItem = CType(item, DirectoryInfo)
-                            ' StartsWith here is case-sensitive and needs no trailing "\". The
-                            ' prefix rule described above applies to both folders and files.
-                            If dirItem.FullName.StartsWith(dirInfo.FullName) Then
+                            ' StartsWith here is case-sensitive. The prefix rule described above
+                            ' applies to both folders and files.
+                            If (dirItem.FullName & Path.DirectorySeparatorChar).StartsWith(dirPath) Then
                                 ' Found name of sub folder to be removed.
                                 filenamesToRemove.Add(filename, item)
                             End If
                         ElseIf item.GetType Is GetType(FileInfo) Then
                             ' This is a file name
                             fi = CType(item, FileInfo)
-                            If fi.FullName.StartsWith(dirInfo.FullName) Then
+                            If fi.FullName.StartsWith(dirPath) Then
                                 ' Found name of file to be removed.
                                 filenamesToRemove.Add(filename, item)
                             End If
@@ -832,10 +832,10 @@ Public Class frmFileFolderSelector
             If Not node Is Nothing Then
 
                 If Directory.Exists(dirPath) Then
-                    ' If the full path to the folder does not end with a "\" then add one
+                    ' If the full path to the folder does not end with a separator then add one
                     dirPath = dirPath.ToLower
-                    If Not dirPath.EndsWith("\") Then
-                        dirPath &= "\"
+                    If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then
+                        dirPath &= Path.DirectorySeparatorChar
                     End If
 
                     If Not node.Tag Is Nothing Then
@@ -846,10 +846,10 @@ Public Class frmFileFolderSelector
                             dirInfo = CType(node.Tag, DirectoryInfo)
                             Dim nodePath As String = dirInfo.FullName
                             nodePath = nodePath.ToLower
-                            If Not nodePath.EndsWith("\") Then
-                                nodePath = nodePath & "\"
+                            If Not nodePath.EndsWith(Path.DirectorySeparatorChar) Then
+                                nodePath = nodePath & Path.DirectorySeparatorChar
                             End If
-                            ' Both paths end in "\" and are lower-cased, so "c:\dir1\" matches
+                            ' Both paths end in a separator and are lower-cased, so "c:\dir1\" matches
                             ' "c:\dir1\sub\" but not "c:\dir12\", and differences in case are
                             ' ignored.
                             If dirPath.StartsWith(nodePath) Then
@@ -1066,8 +1066,8 @@ Public Class frmFileFolderSelector
 
     Private Function IsIncludedDirSubDirOfDir(ByVal dirPath As String) As Boolean
         Try
-            If Not dirPath.EndsWith("\") Then
-                dirPath &= "\"
+            If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then
+                dirPath &= Path.DirectorySeparatorChar
             End If
             dirPath = dirPath.ToLower
 
@@ -1080,12 +1080,12 @@ Public Class frmFileFolderSelector
                     Dim dirInfo As DirectoryInfo = CType(item, DirectoryInfo)
                     Dim itemDirPath As String = dirInfo.FullName
                     itemDirPath = itemDirPath.ToLower
-                    If Not itemDirPath.EndsWith("\") Then
-                        itemDirPath &= "\"
+                    If Not itemDirPath.EndsWith(Path.DirectorySeparatorChar) Then
+                        itemDirPath &= Path.DirectorySeparatorChar
                     End If
                     ' A folder counts as shown in the Selected Content tree when some selected
                     ' folder is that folder or lies below it. Example: with c:\a\b\ selected,
-                    ' c:\a\ matches but c:\ab\ does not, because of the trailing "\".
+                    ' c:\a\ matches but c:\ab\ does not, because of the trailing separator.
                     If itemDirPath.StartsWith(dirPath) Then
                         result = True
                         Exit For
@@ -1095,8 +1095,8 @@ Public Class frmFileFolderSelector
                     Dim fi As FileInfo = CType(item, FileInfo)
                     Dim itemDirPath As String = fi.DirectoryName
                     itemDirPath = itemDirPath.ToLower
-                    If Not itemDirPath.EndsWith("\") Then
-                        itemDirPath &= "\"
+                    If Not itemDirPath.EndsWith(Path.DirectorySeparatorChar) Then
+                        itemDirPath &= Path.DirectorySeparatorChar
                     End If
                     ' A selected file also keeps every ancestor folder visible. Example:
                     ' c:\a\b\f.txt makes both c:\a\ and c:\a\b\ match.
@@ -1242,8 +1242,7 @@ Public Class frmFileFolderSelector
                         Dim tNode As TreeNode = CType(lstSelContent.SelectedItems(0).Tag, TreeNode)
                         Dim dirinfo As DirectoryInfo
                         dirinfo = CType(tNode.Tag, DirectoryInfo)
-                        ' Removing a folder also removes every entry whose path starts with it.
-                        ' relativePaths is left as it is.
+                        ' Removing a folder also removes every entry below it, and its relative root.
                         RemoveDirectory(dirinfo)
 
 

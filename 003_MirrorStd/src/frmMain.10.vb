@@ -538,17 +538,17 @@ Partial Public Class frmMain
             ' A path that does not exist leaves the tree as it is.
             If node IsNot Nothing AndAlso Directory.Exists(dirPath) Then
                 dirPath = dirPath.ToLower
-                ' Both paths are lower-cased and end in a backslash so the prefix test is
+                ' Both paths are lower-cased and end in a separator so the prefix test is
                 ' case-insensitive and matches whole folder names only. For example, "C:\Data\Sub"
                 ' becomes "c:\data\sub\", which starts with "c:\data\" but not with
                 ' "c:\database\".
-                If Not dirPath.EndsWith("\") Then dirPath &= "\"
+                If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath &= Path.DirectorySeparatorChar
                 If node.Tag IsNot Nothing AndAlso _
                 node.Tag.GetType() Is GetType(System.IO.DirectoryInfo) Then
                     Dim di As DirectoryInfo = CType(node.Tag, DirectoryInfo)
                     Dim treePath As String = di.FullName
                     treePath = treePath.ToLower
-                    If Not treePath.EndsWith("\") Then treePath &= "\"
+                    If Not treePath.EndsWith(Path.DirectorySeparatorChar) Then treePath &= Path.DirectorySeparatorChar
                     If dirPath.StartsWith(treePath) Then
                         ' Selection must come before the loop below: setting SelectedNode runs
                         ' AfterSelect, which replaces the "*" placeholder with the real subfolder
