@@ -40,7 +40,7 @@ Public Class ExplorerTests
                                           s.btnOK.PerformClick()
                                       End Sub)
         Assert.Equal({"src:Green"}, atRoot)
-        Assert.Equal({"a.txt:Green", "sub:Green"}, inSrc)
+        Assert.Equal({"sub:Green", "a.txt:Green"}, inSrc)
         Assert.Equal(4, mir.IncludedItems.Count)
     End Sub
 
@@ -79,31 +79,35 @@ Public Class ExplorerTests
     ''' <summary>Needs issue 4's fix of Mirror.vb for paths with no drive letter.</summary>
     <Fact()> Public Sub NewMirrorReflectsExactlyTheIncludedItemsInBothLayouts()
         Dim main As frmMain = StartFresh()
-        Dim made As New List(Of String)
         Try
             For Each relative As Boolean In {False, True}
                 Dim dest As String = Path.Combine(root, If(relative, "relative", "original"))
                 Directory.CreateDirectory(dest)
-                Run(Sub() main.mnuFileNewMirror.PerformClick(), Click("OK"),
-                    Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
-                                                               Dim settings As frmMirrorSettings = CType(f, frmMirrorSettings)
-                                                               settings.txtPathDest.Text = dest
-                                                               settings.rbBackPathsRelative.Checked = relative
-                                                               settings.rbBackupPathsAbsolute.Checked = Not relative
-                                                               settings.btnBrowseSource.PerformClick()
-                                                               settings.btnOK.PerformClick()
-                                                           End Sub)),
-                    Sub(f)
+                Run(Sub() main.mnuFileNewMirror.PerformClick(),
+                    Later(Sub(f)
+                              Dim newMirror As frmNewMirror = CType(f, frmNewMirror)
+                              newMirror.txtName.Text = Path.GetFileName(dest)
+                              newMirror.txtLocation.Text = root & "/"
+                              newMirror.btnOK.PerformClick()
+                          End Sub),
+                    Later(Sub(f)
+                              Dim settings As frmMirrorSettings = CType(f, frmMirrorSettings)
+                              settings.txtPathDest.Text = dest
+                              settings.rbBackPathsRelative.Checked = relative
+                              settings.rbBackupPathsAbsolute.Checked = Not relative
+                              settings.btnBrowseSource.PerformClick()
+                              settings.btnOK.PerformClick()
+                          End Sub),
+                    Later(Sub(f)
                         Dim s As frmFileFolderSelector = CType(f, frmFileFolderSelector)
                         Address(s.cmbAddress, root)
                         AddFromList(s, "src")
                         Address(s.cmbAddress, Path.Combine(root, "docs"))
                         AddFromList(s, "one.doc")
                         s.btnOK.PerformClick()
-                    End Sub)
+                    End Sub))
                 Dim profile As TreeNode = main.trvMyMirrors.Nodes(0)
                 Dim mir As Mirror = CType(profile.Nodes(profile.Nodes.Count - 1).Tag, Mirror)
-                made.Add(mir.FileName)
                 Run(Sub()
                         main.mnuTasksReflectNow.PerformClick()
                         Dim until As DateTime = DateTime.Now.AddSeconds(120)
@@ -126,12 +130,17 @@ Public Class ExplorerTests
                     Assert.EndsWith(root.TrimStart("/"c) & "/src/sub/b.txt", copied(2))
                 End If
             Next
+            ' The info popup slides in and out on a thread of its own for about six seconds.
+            Run(Sub()
+                    Dim until As DateTime = DateTime.Now.AddSeconds(8)
+                    While DateTime.Now < until
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(50)
+                    End While
+                End Sub)
             Assert.Equal("", Errors())
         Finally
             Quit(main)
-            For Each f As String In made
-                File.Delete(f)
-            Next
         End Try
     End Sub
 
@@ -221,13 +230,18 @@ Public Class ExplorerTests
                 settings.showTab = 1
                 settings.ShowDialog()
             End Sub,
-            Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
-                                                       CType(f, frmMirrorSettings).btnBrowseSource.PerformClick()
-                                                       f.Close()
-                                                   End Sub)),
-            Sub(f) act(CType(f, frmFileFolderSelector)))
+            Later(Sub(f)
+                      CType(f, frmMirrorSettings).btnBrowseSource.PerformClick()
+                      f.Close()
+                  End Sub),
+            Later(Sub(f) act(CType(f, frmFileFolderSelector))))
         Assert.Equal({"frmMirrorSettings", "frmFileFolderSelector"}, Dialogs.ConvertAll(Function(d) d.Split(":"c)(0)))
         Return mir
+    End Function
+
+    ''' <summary>A handler that works the dialog from its own message loop, so the boxes it opens are answered too.</summary>
+    Private Function Later(ByVal act As Action(Of Form)) As Action(Of Form)
+        Return Sub(f) f.BeginInvoke(New MethodInvoker(Sub() act(f)))
     End Function
 
     ''' <summary>Types a path in an address box and presses Enter.</summary>
@@ -243,7 +257,7 @@ Public Class ExplorerTests
         s.btnAddContent.PerformClick()
     End Sub
 
-    ''' <summary>Selects the tree's "/" node, then each folder of target below it, as a user clicks down.</summary>
+    ''' <summary>Selects the tree's "/" node, then expands and selects each folder of target below it, as a user clicks down.</summary>
     Private Function Walk(ByVal tree As TreeView, ByVal target As String) As TreeNode
         Dim node As TreeNode = Nothing
         For Each n As TreeNode In tree.Nodes
@@ -252,6 +266,7 @@ Public Class ExplorerTests
         tree.SelectedNode = node
         For Each part As String In target.Split("/"c)
             If part = "" Then Continue For
+            node.Expand()
             Dim child As TreeNode = Nothing
             For Each n As TreeNode In node.Nodes
                 If n.Text = part Then child = n
@@ -296,7 +311,11 @@ Public Class ExplorerTests
     ''' <summary>Clicks the toolbar's My Computer toggle.</summary>
     Private Sub ToggleExplorer(ByVal main As frmMain)
         Dim bar As ToolBar = main.mainToolBar.tbrButtonsToolbar
-        Run(Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(main.mainToolBar.tlbToggleMyComputerExplorer)}))
+        Dim at As Rectangle = main.mainToolBar.tlbToggleMyComputerExplorer.Rectangle
+        Run(Sub()
+                Raise(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
+                Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
+            End Sub)
     End Sub
 
 End Class
