@@ -200,6 +200,43 @@ Public Class ReflectTests
         End Try
     End Sub
 
+    <Fact()> Public Sub ContinualSyncStaysOnAfterRestart()
+        Dim root As String = NewFolders()
+        Dim main As frmMain = StartFresh()
+        Dim node As TreeNode = Nothing
+        Try
+            node = NewMirror(main, root, Sub(s)
+                                             s.rbBackupAuto.Checked = True
+                                             s.rbAutoBKWhenChange.Checked = True
+                                         End Sub)
+            ' "Always initialize this mirror", so the restart does not ask again.
+            TreeMenu(main, node, "Enable Auto Reflection", Sub(f)
+                                                                CType(f, frmPromptInitializeMirror).chbAlways.Checked = True
+                                                                CType(f, frmPromptInitializeMirror).btnYes.PerformClick()
+                                                            End Sub)
+            Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
+            ' The watchers stop as at the end of a run; the saved setting stays on.
+            Run(Sub()
+                    CType(node.Tag, Mirror).AutoBackupEnable = False
+                    CType(node.Tag, Mirror).items("AutoBackupEnable") = True
+                End Sub)
+            QuitAfterPopup(main)
+            File.WriteAllText(Path.Combine(root, "src", "c.txt"), "c")
+
+            main = Start()
+            node = main.trvMyMirrors.Nodes(0).Nodes(0)
+            Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30), "initialized again")
+            File.WriteAllText(Path.Combine(root, "src", "d.txt"), "d")
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "d.txt")), 30))
+            Assert.Equal("", Errors())
+        Finally
+            StopAuto(node)
+            QuitAfterPopup(main)
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
     ' A new file, a change, a delete and a rename in src each show up in copy within seconds.
     Private Sub AssertFollows(ByVal src As String, ByVal copy As String)
         File.WriteAllText(Path.Combine(src, "c.txt"), "c")

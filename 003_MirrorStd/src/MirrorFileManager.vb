@@ -69,6 +69,11 @@ Public Class MirrorFileManager
                 newmir.gofer = New GoferTools()
                 newmir.eventQueue = New Queue()
                 newmir.inUse = False
+                ' Mono's formatter restores the included folders and files with Exists False, so a
+                ' loaded mirror would copy and sync nothing: they are made again from their paths.
+                For Each key As String In New ArrayList(newmir.IncludedItems.Keys)
+                    If TypeOf newmir.IncludedItems(key) Is DirectoryInfo Then newmir.IncludedItems(key) = New DirectoryInfo(key) Else newmir.IncludedItems(key) = New FileInfo(key)
+                Next
 
                 ' Each reflection in the mirror also gets its own helper.
                 For Each mRef As MirrorReflection In newmir.Reflections.Values
