@@ -106,6 +106,7 @@ Public Class ExplorerTests
                         AddFromList(s, "one.doc")
                         s.btnOK.PerformClick()
                     End Sub))
+                Check()
                 Dim profile As TreeNode = main.trvMyMirrors.Nodes(0)
                 Dim mir As Mirror = CType(profile.Nodes(profile.Nodes.Count - 1).Tag, Mirror)
                 Run(Sub()
@@ -235,14 +236,29 @@ Public Class ExplorerTests
                       f.Close()
                   End Sub),
             Later(Sub(f) act(CType(f, frmFileFolderSelector))))
+        Check()
         Assert.Equal({"frmMirrorSettings", "frmFileFolderSelector"}, Dialogs.ConvertAll(Function(d) d.Split(":"c)(0)))
         Return mir
     End Function
 
     ''' <summary>A handler that works the dialog from its own message loop, so the boxes it opens are answered too.</summary>
+    ''' A failure closes the dialog and is thrown again by Check.
     Private Function Later(ByVal act As Action(Of Form)) As Action(Of Form)
-        Return Sub(f) f.BeginInvoke(New MethodInvoker(Sub() act(f)))
+        Return Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
+                                                          Try
+                                                              act(f)
+                                                          Catch ex As Exception
+                                                              failure = ex
+                                                              f.Close()
+                                                          End Try
+                                                      End Sub))
     End Function
+
+    Private failure As Exception
+
+    Private Sub Check()
+        If failure IsNot Nothing Then Throw New Exception("In a dialog", failure)
+    End Sub
 
     ''' <summary>Types a path in an address box and presses Enter.</summary>
     Private Sub Address(ByVal box As ComboBox, ByVal target As String)
