@@ -150,7 +150,7 @@ Public Class ExplorerTests
     <Fact()> Public Sub ExplorerToggleListsDrivesAndSpecialFolders()
         Dim main As frmMain = StartFresh()
         Try
-            ToggleExplorer(main)
+            Run(Sub() ToggleExplorer(main))
             Dim roots As New List(Of String)
             For Each n As TreeNode In main.trvMyComputer.Nodes
                 roots.Add(n.Text)
@@ -166,7 +166,7 @@ Public Class ExplorerTests
     <Fact()> Public Sub ExplorerExpandAndSelectFolderListsItsFiles()
         Dim main As frmMain = StartFresh()
         Try
-            ToggleExplorer(main)
+            Run(Sub() ToggleExplorer(main))
             Dim shown As List(Of String) = Nothing
             Run(Sub()
                     Walk(main.trvMyComputer, Path.Combine(root, "src"))
@@ -182,7 +182,7 @@ Public Class ExplorerTests
     <Fact()> Public Sub ExplorerTypedAddressSelectsFolderAndUpGoesToParent()
         Dim main As frmMain = StartFresh()
         Try
-            ToggleExplorer(main)
+            Run(Sub() ToggleExplorer(main))
             Dim typed, up As String
             Dim shown As List(Of String) = Nothing
             Run(Sub()
@@ -205,7 +205,7 @@ Public Class ExplorerTests
         File.WriteAllText(Path.Combine(root, "src2", "z.aaa"), "")
         Dim main As frmMain = StartFresh()
         Try
-            ToggleExplorer(main)
+            Run(Sub() ToggleExplorer(main))
             Dim byName, byType As List(Of String)
             Run(Sub()
                     Walk(main.trvMyComputer, Path.Combine(root, "src2"))
@@ -320,18 +320,5 @@ Public Class ExplorerTests
     End Function
 
     ''' <summary>Raises a control's event as Windows Forms does, through its protected On... method.</summary>
-    Private Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
-        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
-    End Sub
-
-    ''' <summary>Clicks the toolbar's My Computer toggle.</summary>
-    Private Sub ToggleExplorer(ByVal main As frmMain)
-        Dim bar As ToolBar = main.mainToolBar.tbrButtonsToolbar
-        Dim at As Rectangle = main.mainToolBar.tlbToggleMyComputerExplorer.Rectangle
-        Run(Sub()
-                Raise(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
-                Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
-            End Sub)
-    End Sub
 
 End Class

@@ -12,10 +12,6 @@ Public Class MenuTests
     End Sub
 
     ' Raises a control's own event as a click of the user would (link, toolbar button, menu popup).
-    Private Sub Raise(ByVal target As Object, ByVal method As String, ByVal arg As EventArgs)
-        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {arg})
-    End Sub
-
     ' The tree's context menu as it pops up for the selected node; returns the item with this text.
     Private Function ContextItem(ByVal main As frmMain, ByVal text As String) As MenuItem
         Raise(main.trvMyMirrors.ContextMenu, "OnPopup", EventArgs.Empty)

@@ -3,7 +3,7 @@ Public Class StandInTests
     <Fact()> Public Sub MyComputerExplorerShowsRootAsLocalDiskWithoutErrors()
         Dim main As frmMain = StartFresh()
         Try
-            Run(Sub() ToggleMyComputerExplorer(main))
+            Run(Sub() ToggleExplorer(main))
             Assert.True(main.PanelMyComputer.Visible)
             Assert.Equal(3, RootNode(main).ImageIndex)
             Assert.Equal("", Errors())
@@ -39,7 +39,7 @@ Public Class StandInTests
         Dim main As frmMain = StartFresh()
         Try
             Run(Sub()
-                    ToggleMyComputerExplorer(main)
+                    ToggleExplorer(main)
                     ' Click down the tree from the root to the folder, as a user does.
                     Dim node As TreeNode = RootNode(main)
                     For Each part As String In dir.Split(New Char() {"/"c}, StringSplitOptions.RemoveEmptyEntries)
@@ -66,14 +66,6 @@ Public Class StandInTests
     End Sub
 
     ''' <summary>Clicks the toolbar's My Computer toggle, as the toolbar does: pushed, then ButtonClick.</summary>
-    Private Sub ToggleMyComputerExplorer(ByVal main As frmMain)
-        Dim bar As ToolBar = main.mainToolBar.tbrButtonsToolbar
-        Dim button As ToolBarButton = main.mainToolBar.tlbToggleMyComputerExplorer
-        button.Pushed = Not button.Pushed
-        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(bar, New Object() {New ToolBarButtonClickEventArgs(button)})
-    End Sub
-
     Private Function RootNode(ByVal main As frmMain) As TreeNode
         For Each node As TreeNode In main.trvMyComputer.Nodes
             If node.Text = "/" Then Return node

@@ -56,7 +56,7 @@ Public Class StartTests
     End Sub
 
     <Fact()> Public Sub HandleErrorAppendsToErrorsFileAndShowsDialog()
-        StartFresh()
+        Quit(StartFresh())
         Run(Sub()
                 Dim gofer As New Gofer.GoferTools()
                 gofer.HandleError("first fault")

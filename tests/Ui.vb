@@ -125,6 +125,19 @@ Public Module Ui
         Run(Sub() main.Close(), Click("Yes"))
     End Sub
 
+    ''' <summary>Calls a control's or component's protected event method, as a user's action would.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>Clicks the toolbar's My Computer toggle (on the forms' thread).</summary>
+    Public Sub ToggleExplorer(ByVal main As frmMain)
+        Dim bar As ToolBar = main.mainToolBar.tbrButtonsToolbar
+        Dim at As System.Drawing.Rectangle = main.mainToolBar.tlbToggleMyComputerExplorer.Rectangle
+        Raise(bar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
+        Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
+    End Sub
+
     Public Function Errors() As String
         Dim p As String = Path.Combine(Folder, "errors.txt")
         Return If(File.Exists(p), File.ReadAllText(p), "")
