@@ -8,6 +8,7 @@ Public Class OptionsTests
             Dim popup As frmInfoPopup = Nothing
             Dim ownThread As Boolean, shownAt As DateTime, goneAfter As Double
             Run(Sub()
+                    Pump(20, Function() ShownPopup() Is Nothing) ' one left sliding out by an earlier test
                     main.trvMyMirrors.SelectedNode = mir.myTreeNode
                     main.mnuTasksReflectNow.PerformClick()
                     Pump(20, Function() ShownPopup() IsNot Nothing)
