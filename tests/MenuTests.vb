@@ -1,10 +1,14 @@
 Public Class MenuTests
     Implements IDisposable
 
-    Private dir As String = Path.Combine(Path.GetTempPath(), "menutests-" & Guid.NewGuid().ToString("N"))
+    ' One folder, made afresh for each test: Mono's file dialog opens in the folder it was last in, or on a
+    ' new machine in the Desktop folder, and refuses every name while that folder is missing.
+    Private dir As String = Path.Combine(Path.GetTempPath(), "menutests")
 
     Public Sub New()
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
         Directory.CreateDirectory(dir)
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

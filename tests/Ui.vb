@@ -13,6 +13,7 @@ Public Module Ui
     Private seen As New List(Of Form)
     Public Dialogs As New List(Of String)
     Private ticksOpen As Integer
+    Private lastStuck As Form
 
     Public ReadOnly Property Folder() As String
         Get
@@ -56,12 +57,14 @@ Public Module Ui
     End Sub
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        ' The newest dialog that its handler left open (a file dialog, say, under a message box that was
+        ' closed) is closed after about ten seconds, so no run hangs
+        Dim stuck As Form = seen.FindLast(Function(s) s.Modal AndAlso s.Visible)
+        If stuck IsNot lastStuck Then ticksOpen = 0
+        lastStuck = stuck
+        ticksOpen += 1
+        If stuck IsNot Nothing AndAlso ticksOpen > 200 Then stuck.Close()
         For Each f As Form In Application.OpenForms
-            ' A dialog that its handler left open is closed after about ten seconds, so no run hangs
-            If f.Modal AndAlso f.Visible AndAlso seen.Contains(f) AndAlso seen.IndexOf(f) = seen.Count - 1 Then
-                ticksOpen += 1
-                If ticksOpen > 200 Then f.Close()
-            End If
             If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then
                 ticksOpen = 0
                 seen.Add(f)
