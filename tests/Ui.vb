@@ -53,7 +53,7 @@ Public Module Ui
                      End Try
                  End Sub)
         ' Mono was seen to wait for ever for an X event while a tree view scrolled; a forms' thread
-        ' stuck for minutes ends the run as a crash, which .ci/test runs once more
+        ' stuck for minutes ends the run as a crash, and .ci/test runs the class again
         If Not done.WaitOne(TimeSpan.FromMinutes(5)) Then Environment.FailFast("The forms' thread is stuck")
         If failure IsNot Nothing Then Throw New Exception("On the forms' thread", failure)
     End Sub
