@@ -370,7 +370,7 @@ Imports System.IO
                             ' folder above one; a sibling such as "D:\Data" beside "D:\Data2" is
                             ' not. A deeper directory under a chosen one passes this test and is
                             ' added on a later pass.
-                            If (parent.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                            If IsSameOrBelow(parent.srcDirPath, dir.srcDirPath) Then
                                 parentExist = True
                             End If
 
@@ -401,7 +401,7 @@ Imports System.IO
                         Dim parent As MirrorDirInfo
                         For Each parent In items
 
-                            If (parent.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(dir2.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                            If IsSameOrBelow(parent.srcDirPath, dir2.srcDirPath) Then
                                 parentExist = True
                             End If
 
@@ -430,6 +430,14 @@ Imports System.IO
         End Try
 
 
+    End Function
+
+    ''' <summary>
+    ''' True when itemPath is folderPath itself or lies below it. With a separator on the end of
+    ''' both, "D:\Data2" is not below "D:\Data".
+    ''' </summary>
+    Public Shared Function IsSameOrBelow(ByVal itemPath As String, ByVal folderPath As String) As Boolean
+        Return (itemPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(folderPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar)
     End Function
 
     Public Function GetAllSubDirectoriesOf(ByVal parentPath As String) As ArrayList
@@ -916,7 +924,7 @@ Imports System.IO
                     Dim dir As MirrorDirInfo
                     For Each dir In Directories.Values
                         ' The folder and the entries below it; "D:\Data2" is not under "D:\Data".
-                        If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                        If IsSameOrBelow(dir.srcDirPath, restoreDir.srcDirPath) Then
                             RestoreDirectoryAndContentsToOriginalLocation(dir)
                         End If
                     Next
@@ -934,7 +942,7 @@ Imports System.IO
 
                         Dim dir As MirrorDirInfo
                         For Each dir In Directories.Values
-                            If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                            If IsSameOrBelow(dir.srcDirPath, restoreDir.srcDirPath) Then
                                 RestoreDirectoryAndContentsToLocation(dir, parentPath, Me.myMirror.RestoreToAnotherLocationPath)
                             End If
                         Next
@@ -965,7 +973,7 @@ Imports System.IO
 
                     Dim dir As MirrorDirInfo
                     For Each dir In Directories.Values
-                        If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                        If IsSameOrBelow(dir.srcDirPath, restoreDir) Then
                             RestoreDirectoryAndContentsToOriginalLocation(dir)
                         End If
                     Next
@@ -982,7 +990,7 @@ Imports System.IO
 
                         Dim dir As MirrorDirInfo
                         For Each dir In Directories.Values
-                            If (dir.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(restoreDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                            If IsSameOrBelow(dir.srcDirPath, restoreDir) Then
                                 RestoreDirectoryAndContentsToLocation(dir, parentPath, Me.myMirror.RestoreToAnotherLocationPath)
                             End If
                         Next

@@ -37,10 +37,9 @@ Partial Public Class frmMain
                                 'start copying all folders and subfolders that start with the selected
                                 'folder path
                                 For Each compareDirectory As MirrorDirInfo In currentSelectedReflection.Directories.Values
-                                    ' This is a plain string prefix test, so it matches the
-                                    ' selected directory itself as well as every directory stored
-                                    ' below it.
-                                    If (compareDirectory.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar).StartsWith(mirrorDirectory.srcDirPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) Then
+                                    ' Matches the selected directory itself as well as every
+                                    ' directory stored below it.
+                                    If MirrorReflection.IsSameOrBelow(compareDirectory.srcDirPath, mirrorDirectory.srcDirPath) Then
                                         ' The destination is the restore folder plus the selected
                                         ' folder's name, e.g. "D:\Restore\" and a folder named
                                         ' "Photos" give "D:\Restore\Photos".
