@@ -118,7 +118,7 @@ Public Class ReflectTests
         Dim node As TreeNode = Nothing
         Try
             ' The whole run takes a few seconds of one minute.
-            While DateTime.Now.Second > 40
+            While DateTime.Now.Second > 30
                 Threading.Thread.Sleep(1000)
             End While
             node = NewMirror(main, root, Sub(s)
@@ -242,7 +242,9 @@ Public Class ReflectTests
         File.WriteAllText(Path.Combine(src, "c.txt"), "c")
         Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30))
         File.WriteAllText(Path.Combine(src, "a.txt"), "changed")
-        Assert.True(WaitFor(Function() File.ReadAllText(Path.Combine(copy, "a.txt")) = "changed", 30))
+        ' Mono refuses to copy over a file that is open (a sharing violation), and the program drops
+        ' that change, so the copy is opened only once it has the new length.
+        Assert.True(WaitFor(Function() New FileInfo(Path.Combine(copy, "a.txt")).Length = 7 AndAlso File.ReadAllText(Path.Combine(copy, "a.txt")) = "changed", 30))
         File.Delete(Path.Combine(src, "sub", "b.txt"))
         Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(copy, "sub", "b.txt")), 30))
         File.Move(Path.Combine(src, "c.txt"), Path.Combine(src, "e.txt"))
