@@ -7,23 +7,44 @@ Imports System.Collections.Generic
 ''' </summary>
 Public Class ReflectTests
 
+    ' Five reflections in a row of three folders holding 38 files: each reaches the tree and the
+    ' .mir, and the reflection view lists each file once.
     <Fact()> Public Sub ReflectNowOriginalPathsCopiesFilesAddsNodeAndSavesMirror()
         Dim root As String = NewFolders()
+        Directory.CreateDirectory(Path.Combine(root, "src", "sub2"))
+        For i As Integer = 1 To 36
+            File.WriteAllText(Path.Combine(root, "src", {"", "sub", "sub2"}(i Mod 3), "f" & i & ".txt"), "f")
+        Next
         Dim main As frmMain = StartFresh()
         Try
             Dim node As TreeNode = NewMirror(main, root, Sub(s) s.rbBackupPathsAbsolute.Checked = True)
-            Run(Sub()
-                    main.trvMyMirrors.SelectedNode = node
-                    main.mnuTasksReflectNow.PerformClick()
-                End Sub)
-            Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
+            For n As Integer = 1 To 5
+                Dim name As String = "New Mirror (" & n & ")"
+                Run(Sub()
+                        main.trvMyMirrors.SelectedNode = node
+                        main.mnuTasksReflectNow.PerformClick()
+                    End Sub)
+                Assert.True(WaitFor(Function() node.LastNode IsNot Nothing AndAlso node.LastNode.Text = name, 60))
+                Dim saved As Mirror = Nothing
+                Run(Sub() saved = main.mirFileMan.LoadMirror(CType(node.Tag, Mirror).FileName))
+                Assert.True(saved.Reflections.ContainsKey(name))
+            Next
 
             Dim copy As String = Path.Combine(root, "dst", "New Mirror (1)", root.TrimStart("/"c), "src")
             Assert.Equal("a", File.ReadAllText(Path.Combine(copy, "a.txt")))
             Assert.Equal("b", File.ReadAllText(Path.Combine(copy, "sub", "b.txt")))
-            Assert.Equal("New Mirror (1)", node.Nodes(0).Text)
-            Dim saved As Mirror = main.mirFileMan.LoadMirror(CType(node.Tag, Mirror).FileName)
-            Assert.True(saved.Reflections.ContainsKey("New Mirror (1)"))
+            Assert.Equal(5, node.Nodes.Count)
+            Dim listed As New List(Of String)
+            Run(Sub()
+                    main.trvMyMirrors.SelectedNode = node.Nodes(0)
+                    Navigate(main, Path.Combine(root, "src"))
+                    For Each item As ListViewItem In main.lstReflecExpl.Items
+                        listed.Add(item.Text)
+                    Next
+                End Sub)
+            ' sub, sub2, a.txt and twelve f*.txt, each once
+            Assert.Equal(15, listed.Count)
+            Assert.Equal(15, New HashSet(Of String)(listed).Count)
             Assert.Equal("", Errors())
         Finally
             QuitAfterPopup(main)
@@ -327,7 +348,7 @@ Public Class ReflectTests
             Catch ex As IOException
             Catch ex As InvalidOperationException
             End Try
-            Threading.Thread.Sleep(100)
+            Threading.Thread.Sleep(20)
         End While
         Return False
     End Function

@@ -55,7 +55,7 @@ Public Class RestoreTests
         Try
             MakeReflection(main)
             Dim srcNode As TreeNode = Nothing
-            Run(Sub() srcNode = Navigate(main, "src"))
+            Run(Sub() srcNode = Navigate(main, Src("src")))
             Assert.Equal(root & "/src", CStr(srcNode.Tag))
             Assert.Equal("src2", srcNode.NextNode.Text)
             Assert.Equal("sub", srcNode.Nodes(0).Text)
@@ -83,7 +83,7 @@ Public Class RestoreTests
             File.Delete(Src("src2/c.txt"))
             ' Right click on the folder "src" in the tree, then "Restore Me"
             Run(Sub()
-                    Dim node As TreeNode = Navigate(main, "src")
+                    Dim node As TreeNode = Navigate(main, Src("src"))
                     Dim at As Drawing.Rectangle = node.Bounds
                     CallPrivate(main, "trvReflecExpl_MouseDown", main.trvReflecExpl, New MouseEventArgs(MouseButtons.Right, 1, at.X + 2, at.Y + 2, 0))
                     CallPrivate(main, "conMenuReflectionsTreeView_Popup", main.trvReflecExpl.ContextMenu, EventArgs.Empty)
@@ -96,7 +96,7 @@ Public Class RestoreTests
             Dim out As String = Src("out")
             Directory.CreateDirectory(out)
             Run(Sub()
-                    Navigate(main, "src")
+                    Navigate(main, Src("src"))
                     For Each item As ListViewItem In main.lstReflecExpl.Items
                         item.Selected = (item.Text = "a.txt")
                     Next
@@ -124,7 +124,7 @@ Public Class RestoreTests
                     target.Tag = New DirectoryInfo(out)
                     main.trvMyComputer.Nodes.Add(target)
                     main.trvMyComputer.SelectedNode = target
-                    Dim srcNode As TreeNode = Navigate(main, "src")
+                    Dim srcNode As TreeNode = Navigate(main, Src("src"))
                     Drop(main, srcNode)
                     For Each item As ListViewItem In main.lstReflecExpl.Items
                         item.Selected = (item.Text = "a.txt")
@@ -260,23 +260,6 @@ Public Class RestoreTests
 
     Private Function Src(ByVal relative As String) As String
         Return root & "/" & relative
-    End Function
-
-    ''' <summary>Selects, in the reflection view, each folder down to root/name.</summary>
-    Private Function Navigate(ByVal main As frmMain, ByVal name As String) As TreeNode
-        Dim node As TreeNode = main.trvReflecExpl.Nodes(0)
-        main.trvReflecExpl.SelectedNode = node
-        For Each part As String In (root.TrimStart("/"c) & "/" & name).Split("/"c)
-            Dim found As TreeNode = Nothing
-            node.Expand()
-            For Each child As TreeNode In node.Nodes
-                If child.Text = part Then found = child
-            Next
-            Assert.NotNull(found)
-            node = found
-            main.trvReflecExpl.SelectedNode = node
-        Next
-        Return node
     End Function
 
     ''' <summary>Drops data on the My Computer file list, as a drag from the reflection view does.</summary>

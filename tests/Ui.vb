@@ -14,6 +14,9 @@ Public Module Ui
     Public Dialogs As New List(Of String)
     Private ticksOpen As Integer
     Private lastStuck As Form
+    ' Exceptions that reached the forms' message loop, where the program would show them to a user
+    ' (Mono only prints them)
+    Private loopErrors As New System.Text.StringBuilder
 
     Public ReadOnly Property Folder() As String
         Get
@@ -29,6 +32,7 @@ Public Module Ui
                                           a()
                                       Next
                                   End Sub)
+            AddHandler Application.ThreadException, Sub(sender, e) loopErrors.AppendLine(e.Exception.ToString())
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.IsBackground = True
             uiThread.Start()
@@ -110,6 +114,7 @@ Public Module Ui
                 Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\wellaren", False)
                 If File.Exists(Path.Combine(Folder, "Data", "settings.dat")) Then File.Delete(Path.Combine(Folder, "Data", "settings.dat"))
                 If File.Exists(Path.Combine(Folder, "errors.txt")) Then File.Delete(Path.Combine(Folder, "errors.txt"))
+                loopErrors.Clear()
             End Sub)
         Return Start()
     End Function
@@ -143,9 +148,26 @@ Public Module Ui
         Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, at.X + 2, at.Y + 2, 0))
     End Sub
 
+    ''' <summary>Selects, in the reflection view, each folder down to the source folder.</summary>
+    Public Function Navigate(ByVal main As frmMain, ByVal folder As String) As TreeNode
+        Dim node As TreeNode = main.trvReflecExpl.Nodes(0)
+        main.trvReflecExpl.SelectedNode = node
+        For Each part As String In folder.TrimStart("/"c).Split("/"c)
+            Dim found As TreeNode = Nothing
+            node.Expand()
+            For Each child As TreeNode In node.Nodes
+                If child.Text = part Then found = child
+            Next
+            Assert.NotNull(found)
+            node = found
+            main.trvReflecExpl.SelectedNode = node
+        Next
+        Return node
+    End Function
+
     Public Function Errors() As String
         Dim p As String = Path.Combine(Folder, "errors.txt")
-        Return If(File.Exists(p), File.ReadAllText(p), "")
+        Return If(File.Exists(p), File.ReadAllText(p), "") & loopErrors.ToString()
     End Function
 
 End Module

@@ -1701,7 +1701,7 @@ Public Class Mirror
             If Not Me Is Nothing Then
                 If IncludedItems.Count = 0 Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("No files or folders to mirror are selected.")
@@ -1710,7 +1710,7 @@ Public Class Mirror
 
                 If DestinationPath.Length = 0 Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("No destination folder for reflections is selected.")
@@ -1719,7 +1719,7 @@ Public Class Mirror
 
                 If Not Directory.Exists(DestinationPath) Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("The destination folder for reflections does not exist.")
@@ -1731,7 +1731,7 @@ Public Class Mirror
                 ' "\\" collapsing never meets a leading "\\".
                 If DestinationPath.StartsWith("\") Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("The destination folder for reflections is not valid.")
@@ -1744,13 +1744,7 @@ Public Class Mirror
 
                 ' show the progress bar with the animated marque image if auto BU is manual or force it to happen
                 ' then hide it when done
-                If myProgressBar Is Nothing Then SetupGUIElements()
-                myProgressBar.Value = 0
-                ' Maximum counts IncludedItems entries, but Increment is also called for each file
-                ' copied, so the bar can reach the end early. Increment stops at Maximum.
-                myProgressBar.Maximum = IncludedItems.Count 'total items to perform a reflection
-                myProgressBar.Minimum = 0
-                myProgressBar.Step = 1
+                frm.Invoke(New EventHandler(AddressOf ResetProgressBar))
 
                 ' request new reflections file name
                 Dim reflDirPath As String = DestinationPath & "\" & Name
@@ -1801,7 +1795,7 @@ Public Class Mirror
                 ' and ends the whole run.
                 For Each key In IncludedItems.Keys
                     data = IncludedItems.Item(key)
-                    myProgressBar.Increment(1) ' move to next item in the progress bar
+                    frm.Invoke(New EventHandler(AddressOf StepProgressBar)) ' move to next item in the progress bar
 
                     If data.GetType Is GetType(System.IO.DirectoryInfo) Then
                         ' process directory
@@ -1817,7 +1811,7 @@ Public Class Mirror
                                 Dim locstrs() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
                                 Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
                                 Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                                If Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
+                                If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
                                 If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
                                 Dim newDirDest As String = reflDirPath & locstr1 & locstr2
 
@@ -1856,7 +1850,7 @@ Public Class Mirror
                                         For Each tempFile As FileInfo In dirFiles
 
                                             Try
-                                                myProgressBar.Increment(1)
+                                                frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                 If tempFile.Exists Then
                                                     tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
@@ -1933,7 +1927,7 @@ Public Class Mirror
                                                 For Each tempFile As FileInfo In dirFiles
 
                                                     Try
-                                                        myProgressBar.Increment(1)
+                                                        frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                         If tempFile.Exists Then
                                                             tempFile.CopyTo(locstr2 & tempFile.Name, True)
 
@@ -1978,7 +1972,7 @@ Public Class Mirror
                             ' empty directories. The document manager will not show empty directories only directories
                             ' that are holding files.
                             Dim tempFile As FileInfo = CType(data, System.IO.FileInfo) ' get the file info
-                            myProgressBar.Increment(1)
+                            frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                             If tempFile.Exists Then
 
                                 ' file exists create a directory for it in the dest folder
@@ -2066,7 +2060,7 @@ Public Class Mirror
                                                 If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
 
                                                 Try
-                                                    myProgressBar.Increment(1)
+                                                    frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If tempFile.Exists Then
                                                         tempFile.CopyTo(locstr2 & tempFile.Name, True)
 
@@ -2317,7 +2311,7 @@ Public Class Mirror
                 ' The same checks and messages as in StartReflecting.
                 If IncludedItems.Count = 0 Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("No files or folders to mirror are selected.")
@@ -2326,7 +2320,7 @@ Public Class Mirror
 
                 If DestinationPath.Length = 0 Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("No destination folder for reflections is selected.")
@@ -2335,7 +2329,7 @@ Public Class Mirror
 
                 If Not Directory.Exists(DestinationPath) Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("The destination folder for reflections does not exist.")
@@ -2344,7 +2338,7 @@ Public Class Mirror
 
                 If DestinationPath.StartsWith("\") Then
                     If BackupMethod = 0 Then
-                        MessageBox.Show("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
                     UpdateMyStatusInfo("The destination folder for reflections is not valid.")
@@ -2355,11 +2349,7 @@ Public Class Mirror
 
                 ' show the progress bar with the animated marque image if auto BU is manual or force it to happen
                 ' then hide it when done
-                If myProgressBar Is Nothing Then SetupGUIElements()
-                myProgressBar.Value = 0
-                myProgressBar.Maximum = IncludedItems.Count 'total items to perform a reflection
-                myProgressBar.Minimum = 0
-                myProgressBar.Step = 1
+                frm.Invoke(New EventHandler(AddressOf ResetProgressBar))
 
                 ' take initial reflection of the mirror for the first sync reflection
                 Dim reflDirPath As String = DestinationPath & "\" & Name
@@ -2388,9 +2378,9 @@ Public Class Mirror
 
                 For Each key In IncludedItems.Keys
                     data = IncludedItems.Item(key)
-                    ' PerformStep plus the Increment calls below advance the bar more than once
-                    ' per entry; the bar stops at Maximum.
-                    myProgressBar.PerformStep()
+                    ' This step plus the ones below advance the bar more than once per entry;
+                    ' the bar stops at Maximum.
+                    frm.Invoke(New EventHandler(AddressOf StepProgressBar))
 
                     If data.GetType Is GetType(System.IO.DirectoryInfo) Then
                         ' process directory
@@ -2409,7 +2399,7 @@ Public Class Mirror
                             ' empty directories. The document manager will not show empty directories only directories
                             ' that are holding files.
                             incFile = CType(data, System.IO.FileInfo) ' get the file info
-                            myProgressBar.Increment(1)
+                            frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                             If incFile.Exists Then
 
                                 ' file exists create a directory for it in the dest folder
@@ -2492,7 +2482,7 @@ Public Class Mirror
                                                 If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
 
                                                 Try
-                                                    myProgressBar.Increment(1)
+                                                    frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If incFile.Exists Then
                                                         incFile.CopyTo(locstr2 & incFile.Name, True)
 
@@ -2690,7 +2680,7 @@ Public Class Mirror
                         Dim locstrs() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
                         Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
                         Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                        If Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
+                        If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
                         If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
                         Dim newDirDest As String = finalDestPath & locstr1 & locstr2
 
@@ -2723,7 +2713,7 @@ Public Class Mirror
                                 ' that were never selected one by one are mirrored too.
                                 For Each tempFile As FileInfo In dirInfo.GetFiles()
                                     Try
-                                        myProgressBar.Increment(1)
+                                        frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                         If tempFile.Exists Then
                                             tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
@@ -2800,7 +2790,7 @@ Public Class Mirror
                                         For Each tempFile As FileInfo In dirInfo.GetFiles()
 
                                             Try
-                                                myProgressBar.Increment(1)
+                                                frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                 If tempFile.Exists Then
                                                     tempFile.CopyTo(locstr2 & tempFile.Name, True)
 
@@ -2856,6 +2846,33 @@ Public Class Mirror
     End Sub
 
     ''' <summary>
+    ''' Empties the progress bar for a run over IncludedItems. It and the two helpers below run on the
+    ''' form's thread: the worker threads call them through frm.Invoke, as Mono, unlike Windows, does
+    ''' not pass a control's calls to the thread that made it.
+    ''' </summary>
+    Private Sub ResetProgressBar(ByVal sender As Object, ByVal e As EventArgs)
+        If myProgressBar Is Nothing Then SetupGUIElements()
+        myProgressBar.Value = 0
+        ' Maximum counts IncludedItems entries, but the bar is also stepped for each file
+        ' copied, so it can reach the end early. Increment stops at Maximum.
+        myProgressBar.Maximum = IncludedItems.Count 'total items to perform a reflection
+        myProgressBar.Minimum = 0
+        myProgressBar.Step = 1
+    End Sub
+
+    Private Sub StepProgressBar(ByVal sender As Object, ByVal e As EventArgs)
+        myProgressBar.Increment(1)
+    End Sub
+
+    Private Sub ShowNote(ByVal text As String)
+        If frm.InvokeRequired Then
+            frm.Invoke(New Action(Of String)(AddressOf ShowNote), text)
+        Else
+            MessageBox.Show(text, "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Picks the status text from BackupMethod and AutoBackupMethod. Values outside 0 to 1 and 0 to
     ''' 2 leave the current status unchanged.
     ''' </summary>
@@ -2892,6 +2909,10 @@ Public Class Mirror
             myStatusInfo = info
 
             If Not frm Is Nothing Then
+                If frm.InvokeRequired Then
+                    frm.Invoke(New Action(Of String)(AddressOf UpdateMyStatusInfo), info)
+                    Exit Sub
+                End If
 
                 ' update the listview
                 For Each itm As ListViewItem In frm.lstMirrorInfo.Items

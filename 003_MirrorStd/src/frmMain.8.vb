@@ -144,6 +144,11 @@ Partial Public Class frmMain
     Public Sub StopTaskBarAnimation()
 
         Try
+            ' the reflection threads hand this to the form's thread
+            If InvokeRequired Then
+                Invoke(New MethodInvoker(AddressOf StopTaskBarAnimation))
+                Exit Sub
+            End If
             Me.TimerBusyAnim.Stop()
             ' Stopping the timer leaves the tray icon on its last frame. Setting it back to the
             ' form's icon restores the normal look.
