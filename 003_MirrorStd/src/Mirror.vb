@@ -40,9 +40,9 @@ Public Class Mirror
     <NonSerialized()> Public fileWatchers As Hashtable = Nothing
     ''' <summary>
     ''' Filled by FileSystemOnChange on watcher threads and drained by FileSystemOnChange2 on
-    ''' eventQueueThread.
+    ''' eventQueueThread, so it is a synchronized queue: a Dequeue racing an Enqueue could give Nothing.
     ''' </summary>
-    <NonSerialized()> Public eventQueue As New Queue
+    <NonSerialized()> Public eventQueue As Queue = Queue.Synchronized(New Queue)
     <NonSerialized()> Private eventQueueThread As Threading.Thread = Nothing
     ''' <summary>
     ''' Set by FileSystemOnChange2 while it applies one event.

@@ -68,7 +68,7 @@ Public Class MirrorFileManager
                 ' helper, an empty event queue and inUse False, and is saved to the file it came from.
                 newmir.FileName = filename
                 newmir.gofer = New GoferTools()
-                newmir.eventQueue = New Queue()
+                newmir.eventQueue = Queue.Synchronized(New Queue())
                 newmir.inUse = False
                 ' Mono's formatter restores the included folders and files with Exists False, so a
                 ' loaded mirror would copy and sync nothing: they are made again from their paths.
