@@ -250,6 +250,9 @@ Public Class ReflectTests
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30), "initialized again")
             File.WriteAllText(Path.Combine(root, "src", "d.txt"), "d")
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "d.txt")), 30))
+            ' The initialization started in the form's Load ends on the forms' thread, so its popup
+            ' slides out again.
+            Assert.True(PopupGone())
             Assert.Equal("", Errors())
         Finally
             StopAuto(node)
@@ -327,16 +330,21 @@ Public Class ReflectTests
         If node IsNot Nothing Then Run(Sub() CType(node.Tag, Mirror).AutoBackupEnable = False)
     End Sub
 
-    ' File > Exit once the info popup has slid out (its own thread fails if the window closes first).
+    ' File > Exit once the info popup has slid out, so none is left for the next test.
     Private Sub QuitAfterPopup(ByVal main As frmMain)
-        WaitFor(Function()
-                    For Each f As Form In Application.OpenForms
-                        If TypeOf f Is frmInfoPopup Then Return False
-                    Next
-                    Return True
-                End Function, 30)
+        PopupGone()
         Quit(main)
     End Sub
+
+    ' Waits until no info popup is open; one slides out about six seconds after it slid in.
+    Private Function PopupGone() As Boolean
+        Return WaitFor(Function()
+                           For Each f As Form In Application.OpenForms
+                               If TypeOf f Is frmInfoPopup Then Return False
+                           Next
+                           Return True
+                       End Function, 30)
+    End Function
 
     ' Pumps the forms' messages until done holds or the seconds pass.
     Private Function WaitFor(ByVal done As Func(Of Boolean), ByVal seconds As Integer) As Boolean

@@ -2307,6 +2307,12 @@ Public Class Mirror
     ''' </summary>
     Private Sub StartInitializingForMirrorChanges()
         Try
+            ' Started from the form's Load when a mirror is loaded with continual sync on. Mono raises
+            ' Load before it records the thread that owns the form's window, and until then Invoke
+            ' runs on this thread, so the work waits for the end of Load.
+            While Not frm.InvokeRequired AndAlso Not frm.IsDisposed
+                Threading.Thread.Sleep(50)
+            End While
             If Not Me Is Nothing Then
                 ' The same checks and messages as in StartReflecting.
                 If IncludedItems.Count = 0 Then
