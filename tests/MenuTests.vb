@@ -271,6 +271,9 @@ Public Class MenuTests
             Run(Sub() ToolbarClick(main, "tbbFileSaveMirror"), FileName(viaToolbar, "Save"))
             Assert.True(File.Exists(viaToolbar))
             Assert.Equal("", Errors())
+            ' An export that cannot be written (here onto the mirror's own file) is reported.
+            Run(Sub() main.mnuFileExportMirror.PerformClick(), Sub(f) f.BeginInvoke(New MethodInvoker(Sub() FileName(viaToolbar, "Save")(f))), Click("OK"))
+            Assert.Contains("IOException", Errors())
         Finally
             Quit(main)
         End Try

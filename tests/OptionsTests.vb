@@ -131,8 +131,15 @@ Public Class OptionsTests
                                                                o.btnShortcutDown.PerformClick()
                                                                o.lstTaskbarShorcuts.Items(0).Selected = True
                                                                o.btnRemoveShortcut.PerformClick()
+                                                               ' A mirror picked, then its profile: no shortcut is added.
+                                                               o.btnAddShortcut.PerformClick()
                                                                o.btnOK.PerformClick()
-                                                           End Sub), Pick("Opt One"), Pick("Opt Two"), Pick("Opt Three"))
+                                                           End Sub), Pick("Opt One"), Pick("Opt Two"), Pick("Opt Three"), Sub(f)
+                                                                                                                             Dim s As frmSelectMirror = CType(f, frmSelectMirror)
+                                                                                                                             s.trvMyMirrors.SelectedNode = s.trvMyMirrors.Nodes(0).Nodes(0)
+                                                                                                                             s.trvMyMirrors.SelectedNode = s.trvMyMirrors.Nodes(0)
+                                                                                                                             s.btnOK.PerformClick()
+                                                                                                                         End Sub)
         Quit(main)
         main = Start()
         Try

@@ -111,6 +111,35 @@ Public Class RestoreTests
         End Try
     End Sub
 
+    ' Restore Me on the drive offers the path styles; a file that cannot be written (a full disk,
+    ' here a link to /dev/full) is reported, and the other files are restored.
+    <Fact()> Public Sub RestoreMeOnDriveOffersPathStylesAndReportsAFileItCannotWrite()
+        Dim main As frmMain = StartFresh()
+        Try
+            MakeReflection(main)
+            File.Delete(Src("src/a.txt"))
+            File.Delete(Src("src/sub/b.txt"))
+            Process.Start("ln", "-s /dev/full " & Src("src/a.txt")).WaitForExit()
+            Dim pathStylesEnabled As Boolean = False
+            Run(Sub()
+                    Dim node As TreeNode = main.trvReflecExpl.Nodes(0)
+                    main.trvReflecExpl.SelectedNode = node
+                    CallPrivate(main, "trvReflecExpl_MouseDown", main.trvReflecExpl, New MouseEventArgs(MouseButtons.Right, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0))
+                    CallPrivate(main, "conMenuReflectionsTreeView_Popup", main.trvReflecExpl.ContextMenu, EventArgs.Empty)
+                    main.trvReflecExpl.ContextMenu.MenuItems(0).PerformClick()
+                End Sub, Sub(f)
+                             pathStylesEnabled = CType(f, frmRestore).rbUseRelativePaths.Enabled
+                             Answer(True, True, True, "")(f)
+                         End Sub)
+            Assert.True(pathStylesEnabled)
+            Assert.Equal("b", File.ReadAllText(Src("src/sub/b.txt")))
+            Assert.Contains("IOException", Errors())
+        Finally
+            Quit(main)
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
     <Fact()> Public Sub DragFolderAndFileOntoMyComputerFolderCopiesThem()
         Dim main As frmMain = StartFresh()
         Try

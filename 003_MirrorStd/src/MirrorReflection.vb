@@ -1234,12 +1234,11 @@ Imports System.IO
 
                                             Dim destDirPath As String = dir.srcDirPath
                                             If Not destDirPath.EndsWith("\") Then destDirPath += "\"
-                                            ' With overwrite off, CopyTo throws IOException when
-                                            ' the target exists. The per-file Catch below skips
-                                            ' that file and the loop continues with the rest. Any
-                                            ' overwrite method other than these two copies
-                                            ' nothing.
-                                            afile.CopyTo(destDirPath + afile.Name, False)
+                                            ' With overwrite off, an existing target is skipped.
+                                            ' The per-file Catch below reports a copy that fails
+                                            ' and the loop continues with the rest. Any overwrite
+                                            ' method other than these two copies nothing.
+                                            If Not File.Exists(destDirPath + afile.Name) Then afile.CopyTo(destDirPath + afile.Name, False)
 
                                         ElseIf myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
 
@@ -1253,8 +1252,10 @@ Imports System.IO
                                 Catch ex As PathTooLongException
 
                                 Catch ex As IOException
+                                    gofer.HandleError(ex.ToString)
 
                                 Catch ex As UnauthorizedAccessException
+                                    gofer.HandleError(ex.ToString)
 
                                 End Try
 
@@ -1356,7 +1357,7 @@ Imports System.IO
                                     If File.Exists(afile.FullName) Then
                                         If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
-                                            afile.CopyTo(fullDestLocationPath + afile.Name, False)
+                                            If Not File.Exists(fullDestLocationPath + afile.Name) Then afile.CopyTo(fullDestLocationPath + afile.Name, False)
 
                                         ElseIf myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
 
@@ -1368,8 +1369,10 @@ Imports System.IO
                                 Catch ex As PathTooLongException
 
                                 Catch ex As IOException
+                                    gofer.HandleError(ex.ToString)
 
                                 Catch ex As UnauthorizedAccessException
+                                    gofer.HandleError(ex.ToString)
 
                                 End Try
 
@@ -1466,7 +1469,7 @@ Imports System.IO
                                     If File.Exists(afile.FullName) Then
                                         If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
-                                            afile.CopyTo(fullDestLocationPath + afile.Name, False)
+                                            If Not File.Exists(fullDestLocationPath + afile.Name) Then afile.CopyTo(fullDestLocationPath + afile.Name, False)
 
                                         ElseIf myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
 
@@ -1478,8 +1481,10 @@ Imports System.IO
                                 Catch ex As PathTooLongException
 
                                 Catch ex As IOException
+                                    gofer.HandleError(ex.ToString)
 
                                 Catch ex As UnauthorizedAccessException
+                                    gofer.HandleError(ex.ToString)
 
                                 End Try
 
@@ -1662,7 +1667,7 @@ Imports System.IO
 
                                                 Dim destDirPath As String = dir.srcDirPath
                                                 If Not destDirPath.EndsWith("\") Then destDirPath += "\"
-                                                afile.CopyTo(destDirPath + afile.Name, False)
+                                                If Not File.Exists(destDirPath + afile.Name) Then afile.CopyTo(destDirPath + afile.Name, False)
 
                                             ElseIf myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
 
@@ -1681,8 +1686,10 @@ Imports System.IO
                                 Catch ex As PathTooLongException
 
                                 Catch ex As IOException
+                                    gofer.HandleError(ex.ToString)
 
                                 Catch ex As UnauthorizedAccessException
+                                    gofer.HandleError(ex.ToString)
 
                                 End Try
 
@@ -1780,7 +1787,7 @@ Imports System.IO
 
                                             If myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
 
-                                                afile.CopyTo(fullDestLocationPath + afile.Name, False)
+                                                If Not File.Exists(fullDestLocationPath + afile.Name) Then afile.CopyTo(fullDestLocationPath + afile.Name, False)
 
                                             ElseIf myMirror.RestoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
 
@@ -1797,8 +1804,10 @@ Imports System.IO
                                 Catch ex As PathTooLongException
 
                                 Catch ex As IOException
+                                    gofer.HandleError(ex.ToString)
 
                                 Catch ex As UnauthorizedAccessException
+                                    gofer.HandleError(ex.ToString)
 
                                 End Try
 

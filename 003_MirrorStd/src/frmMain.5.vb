@@ -368,7 +368,9 @@ Partial Public Class frmMain
                         IO.File.Copy(mirrorToEdit.FileName, saveDlg.FileName, True)
                     End If
                 Catch ioe As System.IO.IOException
+                    gofer.HandleError(ioe.ToString)
                 Catch noAccessExc As System.UnauthorizedAccessException
+                    gofer.HandleError(noAccessExc.ToString)
                 Catch ex As System.IO.PathTooLongException
                 End Try
             Else

@@ -236,14 +236,17 @@ Partial Public Class frmMain
                 diInfo.Create()
             End If
 
-            ' The old file is deleted before a new one is created and written, so there is no
-            ' earlier copy to fall back on if writing fails.
-            If File.Exists(filename) Then File.Delete(filename)
-            SettingsFil = New FileStream(filename, FileMode.Create, FileAccess.Write, FileShare.None)
+            ' The settings are written to a new file first, and the old file is replaced only
+            ' once that write has succeeded.
+            SettingsFil = New FileStream(filename & ".new", FileMode.Create, FileAccess.Write, FileShare.None)
 
             Me.gofer.SaveObjectToFile(SettingsFil, programSettings)
+            SettingsFil.Close()
+            If File.Exists(filename) Then File.Delete(filename)
+            File.Move(filename & ".new", filename)
 
         Catch ex1 As IOException
+            gofer.HandleError(ex1.ToString)
         Catch ex As PathTooLongException
         Catch ex3 As System.UnauthorizedAccessException
             MessageBox.Show("The program could not save its settings file." & _

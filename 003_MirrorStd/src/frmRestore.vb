@@ -62,6 +62,13 @@ Public Class frmRestore
                 rbUseRelativePaths.Checked = True
             End If
 
+            ' The designer's Checked on rbOriginalLoc disabled the path-style choices before
+            ' promptPaths was set; with promptPaths False they stay enabled.
+            If Not promptPaths Then
+                rbUseRelativePaths.Enabled = True
+                rbUseAbsolutePaths.Enabled = True
+            End If
+
             ' Values other than 0 or 1 leave the designer default, Never overwrite.
             If restoreOverwriteMethod = 0 Then
                 rbOverwriteNever.Checked = True

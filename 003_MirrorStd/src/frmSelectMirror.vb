@@ -185,11 +185,12 @@ Partial Public Class frmSelectMirror
                 selectedNode = e.Node
 
                 'there's no reflection node in this form
+                ' Profile nodes have no Tag, so selecting one leaves no mirror chosen.
+                selectedMirror = Nothing
                 If Not selectedNode.Tag Is Nothing Then
                     ' If we have a mirror
                     If selectedNode.Tag.GetType Is GetType(Mirror) Then
-                        ' Profile nodes have no Tag, so selecting one keeps the last mirror chosen
-                        ' in selectedMirror. The exact type check also skips subclasses of Mirror.
+                        ' The exact type check skips subclasses of Mirror.
                         selectedMirror = CType(selectedNode.Tag, Mirror)
                     ElseIf selectedNode.Tag.GetType Is GetType(MirrorReflection) Then
                         ' If we have a reflection node
