@@ -6,8 +6,8 @@ Public Class GoferTools
 
     Public Sub HandleError(ByVal str As String)
         Try
+            Dim stream As System.IO.StreamWriter = Nothing
             Try
-                Dim stream As System.IO.StreamWriter
                 Dim path As String
                 path = System.Windows.Forms.Application.StartupPath + "\errors.txt"
 
@@ -27,10 +27,14 @@ Public Class GoferTools
             Catch accessEx As System.UnauthorizedAccessException
             Catch pathEx As System.IO.PathTooLongException
             Catch ex As Exception
+            Finally
+                ' Closes the log when a write above threw; after the Close above it does nothing.
+                If Not stream Is Nothing Then stream.Close()
             End Try
 
             Dim dlg As New frmErrorDlg()
             dlg.ShowDialog()
+            dlg.Dispose()
         Catch dlgEx As Exception
             System.Windows.Forms.MessageBox.Show("A noncritical error has occured within Mirror 2005 SE.", "Mirror Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
@@ -42,7 +46,9 @@ Public Class GoferTools
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             formatter.Serialize(stream, obj)
         Catch ioEx As System.IO.IOException
+            HandleError(ioEx.ToString())
         Catch accessEx As System.UnauthorizedAccessException
+            HandleError(accessEx.ToString())
         Catch pathEx As System.IO.PathTooLongException
         Catch ex As Exception
             HandleError(ex.ToString())
@@ -55,7 +61,9 @@ Public Class GoferTools
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             Return formatter.Deserialize(stream)
         Catch ioEx As System.IO.IOException
+            HandleError(ioEx.ToString())
         Catch accessEx As System.UnauthorizedAccessException
+            HandleError(accessEx.ToString())
         Catch pathEx As System.IO.PathTooLongException
         Catch ex As Exception
             HandleError(ex.ToString())
