@@ -174,6 +174,24 @@ Public Class RestoreTests
         End Try
     End Sub
 
+    ' A file of the reflection that another program holds open cannot be read: no archive is made,
+    ' and the reflection stays a folder with all its files.
+    <Fact()> Public Sub ArchiveWithAFileHeldOpenKeepsTheFolder()
+        Dim main As frmMain = StartFresh()
+        Try
+            Dim refl As MirrorReflection = MakeReflection(main)
+            Dim held As String = refl.BackupLocation.TrimEnd("/"c) & root & "/src/sub/b.txt"
+            Using New FileStream(held, FileMode.Open, FileAccess.Read, FileShare.None)
+                Run(Sub() CallPrivate(main, "ContextMenuReflectionArchive", Nothing, EventArgs.Empty))
+            End Using
+            Assert.False(refl.Archived)
+            Assert.Equal("b", File.ReadAllText(held))
+        Finally
+            Quit(main)
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
     <Fact()> Public Sub ItemsNotReflectedLinkListsThem()
         Dim main As frmMain = StartFresh()
         Try

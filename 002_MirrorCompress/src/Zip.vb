@@ -41,6 +41,7 @@ Public Class Zip
         Dim strFile As String
         Dim entry As ICSharpCode.SharpZipLib.Zip.ZipEntry
         Dim intBufferSize As Integer
+        Dim objFileStream As FileStream = Nothing
 
         Try
 
@@ -78,8 +79,6 @@ Public Class Zip
 
                 For Each myFileSystemInfo1 In _fileSystemInfos
 
-                    Dim objFileStream As FileStream
-
                     strFile = CType(myFileSystemInfo1, String)
                     objFileStream = System.IO.File.OpenRead(strFile)
 
@@ -94,7 +93,7 @@ Public Class Zip
 
                     If list = False Then
 
-                        strFile = GetRelativePath(System.IO.Path.GetFullPath(strFile), rootPath)
+                        strFile = GetRelativePath(System.IO.Path.GetFullPath(strFile), System.IO.Path.GetFullPath(rootPath))
 
                     Else
 
@@ -170,7 +169,10 @@ Public Class Zip
             End If
 
         Catch ex As Exception
-
+            ' Passed on, so Zip reports the failure instead of an archive with files left out.
+            Throw
+        Finally
+            If Not objFileStream Is Nothing Then objFileStream.Close()
         End Try
     End Sub
 
@@ -187,7 +189,7 @@ Public Class Zip
     ByVal zipLevel As Integer, _
     ByVal absolutePath As Boolean) As Boolean
 
-        Dim objFileStream As FileStream
+        Dim objFileStream As FileStream = Nothing
         Dim objZipOutputStream As ZipOutputStream
         Dim i As Integer
 
@@ -216,6 +218,8 @@ Public Class Zip
 
             ' No Return follows, so the function yields False after the error is passed on.
             gofer.HandleError(ex.ToString)
+        Finally
+            If Not objFileStream Is Nothing Then objFileStream.Close()
         End Try
 
     End Function
@@ -232,7 +236,7 @@ Public Class Zip
     ByVal zipLevel As Integer) _
     As Boolean
 
-        Dim objFileStream As FileStream
+        Dim objFileStream As FileStream = Nothing
         Dim objZipOutputStream As ZipOutputStream
 
         Try
@@ -253,8 +257,10 @@ Public Class Zip
         Catch ex2 As System.UnauthorizedAccessException
         Catch ex As Exception
             ' The IOException and UnauthorizedAccessException branches have no Return either, so
-            ' every failure yields False.
+            ' every failure yields False, save a full disk: the Close in Finally then raises its error.
             Return False
+        Finally
+            If Not objFileStream Is Nothing Then objFileStream.Close()
         End Try
 
     End Function
@@ -267,15 +273,16 @@ Public Class Zip
     ''' <returns>True succesfull, False failed</returns>
     Public Function Unzip(ByVal zipFilePath As String, ByVal destDirPath As String) As Boolean
 
+        Dim objZipInputStream As ZipInputStream = Nothing
+        Dim objFileStream As FileStream = Nothing
+
         Try
 
             If Not System.IO.Directory.Exists(destDirPath) Then
                 System.IO.Directory.CreateDirectory(destDirPath)
             End If
 
-            Dim objZipInputStream As ZipInputStream
             Dim objZipEntry As ZipEntry
-            Dim objFileStream As FileStream
             Dim entryFilePath As String
             Dim intSize As Integer
             Dim _data() As Byte
@@ -344,11 +351,17 @@ Public Class Zip
         Catch ex2 As System.UnauthorizedAccessException
         Catch ex As Exception
             Return False
+        Finally
+            If Not objZipInputStream Is Nothing Then objZipInputStream.Close()
+            If Not objFileStream Is Nothing Then objFileStream.Close()
         End Try
 
     End Function
 
     Public Function Unzip(ByVal zipFilePath As String, ByVal destDirPath As String, ByVal pathList As ArrayList) As Boolean
+
+        Dim objZipInputStream As ZipInputStream = Nothing
+        Dim objFileStream As FileStream = Nothing
 
         Try
 
@@ -357,9 +370,7 @@ Public Class Zip
             End If
 
 
-            Dim objZipInputStream As ZipInputStream
             Dim objZipEntry As ZipEntry
-            Dim objFileStream As FileStream
             Dim entryFilePath As String
             Dim intSize As Integer
             Dim _data() As Byte
@@ -435,6 +446,9 @@ Public Class Zip
         Catch ex2 As System.UnauthorizedAccessException
         Catch ex As Exception
             Return False
+        Finally
+            If Not objZipInputStream Is Nothing Then objZipInputStream.Close()
+            If Not objFileStream Is Nothing Then objFileStream.Close()
         End Try
 
     End Function
@@ -522,9 +536,10 @@ Public Class Zip
     ''' <returns>Integer of zipped files</returns>
     Public Function zipContentCount(ByVal zipFilePath As String) As Integer
 
+        Dim objZipInputStream As ZipInputStream = Nothing
+
         Try
 
-            Dim objZipInputStream As ZipInputStream
             Dim objZipEntry As ZipEntry
             Dim fileCount As Integer
 
@@ -549,6 +564,8 @@ Public Class Zip
         Catch ex As Exception
             ' A failure returns 0, the same as an empty archive.
             Return 0
+        Finally
+            If Not objZipInputStream Is Nothing Then objZipInputStream.Close()
         End Try
     End Function
 
