@@ -35,8 +35,7 @@ Public Class frmFileFolderSelector
     Private Sub frmFileFolderSelector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
-            If Environment.OSVersion.Version.Major > 4 And _
-                Environment.OSVersion.Version.Minor > 0 And _
+            If Environment.OSVersion.Version >= New Version(5, 1) And _
                 File.Exists(Application.ExecutablePath & ".manifest") Then
                 ' Use flat style when running on Windows xp and manifest file exists
                 For i As Integer = 0 To controls.Count - 1

@@ -42,11 +42,10 @@ Partial Public Class frmMain
 
             ' Make buttons look like winxp buttons if on WinXP
             Try
-                ' Only runs on Windows with major version above 4 and minor above 0, and only when
-                ' a .manifest file sits beside the executable. Any failure here is swallowed so
-                ' the form still loads with default button drawing.
-                If Environment.OSVersion.Version.Major > 4 And _
-                    Environment.OSVersion.Version.Minor > 0 And _
+                ' Only runs on Windows version 5.1 or later, and only when a .manifest file sits
+                ' beside the executable. Any failure here is swallowed so the form still loads
+                ' with default button drawing.
+                If Environment.OSVersion.Version >= New Version(5, 1) And _
                     System.IO.File.Exists(System.Windows.Forms.Application.ExecutablePath & ".manifest") = True Then
 
                     Dim index As Int32

@@ -42,7 +42,7 @@ Public Class frmMirrorSettings
             Try
 
                 ' Look for OS version 5.1 (WinXP) or later running the Manifest to use XP-style themes.
-                If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 And IO.File.Exists(Application.ExecutablePath & ".manifest") Then
+                If Environment.OSVersion.Version >= New Version(5, 1) And IO.File.Exists(Application.ExecutablePath & ".manifest") Then
                     Dim lngCtr As Integer
                     For lngCtr = 0 To Controls.Count - 1
                         ' Only controls whose immediate base type is ButtonBase (Button,

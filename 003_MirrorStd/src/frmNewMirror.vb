@@ -32,10 +32,9 @@ Partial Public Class frmNewMirror
         Try
             'In WinXP, default to system settings to get the XP "Luna" look
             Try
-                ' The system look applies only when a manifest file sits beside the executable,
-                ' the major version exceeds 4 and the minor version exceeds 0; version 5.1, for
-                ' example, qualifies.
-                If ((Environment.OSVersion.Version.Major > 4) And (Environment.OSVersion.Version.Minor > 0) And (IO.File.Exists(Application.ExecutablePath & ".manifest"))) Then
+                ' The system look applies only when a manifest file sits beside the executable
+                ' and the version is 5.1 or later; 5.1, 6.0 and 10.0, for example, qualify.
+                If ((Environment.OSVersion.Version >= New Version(5, 1)) And (IO.File.Exists(Application.ExecutablePath & ".manifest"))) Then
                     Dim i As Integer
                     For i = 0 To (Me.Controls.Count - 1)
                         ' Only controls whose direct base type is ButtonBase are restyled; a class

@@ -28,10 +28,9 @@ Public Class frmProgramSettings
         Try
             'apply winxp theme.
             Try
-                ' And does not short-circuit, so the manifest check always runs. Major > 4 and
-                ' Minor > 0 means version 5.1 qualifies, while 5.0 and 6.0 do not.
-                If System.Environment.OSVersion.Version.Major > 4 And _
-                    System.Environment.OSVersion.Version.Minor > 0 And _
+                ' And does not short-circuit, so the manifest check always runs. Version 5.1 and
+                ' later (6.0, 10.0) qualify, while 5.0 does not.
+                If System.Environment.OSVersion.Version >= New Version(5, 1) And _
                         IO.File.Exists(Application.ExecutablePath & ".manifest") Then
 
                     For i As Integer = 0 To Me.Controls.Count - 1

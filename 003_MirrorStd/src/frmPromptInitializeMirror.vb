@@ -16,9 +16,9 @@ Public Class frmPromptInitializeMirror
     Private Sub frmPromptInitializeMirror_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Try
-                ' Both version parts must pass: 5.1 qualifies, while 5.0 or 6.0 does not. A
+                ' The whole version is compared: 5.1 and 6.0 qualify, while 5.0 does not. A
                 ' .manifest file next to the executable is also required.
-                If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 And File.Exists(Application.ExecutablePath & ".manifest") Then
+                If Environment.OSVersion.Version >= New Version(5, 1) And File.Exists(Application.ExecutablePath & ".manifest") Then
                     Dim indexA As Integer
                     For indexA = 0 To Me.Controls.Count - 1
 

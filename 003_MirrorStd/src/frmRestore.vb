@@ -31,10 +31,10 @@ Public Class frmRestore
     Private Sub frmRestore_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Try
-                ' Styling runs only when the OS major version is above 4, the minor version is
-                ' above 0, and a .manifest file sits next to the executable. Any error here is
-                ' swallowed so the saved options below still load.
-                If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 And System.IO.File.Exists(Application.ExecutablePath & ".manifest") Then
+                ' Styling runs only when the OS version is 5.1 or later and a .manifest file
+                ' sits next to the executable. Any error here is swallowed so the saved options
+                ' below still load.
+                If Environment.OSVersion.Version >= New Version(5, 1) And System.IO.File.Exists(Application.ExecutablePath & ".manifest") Then
                     ' Use version numbers from
                     ' http://msdn.microsoft.com/library/default.asp?url=/library/en-us/dnwxp/html/windowsxpversion.asp
                     Dim x As Integer
