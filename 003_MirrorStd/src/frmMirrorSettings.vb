@@ -59,12 +59,14 @@ Public Class frmMirrorSettings
             End Try
             PopulateFormFromMirror(mirrorToEdit)
             ' All four settings panels share one location and size inside pnlMirrorSettings,
-            ' and the one brought to front is the page shown. Any showTab value other than 1
-            ' opens the General page.
+            ' and the one brought to front is the page shown. Any showTab value other than 1 or
+            ' 2 opens the General page.
             If showTab = 0 Then
                 pnlMirSettingsGeneral.BringToFront()
             ElseIf showTab = 1 Then
                 pnlMirSettingsLocations.BringToFront()
+            ElseIf showTab = 2 Then
+                pnlMirSettingsBK.BringToFront()
             Else
                 pnlMirSettingsGeneral.BringToFront()
             End If
@@ -697,7 +699,7 @@ Public Class frmMirrorSettings
     Private Sub EnableArchiveSettings()
         Try
             chbArcSettingsUse.Enabled = True
-            trbZipCompressionValue.Enabled = True
+            trbZipCompressionValue.Enabled = chbArcSettingsUse.Checked
 
             lblArcInfo1.Visible = False
             lblArchInfo2.Visible = False
