@@ -331,7 +331,7 @@ Partial Public Class frmMain
             If Not mirrorToEdit Is Nothing Then
                 ' Save mirror as...
                 Dim saveDlg As New SaveFileDialog
-                saveDlg.InitialDirectory = mirrorToEdit.FileName
+                saveDlg.InitialDirectory = IO.Path.GetDirectoryName(mirrorToEdit.FileName)
                 saveDlg.DefaultExt = ".mir"
                 saveDlg.Filter = "Mirror files (*.mir)|*.mir"
                 saveDlg.AddExtension = True
@@ -354,7 +354,7 @@ Partial Public Class frmMain
         Try
             If Not mirrorToEdit Is Nothing Then
                 Dim saveDlg As New SaveFileDialog
-                saveDlg.InitialDirectory = mirrorToEdit.FileName
+                saveDlg.InitialDirectory = IO.Path.GetDirectoryName(mirrorToEdit.FileName)
                 saveDlg.DefaultExt = ".mir"
                 saveDlg.Filter = "Mirror files (*.mir)|*.mir"
                 saveDlg.AddExtension = True
