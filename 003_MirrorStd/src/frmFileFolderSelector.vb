@@ -119,8 +119,9 @@ Public Class frmFileFolderSelector
 
             'get access to information on driev c (or any other drive)="win32_logicaldisk.deviceid=""C:"""
             Dim query As String = "win32_logicaldisk.deviceid=""" & drive & """"
-            Dim oDrive As ManagementObject = New ManagementObject(query)
-            Return CInt(oDrive("DriveType").ToString)
+            Using oDrive As ManagementObject = New ManagementObject(query)
+                Return CInt(oDrive("DriveType").ToString)
+            End Using
 
         Catch ex As Exception
             ' After the error is reported the function falls through without a Return, so the
@@ -738,7 +739,9 @@ Public Class frmFileFolderSelector
             End If
             imagePath &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
             If File.Exists(imagePath) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(imagePath)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IOException
 
@@ -759,7 +762,9 @@ Public Class frmFileFolderSelector
             End If
             imagePath &= "Images\mRefresh_2_20x20x32_NOshadow.png"
             If File.Exists(imagePath) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(imagePath)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IOException
 

@@ -451,7 +451,9 @@ Partial Public Class frmMain
             If Not img.EndsWith("\") Then img &= "\"
             img &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
             If File.Exists(img) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(img)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
         Catch ex As System.UnauthorizedAccessException
@@ -471,7 +473,9 @@ Partial Public Class frmMain
             If Not img.EndsWith("\") Then img &= "\"
             img &= "Images\mRefresh_2_20x20x32_NOshadow.png"
             If File.Exists(img) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(img)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
         Catch ex As System.UnauthorizedAccessException

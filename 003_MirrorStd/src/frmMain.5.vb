@@ -131,7 +131,9 @@ Partial Public Class frmMain
             If e.Button = MouseButtons.Right Then
                 ' The menu is rebuilt on every right-click so the shortcut list reflects the
                 ' current settings.
+                Dim oldMenu As ContextMenu = NotifyIconMain.ContextMenu
                 NotifyIconMain.ContextMenu = CreateTaskBarContextMenu()
+                If Not oldMenu Is Nothing Then oldMenu.Dispose()
             End If
         Catch exc As Exception
             gofer.HandleError(exc.ToString)

@@ -43,7 +43,10 @@ Partial Public Class frmMain
             Dim imgLoc As String = Me.animLocation & "light" & Me.animCurrent.ToString & ".ico"
             ' A missing frame file keeps the current icon, but the counter still advances.
             If System.IO.File.Exists(imgLoc) Then
+                Dim oldIcon As System.Drawing.Icon = Me.NotifyIconMain.Icon
                 Me.NotifyIconMain.Icon = New System.Drawing.Icon(imgLoc)
+                ' The form's own icon, set back when the animation stops, stays in use.
+                If Not oldIcon Is Nothing AndAlso Not oldIcon Is Me.Icon Then oldIcon.Dispose()
             End If
             Me.animCurrent += 1
         Catch ex As Exception

@@ -210,6 +210,7 @@ Partial Public Class frmNewMirror
             If (fbrDialog.ShowDialog = DialogResult.OK) Then
                 txtLocation.Text = fbrDialog.SelectedPath
             End If
+            fbrDialog.Dispose()
         Catch ex As Exception
             goferHelper.HandleError(ex.ToString)
         End Try

@@ -276,6 +276,7 @@ Public Class frmProgramSettings
                     End If
 
                 End If
+                newShortCutForm.Dispose()
 
             End If
 

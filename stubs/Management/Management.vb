@@ -54,6 +54,8 @@ Namespace System.Management
     ''' DriveType is the WMI number, which System.IO.DriveType shares (0 unknown ... 6 RAM disk).
     ''' </summary>
     Public Class ManagementObject
+        Inherits System.ComponentModel.Component
+
         Private props As New PropertyDataCollection()
 
         Friend Sub New()
