@@ -2126,7 +2126,6 @@ Public Class Mirror
                     ' newReflection must be set before this call, because CompressReflection does
                     ' nothing while it is Nothing.
                     CompressReflection(reflDir)
-                    newReflection.Archived = True
                 End If
 
                 ' Cleared before Invoke because ReflectionCompleted does nothing while
@@ -2977,9 +2976,10 @@ Public Class Mirror
 
                     ' zip the directory and it's contents
                     Dim zipped As Boolean = ziping.Zip(zipFileName, srcPath, ZipCompressionLevel)
-                    newReflection.ArchiveFileName = zipFileName
 
                     If zipped Then
+                        newReflection.ArchiveFileName = zipFileName
+                        newReflection.Archived = True
                         ' delete old stuff later for now delete by removing the entire dir
                         Try
                             ' If the delete fails, the folder stays in place next to the archive.
@@ -2988,6 +2988,9 @@ Public Class Mirror
                         Catch eIO As IOException
                         Catch eUnauth As UnauthorizedAccessException
                         End Try
+                    Else
+                        ' reported on the form's thread, as the reflection thread's notes are
+                        frm.Invoke(New Action(Of String)(AddressOf gofer.HandleError), "The reflection could not be archived to " & zipFileName)
                     End If
 
                 End If

@@ -2052,6 +2052,8 @@ Imports System.IO
 
                                     End Try
 
+                                Else
+                                    gofer.HandleError("The reflection could not be archived to " + Tempzipper)
                                 End If
 
 
