@@ -35,8 +35,7 @@ Public Class frmFileFolderSelector
     Private Sub frmFileFolderSelector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
-            If Environment.OSVersion.Version.Major > 4 And _
-                Environment.OSVersion.Version.Minor > 0 And _
+            If Environment.OSVersion.Version >= New Version(5, 1) And _
                 File.Exists(Application.ExecutablePath & ".manifest") Then
                 ' Use flat style when running on Windows xp and manifest file exists
                 For i As Integer = 0 To controls.Count - 1
@@ -120,8 +119,9 @@ Public Class frmFileFolderSelector
 
             'get access to information on driev c (or any other drive)="win32_logicaldisk.deviceid=""C:"""
             Dim query As String = "win32_logicaldisk.deviceid=""" & drive & """"
-            Dim oDrive As ManagementObject = New ManagementObject(query)
-            Return CInt(oDrive("DriveType").ToString)
+            Using oDrive As ManagementObject = New ManagementObject(query)
+                Return CInt(oDrive("DriveType").ToString)
+            End Using
 
         Catch ex As Exception
             ' After the error is reported the function falls through without a Return, so the
@@ -739,7 +739,9 @@ Public Class frmFileFolderSelector
             End If
             imagePath &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
             If File.Exists(imagePath) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(imagePath)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IOException
 
@@ -760,7 +762,9 @@ Public Class frmFileFolderSelector
             End If
             imagePath &= "Images\mRefresh_2_20x20x32_NOshadow.png"
             If File.Exists(imagePath) Then
+                Dim oldImage As Image = lblRefreshMyComputer.Image
                 lblRefreshMyComputer.Image = New Bitmap(imagePath)
+                If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IOException
 

@@ -42,11 +42,10 @@ Partial Public Class frmMain
 
             ' Make buttons look like winxp buttons if on WinXP
             Try
-                ' Only runs on Windows with major version above 4 and minor above 0, and only when
-                ' a .manifest file sits beside the executable. Any failure here is swallowed so
-                ' the form still loads with default button drawing.
-                If Environment.OSVersion.Version.Major > 4 And _
-                    Environment.OSVersion.Version.Minor > 0 And _
+                ' Only runs on Windows version 5.1 or later, and only when a .manifest file sits
+                ' beside the executable. Any failure here is swallowed so the form still loads
+                ' with default button drawing.
+                If Environment.OSVersion.Version >= New Version(5, 1) And _
                     System.IO.File.Exists(System.Windows.Forms.Application.ExecutablePath & ".manifest") = True Then
 
                     Dim index As Int32
@@ -132,7 +131,9 @@ Partial Public Class frmMain
             If e.Button = MouseButtons.Right Then
                 ' The menu is rebuilt on every right-click so the shortcut list reflects the
                 ' current settings.
+                Dim oldMenu As ContextMenu = NotifyIconMain.ContextMenu
                 NotifyIconMain.ContextMenu = CreateTaskBarContextMenu()
+                If Not oldMenu Is Nothing Then oldMenu.Dispose()
             End If
         Catch exc As Exception
             gofer.HandleError(exc.ToString)
@@ -332,7 +333,7 @@ Partial Public Class frmMain
             If Not mirrorToEdit Is Nothing Then
                 ' Save mirror as...
                 Dim saveDlg As New SaveFileDialog
-                saveDlg.InitialDirectory = mirrorToEdit.FileName
+                saveDlg.InitialDirectory = IO.Path.GetDirectoryName(mirrorToEdit.FileName)
                 saveDlg.DefaultExt = ".mir"
                 saveDlg.Filter = "Mirror files (*.mir)|*.mir"
                 saveDlg.AddExtension = True
@@ -355,7 +356,7 @@ Partial Public Class frmMain
         Try
             If Not mirrorToEdit Is Nothing Then
                 Dim saveDlg As New SaveFileDialog
-                saveDlg.InitialDirectory = mirrorToEdit.FileName
+                saveDlg.InitialDirectory = IO.Path.GetDirectoryName(mirrorToEdit.FileName)
                 saveDlg.DefaultExt = ".mir"
                 saveDlg.Filter = "Mirror files (*.mir)|*.mir"
                 saveDlg.AddExtension = True

@@ -42,7 +42,7 @@ Public Class frmMirrorSettings
             Try
 
                 ' Look for OS version 5.1 (WinXP) or later running the Manifest to use XP-style themes.
-                If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 And IO.File.Exists(Application.ExecutablePath & ".manifest") Then
+                If Environment.OSVersion.Version >= New Version(5, 1) And IO.File.Exists(Application.ExecutablePath & ".manifest") Then
                     Dim lngCtr As Integer
                     For lngCtr = 0 To Controls.Count - 1
                         ' Only controls whose immediate base type is ButtonBase (Button,
@@ -59,12 +59,14 @@ Public Class frmMirrorSettings
             End Try
             PopulateFormFromMirror(mirrorToEdit)
             ' All four settings panels share one location and size inside pnlMirrorSettings,
-            ' and the one brought to front is the page shown. Any showTab value other than 1
-            ' opens the General page.
+            ' and the one brought to front is the page shown. Any showTab value other than 1 or
+            ' 2 opens the General page.
             If showTab = 0 Then
                 pnlMirSettingsGeneral.BringToFront()
             ElseIf showTab = 1 Then
                 pnlMirSettingsLocations.BringToFront()
+            ElseIf showTab = 2 Then
+                pnlMirSettingsBK.BringToFront()
             Else
                 pnlMirSettingsGeneral.BringToFront()
             End If
@@ -697,7 +699,7 @@ Public Class frmMirrorSettings
     Private Sub EnableArchiveSettings()
         Try
             chbArcSettingsUse.Enabled = True
-            trbZipCompressionValue.Enabled = True
+            trbZipCompressionValue.Enabled = chbArcSettingsUse.Checked
 
             lblArcInfo1.Visible = False
             lblArchInfo2.Visible = False
