@@ -261,6 +261,42 @@ Public Class ReflectTests
         End Try
     End Sub
 
+    ' Continual sync is switched off while the queue thread is copying large new files, and on
+    ' again: a later new file is still mirrored.
+    <Fact()> Public Sub ContinualSyncGoesOnAfterDisabledWhileApplyingAChange()
+        Dim root As String = NewFolders()
+        Dim main As frmMain = StartFresh()
+        Dim node As TreeNode = Nothing
+        Try
+            node = NewMirror(main, root, Sub(s)
+                                             s.rbBackupAuto.Checked = True
+                                             s.rbAutoBKWhenChange.Checked = True
+                                         End Sub)
+            TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
+            Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
+            Dim mir As Mirror = CType(node.Tag, Mirror)
+            Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
+
+            Dim data(50 * 1024 * 1024 - 1) As Byte
+            For i As Integer = 1 To 5
+                File.WriteAllBytes(Path.Combine(root, "src", "big" & i & ".bin"), data)
+            Next
+            Assert.True(WaitFor(Function() mir.inUse, 30))
+            TreeMenu(main, node, "Disable Auto Reflection")
+            Dim first As TreeNode = node.Nodes(0)
+            TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
+            ' The initialization ends with a new Sync Reflection node.
+            Assert.True(WaitFor(Function() node.Nodes.Count = 1 AndAlso node.Nodes(0) IsNot first, 60))
+            File.WriteAllText(Path.Combine(root, "src", "c.txt"), "c")
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30))
+            Assert.Equal("", Errors())
+        Finally
+            StopAuto(node)
+            QuitAfterPopup(main)
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
     ' A new file, a change, a delete and a rename in src each show up in copy within seconds.
     Private Sub AssertFollows(ByVal src As String, ByVal copy As String)
         File.WriteAllText(Path.Combine(src, "c.txt"), "c")

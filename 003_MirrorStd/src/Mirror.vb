@@ -786,9 +786,9 @@ Public Class Mirror
                                 AddHandler watch.Changed, AddressOf FileSystemOnChange
                                 AddHandler watch.Created, AddressOf FileSystemOnChange
                                 AddHandler watch.Deleted, AddressOf FileSystemOnChange
-                                ' Renames skip eventQueue and are handled directly by
-                                ' FileSystemOnRename.
-                                AddHandler watch.Renamed, AddressOf FileSystemOnRename
+                                ' Renames join eventQueue as well; FileSystemOnChange2 hands
+                                ' them to FileSystemOnRename.
+                                AddHandler watch.Renamed, AddressOf FileSystemOnChange
 
                                 ' add new watcher to hash table
                                 fileWatchers.Add(drive, watch)
@@ -830,7 +830,7 @@ Public Class Mirror
                             AddHandler watch.Changed, AddressOf FileSystemOnChange
                             AddHandler watch.Created, AddressOf FileSystemOnChange
                             AddHandler watch.Deleted, AddressOf FileSystemOnChange
-                            AddHandler watch.Renamed, AddressOf FileSystemOnRename
+                            AddHandler watch.Renamed, AddressOf FileSystemOnChange
 
                             ' add new watcher to hash table
                             fileWatchers.Add(drive, watch)
@@ -1043,11 +1043,12 @@ Public Class Mirror
     Private Sub FileSystemOnChange2()
         ' Body of eventQueueThread. Each pass takes one event, in arrival order, and applies it
         ' only to the first reflection whose IsSyncReflection is True; other reflections are never
-        ' touched. The loop ends only when DisableAutoReflection aborts the thread or an exception
-        ' escapes to the outer Catch.
-        Try
+        ' touched. An exception in a pass drops that event and the loop goes on, so the loop ends
+        ' only when DisableAutoReflection aborts the thread. The Finally clears inUse however the
+        ' pass ends, so an abort never leaves it set for the next queue thread.
+        While True = True
 
-            While True = True
+            Try
 
                 If eventQueue.Count > 0 Then ' something just happen on the file system
 
@@ -1387,10 +1388,12 @@ Public Class Mirror
                             Next
                         End If
 
-                    End If
+                    ElseIf evtArgs.ChangeType = WatcherChangeTypes.Renamed Then
+                        ' Renames come through the queue too, so they are applied in order with
+                        ' the other events and never beside one.
+                        FileSystemOnRename(Me, CType(evtArgs, RenamedEventArgs))
 
-                    ' flag as not busy
-                    inUse = False
+                    End If
 
                 Else
                     ' With nothing queued, the thread waits half a second before checking again
@@ -1401,19 +1404,22 @@ Public Class Mirror
                     Catch ex As Exception
                     End Try
                 End If
-            End While
 
-        Catch ePath As PathTooLongException
-        Catch eIO As IOException
-        Catch eUnauth As UnauthorizedAccessException
-        Catch ex As Exception
-        End Try
+            Catch ePath As PathTooLongException
+            Catch eIO As IOException
+            Catch eUnauth As UnauthorizedAccessException
+            Catch ex As Exception
+            Finally
+                ' flag as not busy
+                inUse = False
+            End Try
+        End While
     End Sub
 
     ' watches and responds to a folder rename
     Private Sub FileSystemOnRename(ByVal sender As Object, ByVal e As System.IO.RenamedEventArgs)
-        ' Runs on the watcher's callback thread, not through eventQueue, so it does not take the
-        ' inUse flag. Matching uses OldFullPath because IncludedItems still holds the old name.
+        ' Called by FileSystemOnChange2 on eventQueueThread for a queued rename, under its inUse
+        ' flag. Matching uses OldFullPath because IncludedItems still holds the old name.
         ' thePath is the new name, rebuilt with on-disk casing.
         Try
             ' for a rename, what you are doing is if any file or directory and it's contents look to be 
