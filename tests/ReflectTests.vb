@@ -261,6 +261,38 @@ Public Class ReflectTests
         End Try
     End Sub
 
+    ' A folder holding a file and a folder is renamed; later changes to files in it reach the copy.
+    <Fact()> Public Sub ContinualSyncFollowsChangesInARenamedFolder()
+        Dim root As String = NewFolders()
+        Directory.CreateDirectory(Path.Combine(root, "src", "sub", "deep"))
+        File.WriteAllText(Path.Combine(root, "src", "sub", "deep", "d.txt"), "d")
+        Dim main As frmMain = StartFresh()
+        Dim node As TreeNode = Nothing
+        Try
+            node = NewMirror(main, root, Sub(s)
+                                             s.rbBackupAuto.Checked = True
+                                             s.rbAutoBKWhenChange.Checked = True
+                                         End Sub)
+            TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
+            Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
+            Dim src As String = Path.Combine(root, "src")
+            Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
+
+            Directory.Move(Path.Combine(src, "sub"), Path.Combine(src, "moved"))
+            Assert.True(WaitFor(Function() Directory.Exists(Path.Combine(copy, "moved")), 30))
+            File.WriteAllText(Path.Combine(src, "moved", "b.txt"), "changed")
+            File.WriteAllText(Path.Combine(src, "moved", "deep", "d.txt"), "changed")
+            For Each changed As String In {Path.Combine(copy, "moved", "b.txt"), Path.Combine(copy, "moved", "deep", "d.txt")}
+                Assert.True(WaitFor(Function() New FileInfo(changed).Length = 7 AndAlso File.ReadAllText(changed) = "changed", 30), changed)
+            Next
+            Assert.Equal("", Errors())
+        Finally
+            StopAuto(node)
+            QuitAfterPopup(main)
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
     ' Continual sync is switched off while the queue thread is copying large new files, and on
     ' again: a later new file is still mirrored.
     <Fact()> Public Sub ContinualSyncGoesOnAfterDisabledWhileApplyingAChange()

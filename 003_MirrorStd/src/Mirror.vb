@@ -1562,6 +1562,24 @@ Public Class Mirror
                                     ' now update the included directors to have the new directory name
                                     IncludeDirectory(New DirectoryInfo(thePath))
 
+                                    ' The folder's own files and folders, and the mirror folders of
+                                    ' those folders, take the new name too, so later changes in them
+                                    ' are matched.
+                                    Dim oldPath As String = e.OldFullPath.TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar
+                                    Dim newPath As String = dirObj.FullName.TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar
+                                    For Each key As String In New ArrayList(IncludedItems.Keys)
+                                        If key.ToLower.StartsWith(oldPath.ToLower) Then
+                                            If TypeOf IncludedItems(key) Is DirectoryInfo Then IncludeDirectory(New DirectoryInfo(newPath & key.Substring(oldPath.Length))) Else IncludeFile(New FileInfo(newPath & key.Substring(oldPath.Length)))
+                                            IncludedItems.Remove(key)
+                                        End If
+                                    Next
+                                    For Each subDir As MirrorDirInfo In refl.RetrieveParentOfSourceDirectories(oldPath)
+                                        refl.Directories.Remove(subDir.info.FullName)
+                                        subDir.info = New DirectoryInfo(sourceDir.info.FullName.TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar & subDir.srcDirPath.Substring(oldPath.Length))
+                                        subDir.srcDirPath = newPath & subDir.srcDirPath.Substring(oldPath.Length)
+                                        If Not refl.Directories.ContainsKey(subDir.info.FullName) Then refl.Directories.Add(subDir.info.FullName, subDir)
+                                    Next
+
                                 End If
 
                             Catch ePath As PathTooLongException
