@@ -276,6 +276,31 @@ Public Class MenuTests
         End Try
     End Sub
 
+    ' A save whose writing fails partway (the mirror holds a value the formatter cannot write) is
+    ' reported and leaves the mirror's file as it was last saved.
+    <Fact()> Public Sub FailedSaveKeepsTheMirrorFileAsLastSaved()
+        Dim main As frmMain = StartFresh()
+        Dim mir As Mirror = Nothing
+        Try
+            NewMirror(main, "Alpha")
+            Selected(main, "Default", "Alpha")
+            mir = CType(Node(main, "Default", "Alpha").Tag, Mirror)
+            mir.items("Unwritable") = New Threading.ManualResetEvent(False)
+            Run(Sub() main.mnuEditEditMirror.PerformClick(), Sub(f)
+                                                                CType(f, frmMirrorSettings).txtMirDesc.Text = "not written"
+                                                                Click("OK")(f)
+                                                            End Sub)
+            Assert.Contains("SerializationException", Errors())
+            Dim saved As Mirror = Nothing
+            Run(Sub() saved = main.mirFileMan.LoadMirror(Path.Combine(dir, "Alpha.mir")))
+            Assert.NotNull(saved)
+            Assert.Equal("", saved.Description)
+        Finally
+            If mir IsNot Nothing Then mir.items.Remove("Unwritable")
+            Quit(main)
+        End Try
+    End Sub
+
     <Fact()> Public Sub ExportedCopyLoadsOnceAndSavesToItself()
         Dim main As frmMain = StartFresh()
         Try

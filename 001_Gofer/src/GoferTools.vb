@@ -36,18 +36,22 @@ Public Class GoferTools
         End Try
     End Sub
 
-    Public Sub SaveObjectToFile(ByRef stream As System.IO.FileStream, ByRef obj As Object)
+    ''' <summary>
+    ''' Returns True once the object is written, False when writing it failed.
+    ''' </summary>
+    Public Function SaveObjectToFile(ByRef stream As System.IO.FileStream, ByRef obj As Object) As Boolean
         Try
 
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             formatter.Serialize(stream, obj)
+            Return True
         Catch ioEx As System.IO.IOException
         Catch accessEx As System.UnauthorizedAccessException
         Catch pathEx As System.IO.PathTooLongException
         Catch ex As Exception
             HandleError(ex.ToString())
         End Try
-    End Sub
+    End Function
 
     Public Function LoadObjectFromFile(ByRef stream As System.IO.FileStream) As Object
         Try

@@ -8,21 +8,25 @@ Public Class MirrorFileManager
     End Sub
 
     ''' <summary>
-    ''' The mirror's own FileName is the target path. Any existing file there is deleted first
-    ''' and then recreated.
+    ''' The mirror's own FileName is the target path. The mirror is written to a temporary file
+    ''' beside it, which replaces any existing file there only once the write has succeeded, so a
+    ''' failed save keeps the previous file.
     ''' </summary>
     Public Sub SaveMirror(ByRef mir As Mirror)
         Dim filestr As FileStream = Nothing
         Try
             Dim filename As String = mir.FileName
-            If File.Exists(filename) Then
-                File.Delete(filename)
-            End If
 
             ' FileShare.None keeps other handles off the file while the mirror is being
             ' written.
-            filestr = New FileStream(filename, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
-            gofer.SaveObjectToFile(filestr, mir)
+            filestr = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            If gofer.SaveObjectToFile(filestr, mir) Then
+                filestr.Close()
+                If File.Exists(filename) Then
+                    File.Delete(filename)
+                End If
+                File.Move(filename & ".tmp", filename)
+            End If
         Catch e As Exception
             gofer.HandleError(e.ToString())
         Finally
@@ -36,16 +40,19 @@ Public Class MirrorFileManager
     Public Sub SaveMirrorAs(ByRef mir As Mirror, ByVal filename As String)
         Dim filestr As FileStream = Nothing
         Try
-            If File.Exists(filename) Then
-                File.Delete(filename)
-            End If
-
             ' FileName is updated before writing, so later SaveMirror calls go to this path.
-            ' It stays changed even if the write below fails.
+            ' It stays changed even if the write below fails; a file already there is replaced
+            ' only once the write to the temporary file beside it has succeeded.
             mir.FileName = filename
 
-            filestr = New FileStream(filename, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
-            gofer.SaveObjectToFile(filestr, mir)
+            filestr = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            If gofer.SaveObjectToFile(filestr, mir) Then
+                filestr.Close()
+                If File.Exists(filename) Then
+                    File.Delete(filename)
+                End If
+                File.Move(filename & ".tmp", filename)
+            End If
         Catch e As Exception
             gofer.HandleError(e.ToString())
         Finally
