@@ -40,11 +40,15 @@ Public Class GoferTools
         End Try
     End Sub
 
-    Public Sub SaveObjectToFile(ByRef stream As System.IO.FileStream, ByRef obj As Object)
+    ''' <summary>
+    ''' Returns True once the object is written, False when writing it failed.
+    ''' </summary>
+    Public Function SaveObjectToFile(ByRef stream As System.IO.FileStream, ByRef obj As Object) As Boolean
         Try
 
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             formatter.Serialize(stream, obj)
+            Return True
         Catch ioEx As System.IO.IOException
             HandleError(ioEx.ToString())
         Catch accessEx As System.UnauthorizedAccessException
@@ -53,7 +57,7 @@ Public Class GoferTools
         Catch ex As Exception
             HandleError(ex.ToString())
         End Try
-    End Sub
+    End Function
 
     Public Function LoadObjectFromFile(ByRef stream As System.IO.FileStream) As Object
         Try
