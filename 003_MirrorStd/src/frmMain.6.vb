@@ -241,12 +241,13 @@ Partial Public Class frmMain
 
             ' The settings are written to a new file first, and the old file is replaced only
             ' once that write has succeeded.
-            SettingsFil = New FileStream(filename & ".new", FileMode.Create, FileAccess.Write, FileShare.None)
+            SettingsFil = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.Write, FileShare.None)
 
-            Me.gofer.SaveObjectToFile(SettingsFil, programSettings)
-            SettingsFil.Close()
-            If File.Exists(filename) Then File.Delete(filename)
-            File.Move(filename & ".new", filename)
+            If Me.gofer.SaveObjectToFile(SettingsFil, programSettings) Then
+                SettingsFil.Close()
+                If File.Exists(filename) Then File.Delete(filename)
+                File.Move(filename & ".tmp", filename)
+            End If
 
         Catch ex1 As IOException
             gofer.HandleError(ex1.ToString)
