@@ -176,10 +176,7 @@ Public Class ReflectTests
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
         Try
-            node = NewMirror(main, root, Sub(s)
-                                             s.rbBackupAuto.Checked = True
-                                             s.rbAutoBKWhenChange.Checked = True
-                                         End Sub)
+            node = NewMirror(main, root, AddressOf ContinualSync)
             TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
             Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
             Assert.Equal("Sync Reflection", node.Nodes(0).Text)
@@ -201,10 +198,7 @@ Public Class ReflectTests
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
         Try
-            node = NewMirror(main, root, Sub(s)
-                                             s.rbBackupAuto.Checked = True
-                                             s.rbAutoBKWhenChange.Checked = True
-                                         End Sub)
+            node = NewMirror(main, root, AddressOf ContinualSync)
             TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
             Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
             Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
@@ -226,10 +220,7 @@ Public Class ReflectTests
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
         Try
-            node = NewMirror(main, root, Sub(s)
-                                             s.rbBackupAuto.Checked = True
-                                             s.rbAutoBKWhenChange.Checked = True
-                                         End Sub)
+            node = NewMirror(main, root, AddressOf ContinualSync)
             ' "Always initialize this mirror", so the restart does not ask again.
             TreeMenu(main, node, "Enable Auto Reflection", Sub(f)
                                                                 CType(f, frmPromptInitializeMirror).chbAlways.Checked = True
@@ -269,10 +260,7 @@ Public Class ReflectTests
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
         Try
-            node = NewMirror(main, root, Sub(s)
-                                             s.rbBackupAuto.Checked = True
-                                             s.rbAutoBKWhenChange.Checked = True
-                                         End Sub)
+            node = NewMirror(main, root, AddressOf ContinualSync)
             TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
             Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
             Dim src As String = Path.Combine(root, "src")
@@ -300,10 +288,7 @@ Public Class ReflectTests
         Dim main As frmMain = StartFresh()
         Dim node As TreeNode = Nothing
         Try
-            node = NewMirror(main, root, Sub(s)
-                                             s.rbBackupAuto.Checked = True
-                                             s.rbAutoBKWhenChange.Checked = True
-                                         End Sub)
+            node = NewMirror(main, root, AddressOf ContinualSync)
             TreeMenu(main, node, "Enable Auto Reflection", Click("Yes"))
             Assert.True(WaitFor(Function() node.Nodes.Count = 1, 60))
             Dim mir As Mirror = CType(node.Tag, Mirror)
@@ -341,6 +326,12 @@ Public Class ReflectTests
         Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(copy, "sub", "b.txt")), 30))
         File.Move(Path.Combine(src, "c.txt"), Path.Combine(src, "e.txt"))
         Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "e.txt")) AndAlso Not File.Exists(Path.Combine(copy, "c.txt")), 30))
+    End Sub
+
+    ' The settings of a continual-sync mirror.
+    Private Sub ContinualSync(ByVal s As frmMirrorSettings)
+        s.rbBackupAuto.Checked = True
+        s.rbAutoBKWhenChange.Checked = True
     End Sub
 
     ' A temporary folder holding src/a.txt, src/sub/b.txt and an empty dst.
