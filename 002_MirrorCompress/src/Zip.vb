@@ -5,7 +5,7 @@ Imports Gofer
 Imports ICSharpCode.SharpZipLib
 Imports ICSharpCode.SharpZipLib.Zip
 Imports ICSharpCode.SharpZipLib.Core
-Imports ICSharpCode.SharpZipLib.Checksums
+Imports ICSharpCode.SharpZipLib.Checksum
 
 
 ''' <summary>
