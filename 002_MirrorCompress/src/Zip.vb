@@ -26,48 +26,47 @@ Public Class Zip
     ''' Compresses a file or directory with just the directory name
     ''' </summary>
     ''' <param name="srcPath">Path of file or folder to zip</param>
-    ''' <param name="destPath">Destination path</param>
+    ''' <param name="destStream">Stream of the zip file being written</param>
     ''' <param name="rootPath">Current path root (used as the new root of the compressed file)</param>
     ''' <param name="strmZipOutputStream">Instance of a zip output stream object</param>
-    Private Sub CompressRecursively(ByVal srcPath As String, ByVal destPath As FileStream, _
+    Private Sub CompressRecursively(ByVal srcPath As String, ByVal destStream As FileStream, _
     ByVal rootPath As String, ByRef strmZipOutputStream As ZipOutputStream, _
     ByVal list As Boolean)
 
-        Dim _fileSystemInfos As ArrayList
+        Dim _filePaths As ArrayList
         Dim boolIsEmpty As Boolean
-        Dim boolIsDirectory As Boolean
+        Dim boolIsFile As Boolean
         Dim _crc As Crc32
         Dim _buffer() As Byte
         Dim strFile As String
         Dim entry As ICSharpCode.SharpZipLib.Zip.ZipEntry
-        Dim intBufferSize As Integer
         Dim objFileStream As FileStream = Nothing
 
         Try
 
-            _fileSystemInfos = New ArrayList
-            boolIsDirectory = False
+            _filePaths = New ArrayList
+            boolIsFile = False
             boolIsEmpty = False
 
             'Check to see if path is actuall a file or directory
             If System.IO.File.Exists(srcPath) Then
 
-                _fileSystemInfos.Add(srcPath)
+                _filePaths.Add(srcPath)
                 ' A single file sets this flag True so the subfolder walk at the end is skipped
                 ' for it.
-                boolIsDirectory = True
+                boolIsFile = True
 
             ElseIf System.IO.Directory.Exists(srcPath) Then
 
-                _fileSystemInfos.AddRange(System.IO.Directory.GetFiles(srcPath))
+                _filePaths.AddRange(System.IO.Directory.GetFiles(srcPath))
 
-                boolIsDirectory = False
+                boolIsFile = False
 
                 ' A folder with no files gets one entry for itself, so it still exists after
                 ' unpacking. A folder that holds only subfolders gets no entry of its own.
-                If _fileSystemInfos.Count = 0 Then
+                If _filePaths.Count = 0 Then
 
-                    _fileSystemInfos.Add(srcPath)
+                    _filePaths.Add(srcPath)
                     boolIsEmpty = True
 
                 End If
@@ -77,12 +76,10 @@ Public Class Zip
 
             If boolIsEmpty = False Then
 
-                For Each myFileSystemInfo1 In _fileSystemInfos
+                For Each filePath In _filePaths
 
-                    strFile = CType(myFileSystemInfo1, String)
+                    strFile = filePath
                     objFileStream = System.IO.File.OpenRead(strFile)
-
-                    intBufferSize = objFileStream.Length - 1
 
                     ' ReDim takes the upper bound, so this allocates exactly Length bytes. A
                     ' zero-length file gives an empty array. The whole file is held in memory at
@@ -157,12 +154,12 @@ Public Class Zip
 
             End If
 
-            If boolIsDirectory = False Then
+            If boolIsFile = False Then
 
                 For Each myString As String In System.IO.Directory.GetDirectories(srcPath)
                     ' Every level reuses the same rootPath, so all entry names stay relative to
                     ' the top source folder.
-                    CompressRecursively(myString, destPath, _
+                    CompressRecursively(myString, destStream, _
                     rootPath, strmZipOutputStream, list)
                 Next
 
@@ -202,8 +199,8 @@ Public Class Zip
             For i = 0 To srcPathList.Count - 1
                 ' srcPathRelativeList is read by the same index and must have at least as many
                 ' items as srcPathList.
-                CompressRecursively(CType(srcPathList(i), String), objFileStream, _
-                CType(srcPathRelativeList(i), String), objZipOutputStream, absolutePath)
+                CompressRecursively(srcPathList(i), objFileStream, _
+                srcPathRelativeList(i), objZipOutputStream, absolutePath)
 
             Next
 
@@ -293,7 +290,7 @@ Public Class Zip
 
             While Not objZipEntry Is Nothing
 
-                entryFilePath = objZipEntry.Name.ToString
+                entryFilePath = objZipEntry.Name
                 ' Entry names use "/" as the separator. They are turned into Windows separators
                 ' before the destination check.
                 entryFilePath = entryFilePath.Replace("/", "\")
@@ -319,7 +316,6 @@ Public Class Zip
 
                     objFileStream = System.IO.File.Create(fullPath)
 
-                    intSize = 2048
                     ' The upper bound 2048 makes a 2049-byte buffer. Read returns 0 at the end of
                     ' the current entry, not at the end of the archive.
                     ReDim _data(2048)
@@ -385,7 +381,7 @@ Public Class Zip
                 ' case-sensitively.
                 If pathList.Contains(objZipEntry.Name) Then
 
-                    entryFilePath = objZipEntry.Name.ToString
+                    entryFilePath = objZipEntry.Name
                     entryFilePath = entryFilePath.Replace("/", "\")
 
                     Dim fullPath As String = GetExtractPath(destDirPath, entryFilePath)
@@ -409,7 +405,6 @@ Public Class Zip
 
                         objFileStream = System.IO.File.Create(fullPath)
 
-                        intSize = 2048
                         ReDim _data(2048)
 
                         While True
@@ -462,11 +457,11 @@ Public Class Zip
             ' entry for each of them.
             Dim NumFiles As Integer
             Dim TempSubDirs() As String
-            Dim TempNumFiles() As String
+            Dim TempFiles() As String
             Dim sSubDir As String
 
-            TempNumFiles = IO.Directory.GetFiles(aDir)
-            NumFiles = TempNumFiles.Length
+            TempFiles = IO.Directory.GetFiles(aDir)
+            NumFiles = TempFiles.Length
             TempSubDirs = IO.Directory.GetDirectories(aDir)
 
             For Each sSubDir In TempSubDirs
@@ -490,7 +485,6 @@ Public Class Zip
     Private Function GetRelativePath(ByVal fullPath As String, ByVal rootPath As String) As String
         Try
 
-            Dim _root As String
             Dim _rootPositionLastSlash As Integer
             Dim _relativePath As String
 
@@ -500,7 +494,6 @@ Public Class Zip
             ' "docs\a.txt". With rootPath "C:\data\docs\" (index 12), the result is "a.txt".
             ' fullPath must start with rootPath for the cut to land correctly.
             _relativePath = fullPath.Substring(_rootPositionLastSlash + 1)
-            _root = System.IO.Path.GetPathRoot(fullPath)
             Return _relativePath
 
         Catch ex As Exception
