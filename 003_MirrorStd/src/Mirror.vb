@@ -1614,22 +1614,22 @@ Public Class Mirror
     Private Function GetCorrectPath(ByVal thePath As String) As String
         Try
 
-            Dim msg As String = ""
+            Dim correctPath As String = ""
 
             If (File.GetAttributes(thePath) And FileAttributes.Directory) = FileAttributes.Directory Then
-                Dim emp As New DirectoryInfo(thePath)
-                While Not emp.Parent Is Nothing
-                    For Each d As DirectoryInfo In emp.Parent.GetDirectories()
-                        If StrComp(d.FullName.ToLower, emp.FullName.ToLower) = 0 Then
-                            msg = d.Name & Path.DirectorySeparatorChar & msg
+                Dim currentDir As New DirectoryInfo(thePath)
+                While Not currentDir.Parent Is Nothing
+                    For Each d As DirectoryInfo In currentDir.Parent.GetDirectories()
+                        If StrComp(d.FullName.ToLower, currentDir.FullName.ToLower) = 0 Then
+                            correctPath = d.Name & Path.DirectorySeparatorChar & correctPath
                             Exit For
                         End If
                     Next
-                    emp = emp.Parent
+                    currentDir = currentDir.Parent
                 End While
-                msg = emp.Name & msg
+                correctPath = currentDir.Name & correctPath
             End If
-            Return msg
+            Return correctPath
 
         Catch ePath As PathTooLongException
         Catch eIO As IOException
