@@ -1832,12 +1832,12 @@ Public Class Mirror
                                 ' Example: "C:\Home\Docs" splits into "C" and "\Home\Docs", giving
                                 ' "<reflection>\C\Home\Docs". A path with no colon is on the
                                 ' root drive: "/tmp/src" gives "<reflection>/tmp/src".
-                                Dim locstrs() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                                Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
-                                Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                                If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
-                                If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
-                                Dim newDirDest As String = reflDirPath & locstr1 & locstr2
+                                Dim pathParts() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
+                                Dim driveFolder As String = If(pathParts.Length > 1, pathParts(0), "")
+                                Dim pathBelowDrive As String = pathParts(pathParts.Length - 1)
+                                If driveFolder <> "" AndAlso Not driveFolder.EndsWith("\"c) Then driveFolder &= "\"c
+                                If pathBelowDrive.StartsWith("\"c) Then pathBelowDrive = pathBelowDrive.TrimStart("\"c)
+                                Dim newDirDest As String = reflDirPath & driveFolder & pathBelowDrive
 
                                 If Me.CreateNewDirectory(newDirDest) Then
 
@@ -1923,8 +1923,8 @@ Public Class Mirror
                                         Dim parentoffset As String = dirinfo.FullName.Replace(rootDir.FullName, "")
                                         Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                         ' this will include the whole directory
-                                        Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                        If Me.CreateNewDirectory(locstr2) Then
+                                        Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                        If Me.CreateNewDirectory(newDirDest) Then
 
                                             ' new file structure created beging to copy files
                                             Dim mDir As MirrorDirInfo = Nothing
@@ -1932,7 +1932,7 @@ Public Class Mirror
                                                 mDir = reflection.RetrieveSourceDirectory(dirinfo.FullName)
                                             Else
                                                 mDir = New MirrorDirInfo
-                                                mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                 mDir.srcDirPath = dirinfo.FullName
                                             End If
 
@@ -1944,7 +1944,7 @@ Public Class Mirror
                                             Catch eUnath As UnauthorizedAccessException
                                             End Try
 
-                                            If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                            If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                             Try
                                                 Dim dirFiles As ArrayList = GetDirectoryFiles(dirinfo)
@@ -1953,13 +1953,13 @@ Public Class Mirror
                                                     Try
                                                         frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                         If tempFile.Exists Then
-                                                            tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                            tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                             ' add the new file info to the mirror
-                                                            If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                                mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                            If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                                mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                             End If
-                                                            reflection.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                         Else
                                                             reflection.AddItemNotCopied(tempFile.FullName)
                                                         End If
@@ -2005,19 +2005,19 @@ Public Class Mirror
                                     ' Files listed on their own drop the drive colon.
                                     ' "C:\Home\a.txt" therefore lands in "<reflection>\C\Home\",
                                     ' the same folder the directory branch builds for "C:\Home".
-                                    Dim locstr2 As String = tempFile.DirectoryName
-                                    locstr2 = locstr2.Replace(":", "")
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
-                                    Dim locstr1 As String = reflDirPath & locstr2
+                                    Dim srcDirNoColon As String = tempFile.DirectoryName
+                                    srcDirNoColon = srcDirNoColon.Replace(":", "")
+                                    If Not srcDirNoColon.EndsWith("\"c) Then srcDirNoColon = srcDirNoColon & "\"
+                                    Dim newDirDest As String = reflDirPath & srcDirNoColon
 
-                                    If Me.CreateNewDirectory(locstr1) Then
+                                    If Me.CreateNewDirectory(newDirDest) Then
 
                                         Dim mDir As MirrorDirInfo = Nothing
                                         If reflection.DoesContainSourceDirectory(tempFile.DirectoryName) Then
                                             mDir = reflection.RetrieveSourceDirectory(tempFile.DirectoryName)
                                         Else
                                             mDir = New MirrorDirInfo
-                                            mDir.info = New System.IO.DirectoryInfo(locstr1)
+                                            mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                             mDir.srcDirPath = tempFile.DirectoryName
                                         End If
 
@@ -2029,17 +2029,17 @@ Public Class Mirror
                                         Catch eUnath As UnauthorizedAccessException
                                         End Try
 
-                                        If Not locstr1.EndsWith("\"c) Then locstr1 = locstr1 & "\"
+                                        If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                         Try
-                                            tempFile.CopyTo(locstr1 & tempFile.Name, True)
+                                            tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                             ' add the file to the mirror dirinfo
-                                            If Not mDir.files.ContainsKey(locstr1 & tempFile.Name) Then
-                                                mDir.files.Add(locstr1 & tempFile.Name, New System.IO.FileInfo(locstr1 & tempFile.Name))
+                                            If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                             End If
                                             ' add the new file info to the mirror
-                                            reflection.AddFile(New System.IO.FileInfo(locstr1 & tempFile.Name))
+                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
                                         Catch ePath As PathTooLongException
                                             reflection.AddItemNotCopied(tempFile.FullName)
                                         Catch eIO As IOException
@@ -2061,15 +2061,15 @@ Public Class Mirror
                                             Dim parentoffset As String = tempFile.DirectoryName.Replace(rootDir.FullName, "")
                                             Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                             ' this will include the whole directory
-                                            Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                            If Me.CreateNewDirectory(locstr2) Then
+                                            Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                            If Me.CreateNewDirectory(newDirDest) Then
 
                                                 Dim mDir As MirrorDirInfo = Nothing
                                                 If reflection.DoesContainSourceDirectory(tempFile.DirectoryName) Then
                                                     mDir = reflection.RetrieveSourceDirectory(tempFile.DirectoryName)
                                                 Else
                                                     mDir = New MirrorDirInfo
-                                                    mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                    mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                     mDir.srcDirPath = tempFile.DirectoryName
                                                 End If
 
@@ -2081,19 +2081,19 @@ Public Class Mirror
                                                 Catch eUnath As UnauthorizedAccessException
                                                 End Try
 
-                                                If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                                If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                                 Try
                                                     frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If tempFile.Exists Then
-                                                        tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                        tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                         ' add the file to the mirror dirinfo
-                                                        If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                            mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                        If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                            mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                         End If
                                                         ' add the new file info to the mirror
-                                                        reflection.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                        reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
 
                                                     Else
                                                         reflection.AddItemNotCopied(tempFile.FullName)
@@ -2434,19 +2434,19 @@ Public Class Mirror
                                 ' file exists create a directory for it in the dest folder
                                 If ReflectOriginalFS Then
 
-                                    Dim locstr2 As String = incFile.DirectoryName
-                                    locstr2 = locstr2.Replace(":", "")
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
-                                    Dim locstr1 As String = reflDirPath & locstr2
+                                    Dim srcDirNoColon As String = incFile.DirectoryName
+                                    srcDirNoColon = srcDirNoColon.Replace(":", "")
+                                    If Not srcDirNoColon.EndsWith("\"c) Then srcDirNoColon = srcDirNoColon & "\"
+                                    Dim newDirDest As String = reflDirPath & srcDirNoColon
 
-                                    If Me.CreateNewDirectory(locstr1) Then
+                                    If Me.CreateNewDirectory(newDirDest) Then
 
                                         Dim mDir As MirrorDirInfo = Nothing
                                         If reflection.DoesContainSourceDirectory(incFile.DirectoryName) Then
                                             mDir = reflection.RetrieveSourceDirectory(incFile.DirectoryName)
                                         Else
                                             mDir = New MirrorDirInfo
-                                            mDir.info = New System.IO.DirectoryInfo(locstr1)
+                                            mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                             mDir.srcDirPath = incFile.DirectoryName
                                         End If
 
@@ -2458,17 +2458,17 @@ Public Class Mirror
                                         Catch eUnath As UnauthorizedAccessException
                                         End Try
 
-                                        If Not locstr1.EndsWith("\"c) Then locstr1 = locstr1 & "\"
+                                        If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                         Try
-                                            incFile.CopyTo(locstr1 & incFile.Name, True)
+                                            incFile.CopyTo(newDirDest & incFile.Name, True)
 
                                             ' add the file to the mirror dirinfo
-                                            If Not mDir.files.ContainsKey(locstr1 & incFile.Name) Then
-                                                mDir.files.Add(locstr1 & incFile.Name, New System.IO.FileInfo(locstr1 & incFile.Name))
+                                            If Not mDir.files.ContainsKey(newDirDest & incFile.Name) Then
+                                                mDir.files.Add(newDirDest & incFile.Name, New System.IO.FileInfo(newDirDest & incFile.Name))
                                             End If
                                             ' add the new file info to the mirror
-                                            reflection.AddFile(New System.IO.FileInfo(locstr1 & incFile.Name))
+                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & incFile.Name))
                                         Catch ePath As PathTooLongException
                                             reflection.AddItemNotCopied(incFile.FullName)
                                         Catch eIO As IOException
@@ -2488,15 +2488,15 @@ Public Class Mirror
                                             Dim parentoffset As String = incFile.DirectoryName.Replace(rootDir.FullName, "")
                                             Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                             ' this will include the whole directory
-                                            Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                            If Me.CreateNewDirectory(locstr2) Then
+                                            Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                            If Me.CreateNewDirectory(newDirDest) Then
 
                                                 Dim mDir As MirrorDirInfo = Nothing
                                                 If reflection.DoesContainSourceDirectory(incFile.DirectoryName) Then
                                                     mDir = reflection.RetrieveSourceDirectory(incFile.DirectoryName)
                                                 Else
                                                     mDir = New MirrorDirInfo
-                                                    mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                    mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                     mDir.srcDirPath = incFile.DirectoryName
                                                 End If
 
@@ -2508,19 +2508,19 @@ Public Class Mirror
                                                 Catch eUnath As UnauthorizedAccessException
                                                 End Try
 
-                                                If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                                If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                                 Try
                                                     frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If incFile.Exists Then
-                                                        incFile.CopyTo(locstr2 & incFile.Name, True)
+                                                        incFile.CopyTo(newDirDest & incFile.Name, True)
 
                                                         ' add the file to the mirror dirinfo
-                                                        If Not mDir.files.ContainsKey(locstr2 & incFile.Name) Then
-                                                            mDir.files.Add(locstr2 & incFile.Name, New System.IO.FileInfo(locstr2 & incFile.Name))
+                                                        If Not mDir.files.ContainsKey(newDirDest & incFile.Name) Then
+                                                            mDir.files.Add(newDirDest & incFile.Name, New System.IO.FileInfo(newDirDest & incFile.Name))
                                                         End If
                                                         ' add the new file info to the mirror
-                                                        reflection.AddFile(New System.IO.FileInfo(locstr2 & incFile.Name))
+                                                        reflection.AddFile(New System.IO.FileInfo(newDirDest & incFile.Name))
 
                                                     Else
                                                         reflection.AddItemNotCopied(incFile.FullName)
@@ -2706,12 +2706,12 @@ Public Class Mirror
 
                     If ReflectOriginalFS Then
 
-                        Dim locstrs() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                        Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
-                        Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                        If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
-                        If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
-                        Dim newDirDest As String = finalDestPath & locstr1 & locstr2
+                        Dim pathParts() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
+                        Dim driveFolder As String = If(pathParts.Length > 1, pathParts(0), "")
+                        Dim pathBelowDrive As String = pathParts(pathParts.Length - 1)
+                        If driveFolder <> "" AndAlso Not driveFolder.EndsWith("\"c) Then driveFolder &= "\"c
+                        If pathBelowDrive.StartsWith("\"c) Then pathBelowDrive = pathBelowDrive.TrimStart("\"c)
+                        Dim newDirDest As String = finalDestPath & driveFolder & pathBelowDrive
 
                         If Me.CreateNewDirectory(newDirDest) Then
 
@@ -2791,8 +2791,8 @@ Public Class Mirror
                                 Dim parentoffset As String = dirInfo.FullName.Replace(rootDir.FullName, "")
                                 Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                 ' this will include the whole directory
-                                Dim locstr2 As String = finalDestPath & relativeDirName & parentoffset
-                                If Me.CreateNewDirectory(locstr2) Then
+                                Dim newDirDest As String = finalDestPath & relativeDirName & parentoffset
+                                If Me.CreateNewDirectory(newDirDest) Then
 
                                     ' new file structure created beging to copy files
                                     Dim mDir As MirrorDirInfo = Nothing
@@ -2800,7 +2800,7 @@ Public Class Mirror
                                         mDir = newReflec.RetrieveSourceDirectory(dirInfo.FullName)
                                     Else
                                         mDir = New MirrorDirInfo
-                                        mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                        mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                         mDir.srcDirPath = dirInfo.FullName
                                     End If
 
@@ -2812,7 +2812,7 @@ Public Class Mirror
                                     Catch eUnath As UnauthorizedAccessException
                                     End Try
 
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                    If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                     Try
 
@@ -2821,13 +2821,13 @@ Public Class Mirror
                                             Try
                                                 frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                 If tempFile.Exists Then
-                                                    tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                    tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                     ' add the new file info to the mirror
-                                                    If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                        mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                    If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                        mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                     End If
-                                                    newReflec.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                    newReflec.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
 
                                                     ' add include file
                                                     If Not filesToInclude Is Nothing Then
