@@ -1056,10 +1056,7 @@ Public Class Mirror
                     While inUse
                         ' Spins while inUse is set. This loop sets inUse around each event, but
                         ' inUse is Public, so other code can hold it as well.
-                        Dim x As Integer
                         ' wait it out
-                        x = 0
-                        x += 1
                     End While
                     ' flag as busy
                     inUse = True
