@@ -1721,7 +1721,7 @@ Public Class Mirror
 
             If Not Me Is Nothing Then
                 If IncludedItems.Count = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1730,7 +1730,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.Length = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1739,7 +1739,7 @@ Public Class Mirror
                 End If
 
                 If Not Directory.Exists(DestinationPath) Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1751,7 +1751,7 @@ Public Class Mirror
                 ' reflection path therefore begins with a drive letter, and CreateNewDirectory's
                 ' "\\" collapsing never meets a leading "\\".
                 If DestinationPath.StartsWith("\") Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2336,7 +2336,7 @@ Public Class Mirror
             If Not Me Is Nothing Then
                 ' The same checks and messages as in StartReflecting.
                 If IncludedItems.Count = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2345,7 +2345,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.Length = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2354,7 +2354,7 @@ Public Class Mirror
                 End If
 
                 If Not Directory.Exists(DestinationPath) Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2363,7 +2363,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.StartsWith("\") Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2904,9 +2904,9 @@ Public Class Mirror
     ''' </summary>
     Public Sub UpdateMyStatusInfo()
         Try
-            If BackupMethod = 0 Then
+            If BackupMethod = BackupMethods.ManuallyBackup Then
                 UpdateMyStatusInfo("Manual")
-            ElseIf BackupMethod = 1 Then
+            ElseIf BackupMethod = BackupMethods.AutoBackup Then
                 If AutoBackupMethod = 0 Then
                     ' by time method
                     If AutoBackupEnable Then UpdateMyStatusInfo("Automatic: Enabled") Else UpdateMyStatusInfo("Automatic: Disabled")
