@@ -2984,8 +2984,8 @@ Public Class Mirror
     Private Sub CompressReflection(ByRef dstDir As DirectoryInfo)
         Try
             If Not newReflection Is Nothing AndAlso Not dstDir Is Nothing AndAlso Not dstDir.Parent Is Nothing Then
-                Dim dirs As DirectoryInfo = dstDir.Parent
-                If dirs.Exists Then
+                Dim parentDir As DirectoryInfo = dstDir.Parent
+                If parentDir.Exists Then
                     UpdateMyStatusInfo("Archiving reflection...")
 
                     Dim ziping As New Zip
@@ -2993,7 +2993,7 @@ Public Class Mirror
 
                     Dim srcPath As String = dstDir.FullName
                     If srcPath.EndsWith("\"c) Or srcPath.EndsWith("/"c) Then srcPath = srcPath.TrimEnd("\"c, "/"c)
-                    Dim zipFileName As String = dirs.FullName & "\" & dstDir.Name & ".zip"
+                    Dim zipFileName As String = parentDir.FullName & "\" & dstDir.Name & ".zip"
 
                     ' zip the directory and it's contents
                     Dim zipped As Boolean = ziping.Zip(zipFileName, srcPath, ZipCompressionLevel)
