@@ -39,13 +39,13 @@ Public Class Mirror
     ' for watching files for change
     <NonSerialized()> Public fileWatchers As Hashtable = Nothing
     ''' <summary>
-    ''' Filled by FileSystemOnChange on watcher threads and drained by FileSystemOnChange2 on
+    ''' Filled by FileSystemOnChange on watcher threads and drained by ProcessEventQueue on
     ''' eventQueueThread, so it is a synchronized queue: a Dequeue racing an Enqueue could give Nothing.
     ''' </summary>
     <NonSerialized()> Public eventQueue As Queue = Queue.Synchronized(New Queue)
     <NonSerialized()> Private eventQueueThread As Threading.Thread = Nothing
     ''' <summary>
-    ''' Set by FileSystemOnChange2 while it applies one event.
+    ''' Set by ProcessEventQueue while it applies one event.
     ''' </summary>
     <NonSerialized()> Public inUse As Boolean = False
 
@@ -726,7 +726,7 @@ Public Class Mirror
             ElseIf AutoBackupMethod = 2 Then
 
                 ' by continual sync
-                eventQueueThread = New System.Threading.Thread(AddressOf Me.FileSystemOnChange2)
+                eventQueueThread = New System.Threading.Thread(AddressOf Me.ProcessEventQueue)
                 ' The thread is created here but not started. StartInitializingForMirrorChanges
                 ' starts it only after the initial sync reflection has been written, so queued
                 ' events are always applied to a complete mirror.
@@ -786,7 +786,7 @@ Public Class Mirror
                                 AddHandler watch.Changed, AddressOf FileSystemOnChange
                                 AddHandler watch.Created, AddressOf FileSystemOnChange
                                 AddHandler watch.Deleted, AddressOf FileSystemOnChange
-                                ' Renames join eventQueue as well; FileSystemOnChange2 hands
+                                ' Renames join eventQueue as well; ProcessEventQueue hands
                                 ' them to FileSystemOnRename.
                                 AddHandler watch.Renamed, AddressOf FileSystemOnChange
 
@@ -1030,7 +1030,7 @@ Public Class Mirror
     ' watches file change events
     Private Sub FileSystemOnChange(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs)
         ' Runs on the watcher's thread. It only enqueues and returns, leaving the work to
-        ' FileSystemOnChange2. An error here drops that one event.
+        ' ProcessEventQueue. An error here drops that one event.
         Try
 
             eventQueue.Enqueue(e)
@@ -1040,7 +1040,7 @@ Public Class Mirror
     End Sub
 
     ' pulls all events from event queue & process changes
-    Private Sub FileSystemOnChange2()
+    Private Sub ProcessEventQueue()
         ' Body of eventQueueThread. Each pass takes one event, in arrival order, and applies it
         ' only to the first reflection whose IsSyncReflection is True; other reflections are never
         ' touched. An exception in a pass drops that event and the loop goes on, so the loop ends
@@ -1415,7 +1415,7 @@ Public Class Mirror
 
     ' watches and responds to a folder rename
     Private Sub FileSystemOnRename(ByVal sender As Object, ByVal e As System.IO.RenamedEventArgs)
-        ' Called by FileSystemOnChange2 on eventQueueThread for a queued rename, under its inUse
+        ' Called by ProcessEventQueue on eventQueueThread for a queued rename, under its inUse
         ' flag. Matching uses OldFullPath because IncludedItems still holds the old name.
         ' thePath is the new name, rebuilt with on-disk casing.
         Try
