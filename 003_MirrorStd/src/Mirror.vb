@@ -1771,21 +1771,21 @@ Public Class Mirror
                 Dim reflDirPath As String = DestinationPath & "\" & Name
                 ' The base name is DestinationPath\Name. A DestinationPath ending in "\" yields
                 ' "\\", which CreateNewDirectory collapses.
-                Dim tempFileName As String = ""
+                Dim numberedDirPath As String = ""
                 ' need to create a new file name for the reflection
 
                 If NamingMethod = 0 Then
                     ' just add a number
-                    tempFileName = reflDirPath & " (" & NumberCount.ToString & ")"
+                    numberedDirPath = reflDirPath & " (" & NumberCount.ToString & ")"
                     ' With Name "Docs", DestinationPath "E:\Backup" and NumberCount 3, the folder
                     ' is "E:\Backup\Docs (3)". If that folder exists, 4, 5 and so on are tried.
                     ' NumberCount ends one past the number used, and ReflectionCompleted later
                     ' passes the mirror to SaveMirror.
-                    While System.IO.Directory.Exists(tempFileName) ' folder exists
+                    While System.IO.Directory.Exists(numberedDirPath) ' folder exists
                         NumberCount += 1
-                        tempFileName = reflDirPath & " (" & NumberCount.ToString & ")"
+                        numberedDirPath = reflDirPath & " (" & NumberCount.ToString & ")"
                     End While
-                    reflDirPath = tempFileName
+                    reflDirPath = numberedDirPath
                     NumberCount += 1
                 ElseIf NamingMethod = 1 Then
                     ' date & time
