@@ -39,13 +39,13 @@ Public Class Mirror
     ' for watching files for change
     <NonSerialized()> Public fileWatchers As Hashtable = Nothing
     ''' <summary>
-    ''' Filled by FileSystemOnChange on watcher threads and drained by FileSystemOnChange2 on
+    ''' Filled by FileSystemOnChange on watcher threads and drained by ProcessEventQueue on
     ''' eventQueueThread, so it is a synchronized queue: a Dequeue racing an Enqueue could give Nothing.
     ''' </summary>
     <NonSerialized()> Public eventQueue As Queue = Queue.Synchronized(New Queue)
     <NonSerialized()> Private eventQueueThread As Threading.Thread = Nothing
     ''' <summary>
-    ''' Set by FileSystemOnChange2 while it applies one event.
+    ''' Set by ProcessEventQueue while it applies one event.
     ''' </summary>
     <NonSerialized()> Public inUse As Boolean = False
 
@@ -726,7 +726,7 @@ Public Class Mirror
             ElseIf AutoBackupMethod = 2 Then
 
                 ' by continual sync
-                eventQueueThread = New System.Threading.Thread(AddressOf Me.FileSystemOnChange2)
+                eventQueueThread = New System.Threading.Thread(AddressOf Me.ProcessEventQueue)
                 ' The thread is created here but not started. StartInitializingForMirrorChanges
                 ' starts it only after the initial sync reflection has been written, so queued
                 ' events are always applied to a complete mirror.
@@ -786,7 +786,7 @@ Public Class Mirror
                                 AddHandler watch.Changed, AddressOf FileSystemOnChange
                                 AddHandler watch.Created, AddressOf FileSystemOnChange
                                 AddHandler watch.Deleted, AddressOf FileSystemOnChange
-                                ' Renames join eventQueue as well; FileSystemOnChange2 hands
+                                ' Renames join eventQueue as well; ProcessEventQueue hands
                                 ' them to FileSystemOnRename.
                                 AddHandler watch.Renamed, AddressOf FileSystemOnChange
 
@@ -1030,7 +1030,7 @@ Public Class Mirror
     ' watches file change events
     Private Sub FileSystemOnChange(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs)
         ' Runs on the watcher's thread. It only enqueues and returns, leaving the work to
-        ' FileSystemOnChange2. An error here drops that one event.
+        ' ProcessEventQueue. An error here drops that one event.
         Try
 
             eventQueue.Enqueue(e)
@@ -1040,7 +1040,7 @@ Public Class Mirror
     End Sub
 
     ' pulls all events from event queue & process changes
-    Private Sub FileSystemOnChange2()
+    Private Sub ProcessEventQueue()
         ' Body of eventQueueThread. Each pass takes one event, in arrival order, and applies it
         ' only to the first reflection whose IsSyncReflection is True; other reflections are never
         ' touched. An exception in a pass drops that event and the loop goes on, so the loop ends
@@ -1056,10 +1056,7 @@ Public Class Mirror
                     While inUse
                         ' Spins while inUse is set. This loop sets inUse around each event, but
                         ' inUse is Public, so other code can hold it as well.
-                        Dim x As Integer
                         ' wait it out
-                        x = 0
-                        x += 1
                     End While
                     ' flag as busy
                     inUse = True
@@ -1418,7 +1415,7 @@ Public Class Mirror
 
     ' watches and responds to a folder rename
     Private Sub FileSystemOnRename(ByVal sender As Object, ByVal e As System.IO.RenamedEventArgs)
-        ' Called by FileSystemOnChange2 on eventQueueThread for a queued rename, under its inUse
+        ' Called by ProcessEventQueue on eventQueueThread for a queued rename, under its inUse
         ' flag. Matching uses OldFullPath because IncludedItems still holds the old name.
         ' thePath is the new name, rebuilt with on-disk casing.
         Try
@@ -1614,22 +1611,22 @@ Public Class Mirror
     Private Function GetCorrectPath(ByVal thePath As String) As String
         Try
 
-            Dim msg As String = ""
+            Dim correctPath As String = ""
 
             If (File.GetAttributes(thePath) And FileAttributes.Directory) = FileAttributes.Directory Then
-                Dim emp As New DirectoryInfo(thePath)
-                While Not emp.Parent Is Nothing
-                    For Each d As DirectoryInfo In emp.Parent.GetDirectories()
-                        If StrComp(d.FullName.ToLower, emp.FullName.ToLower) = 0 Then
-                            msg = d.Name & Path.DirectorySeparatorChar & msg
+                Dim currentDir As New DirectoryInfo(thePath)
+                While Not currentDir.Parent Is Nothing
+                    For Each d As DirectoryInfo In currentDir.Parent.GetDirectories()
+                        If StrComp(d.FullName.ToLower, currentDir.FullName.ToLower) = 0 Then
+                            correctPath = d.Name & Path.DirectorySeparatorChar & correctPath
                             Exit For
                         End If
                     Next
-                    emp = emp.Parent
+                    currentDir = currentDir.Parent
                 End While
-                msg = emp.Name & msg
+                correctPath = currentDir.Name & correctPath
             End If
-            Return msg
+            Return correctPath
 
         Catch ePath As PathTooLongException
         Catch eIO As IOException
@@ -1724,7 +1721,7 @@ Public Class Mirror
 
             If Not Me Is Nothing Then
                 If IncludedItems.Count = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1733,7 +1730,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.Length = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1742,7 +1739,7 @@ Public Class Mirror
                 End If
 
                 If Not Directory.Exists(DestinationPath) Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1754,7 +1751,7 @@ Public Class Mirror
                 ' reflection path therefore begins with a drive letter, and CreateNewDirectory's
                 ' "\\" collapsing never meets a leading "\\".
                 If DestinationPath.StartsWith("\") Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -1774,21 +1771,21 @@ Public Class Mirror
                 Dim reflDirPath As String = DestinationPath & "\" & Name
                 ' The base name is DestinationPath\Name. A DestinationPath ending in "\" yields
                 ' "\\", which CreateNewDirectory collapses.
-                Dim tempFileName As String = ""
+                Dim numberedDirPath As String = ""
                 ' need to create a new file name for the reflection
 
                 If NamingMethod = 0 Then
                     ' just add a number
-                    tempFileName = reflDirPath & " (" & NumberCount.ToString & ")"
+                    numberedDirPath = reflDirPath & " (" & NumberCount.ToString & ")"
                     ' With Name "Docs", DestinationPath "E:\Backup" and NumberCount 3, the folder
                     ' is "E:\Backup\Docs (3)". If that folder exists, 4, 5 and so on are tried.
                     ' NumberCount ends one past the number used, and ReflectionCompleted later
                     ' passes the mirror to SaveMirror.
-                    While System.IO.Directory.Exists(tempFileName) ' folder exists
+                    While System.IO.Directory.Exists(numberedDirPath) ' folder exists
                         NumberCount += 1
-                        tempFileName = reflDirPath & " (" & NumberCount.ToString & ")"
+                        numberedDirPath = reflDirPath & " (" & NumberCount.ToString & ")"
                     End While
-                    reflDirPath = tempFileName
+                    reflDirPath = numberedDirPath
                     NumberCount += 1
                 ElseIf NamingMethod = 1 Then
                     ' date & time
@@ -1832,12 +1829,12 @@ Public Class Mirror
                                 ' Example: "C:\Home\Docs" splits into "C" and "\Home\Docs", giving
                                 ' "<reflection>\C\Home\Docs". A path with no colon is on the
                                 ' root drive: "/tmp/src" gives "<reflection>/tmp/src".
-                                Dim locstrs() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                                Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
-                                Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                                If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
-                                If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
-                                Dim newDirDest As String = reflDirPath & locstr1 & locstr2
+                                Dim pathParts() As String = dirinfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
+                                Dim driveFolder As String = If(pathParts.Length > 1, pathParts(0), "")
+                                Dim pathBelowDrive As String = pathParts(pathParts.Length - 1)
+                                If driveFolder <> "" AndAlso Not driveFolder.EndsWith("\"c) Then driveFolder &= "\"c
+                                If pathBelowDrive.StartsWith("\"c) Then pathBelowDrive = pathBelowDrive.TrimStart("\"c)
+                                Dim newDirDest As String = reflDirPath & driveFolder & pathBelowDrive
 
                                 If Me.CreateNewDirectory(newDirDest) Then
 
@@ -1923,8 +1920,8 @@ Public Class Mirror
                                         Dim parentoffset As String = dirinfo.FullName.Replace(rootDir.FullName, "")
                                         Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                         ' this will include the whole directory
-                                        Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                        If Me.CreateNewDirectory(locstr2) Then
+                                        Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                        If Me.CreateNewDirectory(newDirDest) Then
 
                                             ' new file structure created beging to copy files
                                             Dim mDir As MirrorDirInfo = Nothing
@@ -1932,7 +1929,7 @@ Public Class Mirror
                                                 mDir = reflection.RetrieveSourceDirectory(dirinfo.FullName)
                                             Else
                                                 mDir = New MirrorDirInfo
-                                                mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                 mDir.srcDirPath = dirinfo.FullName
                                             End If
 
@@ -1944,7 +1941,7 @@ Public Class Mirror
                                             Catch eUnath As UnauthorizedAccessException
                                             End Try
 
-                                            If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                            If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                             Try
                                                 Dim dirFiles As ArrayList = GetDirectoryFiles(dirinfo)
@@ -1953,13 +1950,13 @@ Public Class Mirror
                                                     Try
                                                         frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                         If tempFile.Exists Then
-                                                            tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                            tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                             ' add the new file info to the mirror
-                                                            If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                                mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                            If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                                mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                             End If
-                                                            reflection.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                         Else
                                                             reflection.AddItemNotCopied(tempFile.FullName)
                                                         End If
@@ -2005,19 +2002,19 @@ Public Class Mirror
                                     ' Files listed on their own drop the drive colon.
                                     ' "C:\Home\a.txt" therefore lands in "<reflection>\C\Home\",
                                     ' the same folder the directory branch builds for "C:\Home".
-                                    Dim locstr2 As String = tempFile.DirectoryName
-                                    locstr2 = locstr2.Replace(":", "")
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
-                                    Dim locstr1 As String = reflDirPath & locstr2
+                                    Dim srcDirNoColon As String = tempFile.DirectoryName
+                                    srcDirNoColon = srcDirNoColon.Replace(":", "")
+                                    If Not srcDirNoColon.EndsWith("\"c) Then srcDirNoColon = srcDirNoColon & "\"
+                                    Dim newDirDest As String = reflDirPath & srcDirNoColon
 
-                                    If Me.CreateNewDirectory(locstr1) Then
+                                    If Me.CreateNewDirectory(newDirDest) Then
 
                                         Dim mDir As MirrorDirInfo = Nothing
                                         If reflection.DoesContainSourceDirectory(tempFile.DirectoryName) Then
                                             mDir = reflection.RetrieveSourceDirectory(tempFile.DirectoryName)
                                         Else
                                             mDir = New MirrorDirInfo
-                                            mDir.info = New System.IO.DirectoryInfo(locstr1)
+                                            mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                             mDir.srcDirPath = tempFile.DirectoryName
                                         End If
 
@@ -2029,17 +2026,17 @@ Public Class Mirror
                                         Catch eUnath As UnauthorizedAccessException
                                         End Try
 
-                                        If Not locstr1.EndsWith("\"c) Then locstr1 = locstr1 & "\"
+                                        If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                         Try
-                                            tempFile.CopyTo(locstr1 & tempFile.Name, True)
+                                            tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                             ' add the file to the mirror dirinfo
-                                            If Not mDir.files.ContainsKey(locstr1 & tempFile.Name) Then
-                                                mDir.files.Add(locstr1 & tempFile.Name, New System.IO.FileInfo(locstr1 & tempFile.Name))
+                                            If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                             End If
                                             ' add the new file info to the mirror
-                                            reflection.AddFile(New System.IO.FileInfo(locstr1 & tempFile.Name))
+                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
                                         Catch ePath As PathTooLongException
                                             reflection.AddItemNotCopied(tempFile.FullName)
                                         Catch eIO As IOException
@@ -2061,15 +2058,15 @@ Public Class Mirror
                                             Dim parentoffset As String = tempFile.DirectoryName.Replace(rootDir.FullName, "")
                                             Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                             ' this will include the whole directory
-                                            Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                            If Me.CreateNewDirectory(locstr2) Then
+                                            Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                            If Me.CreateNewDirectory(newDirDest) Then
 
                                                 Dim mDir As MirrorDirInfo = Nothing
                                                 If reflection.DoesContainSourceDirectory(tempFile.DirectoryName) Then
                                                     mDir = reflection.RetrieveSourceDirectory(tempFile.DirectoryName)
                                                 Else
                                                     mDir = New MirrorDirInfo
-                                                    mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                    mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                     mDir.srcDirPath = tempFile.DirectoryName
                                                 End If
 
@@ -2081,19 +2078,19 @@ Public Class Mirror
                                                 Catch eUnath As UnauthorizedAccessException
                                                 End Try
 
-                                                If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                                If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                                 Try
                                                     frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If tempFile.Exists Then
-                                                        tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                        tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                         ' add the file to the mirror dirinfo
-                                                        If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                            mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                        If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                            mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                         End If
                                                         ' add the new file info to the mirror
-                                                        reflection.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                        reflection.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
 
                                                     Else
                                                         reflection.AddItemNotCopied(tempFile.FullName)
@@ -2339,7 +2336,7 @@ Public Class Mirror
             If Not Me Is Nothing Then
                 ' The same checks and messages as in StartReflecting.
                 If IncludedItems.Count = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No files or folders to mirror are selected." & vbNewLine & "Make your selection in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2348,7 +2345,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.Length = 0 Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("No destination folder for reflections is selected." & vbNewLine & "Select a destination folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2357,7 +2354,7 @@ Public Class Mirror
                 End If
 
                 If Not Directory.Exists(DestinationPath) Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections does not exist." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2366,7 +2363,7 @@ Public Class Mirror
                 End If
 
                 If DestinationPath.StartsWith("\") Then
-                    If BackupMethod = 0 Then
+                    If BackupMethod = BackupMethods.ManuallyBackup Then
                         ShowNote("The destination folder for reflections is not valid." & vbNewLine & "Select a valid folder in the mirror's settings dialog.")
                     End If
                     frm.StopTaskBarAnimation()
@@ -2434,19 +2431,19 @@ Public Class Mirror
                                 ' file exists create a directory for it in the dest folder
                                 If ReflectOriginalFS Then
 
-                                    Dim locstr2 As String = incFile.DirectoryName
-                                    locstr2 = locstr2.Replace(":", "")
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
-                                    Dim locstr1 As String = reflDirPath & locstr2
+                                    Dim srcDirNoColon As String = incFile.DirectoryName
+                                    srcDirNoColon = srcDirNoColon.Replace(":", "")
+                                    If Not srcDirNoColon.EndsWith("\"c) Then srcDirNoColon = srcDirNoColon & "\"
+                                    Dim newDirDest As String = reflDirPath & srcDirNoColon
 
-                                    If Me.CreateNewDirectory(locstr1) Then
+                                    If Me.CreateNewDirectory(newDirDest) Then
 
                                         Dim mDir As MirrorDirInfo = Nothing
                                         If reflection.DoesContainSourceDirectory(incFile.DirectoryName) Then
                                             mDir = reflection.RetrieveSourceDirectory(incFile.DirectoryName)
                                         Else
                                             mDir = New MirrorDirInfo
-                                            mDir.info = New System.IO.DirectoryInfo(locstr1)
+                                            mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                             mDir.srcDirPath = incFile.DirectoryName
                                         End If
 
@@ -2458,17 +2455,17 @@ Public Class Mirror
                                         Catch eUnath As UnauthorizedAccessException
                                         End Try
 
-                                        If Not locstr1.EndsWith("\"c) Then locstr1 = locstr1 & "\"
+                                        If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                         Try
-                                            incFile.CopyTo(locstr1 & incFile.Name, True)
+                                            incFile.CopyTo(newDirDest & incFile.Name, True)
 
                                             ' add the file to the mirror dirinfo
-                                            If Not mDir.files.ContainsKey(locstr1 & incFile.Name) Then
-                                                mDir.files.Add(locstr1 & incFile.Name, New System.IO.FileInfo(locstr1 & incFile.Name))
+                                            If Not mDir.files.ContainsKey(newDirDest & incFile.Name) Then
+                                                mDir.files.Add(newDirDest & incFile.Name, New System.IO.FileInfo(newDirDest & incFile.Name))
                                             End If
                                             ' add the new file info to the mirror
-                                            reflection.AddFile(New System.IO.FileInfo(locstr1 & incFile.Name))
+                                            reflection.AddFile(New System.IO.FileInfo(newDirDest & incFile.Name))
                                         Catch ePath As PathTooLongException
                                             reflection.AddItemNotCopied(incFile.FullName)
                                         Catch eIO As IOException
@@ -2488,15 +2485,15 @@ Public Class Mirror
                                             Dim parentoffset As String = incFile.DirectoryName.Replace(rootDir.FullName, "")
                                             Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                             ' this will include the whole directory
-                                            Dim locstr2 As String = reflDirPath & relativeDirName & parentoffset
-                                            If Me.CreateNewDirectory(locstr2) Then
+                                            Dim newDirDest As String = reflDirPath & relativeDirName & parentoffset
+                                            If Me.CreateNewDirectory(newDirDest) Then
 
                                                 Dim mDir As MirrorDirInfo = Nothing
                                                 If reflection.DoesContainSourceDirectory(incFile.DirectoryName) Then
                                                     mDir = reflection.RetrieveSourceDirectory(incFile.DirectoryName)
                                                 Else
                                                     mDir = New MirrorDirInfo
-                                                    mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                                    mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                                     mDir.srcDirPath = incFile.DirectoryName
                                                 End If
 
@@ -2508,19 +2505,19 @@ Public Class Mirror
                                                 Catch eUnath As UnauthorizedAccessException
                                                 End Try
 
-                                                If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                                If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                                 Try
                                                     frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                     If incFile.Exists Then
-                                                        incFile.CopyTo(locstr2 & incFile.Name, True)
+                                                        incFile.CopyTo(newDirDest & incFile.Name, True)
 
                                                         ' add the file to the mirror dirinfo
-                                                        If Not mDir.files.ContainsKey(locstr2 & incFile.Name) Then
-                                                            mDir.files.Add(locstr2 & incFile.Name, New System.IO.FileInfo(locstr2 & incFile.Name))
+                                                        If Not mDir.files.ContainsKey(newDirDest & incFile.Name) Then
+                                                            mDir.files.Add(newDirDest & incFile.Name, New System.IO.FileInfo(newDirDest & incFile.Name))
                                                         End If
                                                         ' add the new file info to the mirror
-                                                        reflection.AddFile(New System.IO.FileInfo(locstr2 & incFile.Name))
+                                                        reflection.AddFile(New System.IO.FileInfo(newDirDest & incFile.Name))
 
                                                     Else
                                                         reflection.AddItemNotCopied(incFile.FullName)
@@ -2706,12 +2703,12 @@ Public Class Mirror
 
                     If ReflectOriginalFS Then
 
-                        Dim locstrs() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
-                        Dim locstr1 As String = If(locstrs.Length > 1, locstrs(0), "")
-                        Dim locstr2 As String = locstrs(locstrs.Length - 1)
-                        If locstr1 <> "" AndAlso Not locstr1.EndsWith("\"c) Then locstr1 &= "\"c
-                        If locstr2.StartsWith("\"c) Then locstr2 = locstr2.TrimStart("\"c)
-                        Dim newDirDest As String = finalDestPath & locstr1 & locstr2
+                        Dim pathParts() As String = dirInfo.FullName.Split(":"c) ' seperate off root dir with the C:\ so we get c and \home
+                        Dim driveFolder As String = If(pathParts.Length > 1, pathParts(0), "")
+                        Dim pathBelowDrive As String = pathParts(pathParts.Length - 1)
+                        If driveFolder <> "" AndAlso Not driveFolder.EndsWith("\"c) Then driveFolder &= "\"c
+                        If pathBelowDrive.StartsWith("\"c) Then pathBelowDrive = pathBelowDrive.TrimStart("\"c)
+                        Dim newDirDest As String = finalDestPath & driveFolder & pathBelowDrive
 
                         If Me.CreateNewDirectory(newDirDest) Then
 
@@ -2791,8 +2788,8 @@ Public Class Mirror
                                 Dim parentoffset As String = dirInfo.FullName.Replace(rootDir.FullName, "")
                                 Dim relativeDirName As String = rootDir.Name.Replace(":", "")
                                 ' this will include the whole directory
-                                Dim locstr2 As String = finalDestPath & relativeDirName & parentoffset
-                                If Me.CreateNewDirectory(locstr2) Then
+                                Dim newDirDest As String = finalDestPath & relativeDirName & parentoffset
+                                If Me.CreateNewDirectory(newDirDest) Then
 
                                     ' new file structure created beging to copy files
                                     Dim mDir As MirrorDirInfo = Nothing
@@ -2800,7 +2797,7 @@ Public Class Mirror
                                         mDir = newReflec.RetrieveSourceDirectory(dirInfo.FullName)
                                     Else
                                         mDir = New MirrorDirInfo
-                                        mDir.info = New System.IO.DirectoryInfo(locstr2)
+                                        mDir.info = New System.IO.DirectoryInfo(newDirDest)
                                         mDir.srcDirPath = dirInfo.FullName
                                     End If
 
@@ -2812,7 +2809,7 @@ Public Class Mirror
                                     Catch eUnath As UnauthorizedAccessException
                                     End Try
 
-                                    If Not locstr2.EndsWith("\"c) Then locstr2 = locstr2 & "\"
+                                    If Not newDirDest.EndsWith("\"c) Then newDirDest = newDirDest & "\"
 
                                     Try
 
@@ -2821,13 +2818,13 @@ Public Class Mirror
                                             Try
                                                 frm.Invoke(New EventHandler(AddressOf StepProgressBar))
                                                 If tempFile.Exists Then
-                                                    tempFile.CopyTo(locstr2 & tempFile.Name, True)
+                                                    tempFile.CopyTo(newDirDest & tempFile.Name, True)
 
                                                     ' add the new file info to the mirror
-                                                    If Not mDir.files.ContainsKey(locstr2 & tempFile.Name) Then
-                                                        mDir.files.Add(locstr2 & tempFile.Name, New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                    If Not mDir.files.ContainsKey(newDirDest & tempFile.Name) Then
+                                                        mDir.files.Add(newDirDest & tempFile.Name, New System.IO.FileInfo(newDirDest & tempFile.Name))
                                                     End If
-                                                    newReflec.AddFile(New System.IO.FileInfo(locstr2 & tempFile.Name))
+                                                    newReflec.AddFile(New System.IO.FileInfo(newDirDest & tempFile.Name))
 
                                                     ' add include file
                                                     If Not filesToInclude Is Nothing Then
@@ -2907,9 +2904,9 @@ Public Class Mirror
     ''' </summary>
     Public Sub UpdateMyStatusInfo()
         Try
-            If BackupMethod = 0 Then
+            If BackupMethod = BackupMethods.ManuallyBackup Then
                 UpdateMyStatusInfo("Manual")
-            ElseIf BackupMethod = 1 Then
+            ElseIf BackupMethod = BackupMethods.AutoBackup Then
                 If AutoBackupMethod = 0 Then
                     ' by time method
                     If AutoBackupEnable Then UpdateMyStatusInfo("Automatic: Enabled") Else UpdateMyStatusInfo("Automatic: Disabled")
@@ -2987,8 +2984,8 @@ Public Class Mirror
     Private Sub CompressReflection(ByRef dstDir As DirectoryInfo)
         Try
             If Not newReflection Is Nothing AndAlso Not dstDir Is Nothing AndAlso Not dstDir.Parent Is Nothing Then
-                Dim dirs As DirectoryInfo = dstDir.Parent
-                If dirs.Exists Then
+                Dim parentDir As DirectoryInfo = dstDir.Parent
+                If parentDir.Exists Then
                     UpdateMyStatusInfo("Archiving reflection...")
 
                     Dim ziping As New Zip
@@ -2996,7 +2993,7 @@ Public Class Mirror
 
                     Dim srcPath As String = dstDir.FullName
                     If srcPath.EndsWith("\"c) Or srcPath.EndsWith("/"c) Then srcPath = srcPath.TrimEnd("\"c, "/"c)
-                    Dim zipFileName As String = dirs.FullName & "\" & dstDir.Name & ".zip"
+                    Dim zipFileName As String = parentDir.FullName & "\" & dstDir.Name & ".zip"
 
                     ' zip the directory and it's contents
                     Dim zipped As Boolean = ziping.Zip(zipFileName, srcPath, ZipCompressionLevel)
