@@ -2025,19 +2025,19 @@ Imports System.IO
 
 
                                 'default archive path and name: <reflectionParendDir>\<reflectionFolderName>.zip
-                                Dim Tempzipper As String = reflectionParentDirInfo.FullName + "\" + reflectionDirectory.Name + ".zip"
+                                Dim zipFilePath As String = reflectionParentDirInfo.FullName + "\" + reflectionDirectory.Name + ".zip"
 
                                 'maybe zip file already exists (if user changed archive settings)
                                 'in such case delete old zip file
                                 Try
-                                    If File.Exists(Tempzipper) Then File.Delete(Tempzipper)
+                                    If File.Exists(zipFilePath) Then File.Delete(zipFilePath)
                                 Catch ex As Exception
 
                                 End Try
 
                                 ' With BackupLocation "E:\Backups\Refl1", the archive is
                                 ' "E:\Backups\Refl1.zip".
-                                Dim zipped As Boolean = zip.Zip(Tempzipper, _
+                                Dim zipped As Boolean = zip.Zip(zipFilePath, _
                                                                 srcDirToBeZipped, _
                                                                 Me.myMirror.ZipCompressionLevel)
                                 If zipped Then
@@ -2045,7 +2045,7 @@ Imports System.IO
                                     ' The archive path and flag are recorded first, and the folder
                                     ' is deleted only after a successful zip, so a failed zip
                                     ' leaves the reflection folder in place.
-                                    ArchiveFileName = Tempzipper
+                                    ArchiveFileName = zipFilePath
                                     Archived = True
 
                                     Try
@@ -2062,7 +2062,7 @@ Imports System.IO
                                     End Try
 
                                 Else
-                                    gofer.HandleError("The reflection could not be archived to " + Tempzipper)
+                                    gofer.HandleError("The reflection could not be archived to " + zipFilePath)
                                 End If
 
 
