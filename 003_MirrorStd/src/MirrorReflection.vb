@@ -1116,8 +1116,8 @@ Imports System.IO
                     Dim allDrives As ArrayList = GetAllDrives()
                     Dim driveStr As String
 
-                    Dim maxSrcDriveLen As Integer
-                    Dim maxDestDriveLen As Integer
+                    Dim driveSegmentCount As Integer
+                    Dim dirSegmentCount As Integer
 
                     Dim newSrcDirPath As String
                     For Each driveStr In allDrives
@@ -1132,12 +1132,12 @@ Imports System.IO
                                 ' Both variables hold segment counts, not character lengths. With
                                 ' driveStr "D:" (1 segment) and "D:\Data\Work" (3 segments), the
                                 ' drive-relative part "Data\Work" is kept below.
-                                maxSrcDriveLen = driveStr.Split(Path.DirectorySeparatorChar).Length
-                                maxDestDriveLen = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                                driveSegmentCount = driveStr.Split(Path.DirectorySeparatorChar).Length
+                                dirSegmentCount = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                                 newSrcDirPath = dir.srcDirPath
 
-                                If maxDestDriveLen > maxSrcDriveLen Then
+                                If dirSegmentCount > driveSegmentCount Then
 
                                     Dim driveSplit() As String = dir.srcDirPath.Split(CChar(":"))
                                     If Not driveSplit Is Nothing Then
