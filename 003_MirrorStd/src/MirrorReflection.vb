@@ -348,10 +348,10 @@ Imports System.IO
             ' smallest segment count among matching directories that are not yet excluded, and the
             ' second adds every such directory with exactly that count. The loop runs
             ' Directories.Count times, so matches come out shallowest first. Once all are
-            ' gathered, shallowestPath stays at Integer.MaxValue and later passes add nothing.
+            ' gathered, shallowestDepth stays at Integer.MaxValue and later passes add nothing.
             For i As Integer = 0 To Directories.Count - 1
 
-                Dim shallowestPath As Integer = Integer.MaxValue
+                Dim shallowestDepth As Integer = Integer.MaxValue
 
                 'get all directories that start with startsWithPath 
                 '------------------------------------------------
@@ -380,10 +380,10 @@ Imports System.IO
                             ' Depth is the number of backslash-separated segments. "D:\Data" gives
                             ' 2 and "D:\Data\Bin" gives 3. A trailing backslash adds one empty
                             ' segment, so "D:\" also gives 2.
-                            Dim count As Integer = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                            Dim depth As Integer = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
-                            If count <= shallowestPath Then
-                                shallowestPath = count
+                            If depth <= shallowestDepth Then
+                                shallowestDepth = depth
                             End If
                         End If
 
@@ -409,9 +409,9 @@ Imports System.IO
 
 
                         If Not parentExist Then
-                            Dim count2 As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                            Dim depth As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
-                            If count2 = shallowestPath Then
+                            If depth = shallowestDepth Then
                                 items.Add(dir2)
                             End If
                         End If
