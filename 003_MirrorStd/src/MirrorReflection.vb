@@ -471,18 +471,18 @@ Imports System.IO
                 ' lower case.
                 If dirPath.StartsWith(parentPath) Then
 
-                    Dim parentSplitLength() As String = parentPath.Split(Path.DirectorySeparatorChar)
+                    Dim parentPathSplit() As String = parentPath.Split(Path.DirectorySeparatorChar)
                     Dim dirPathSplit() As String = dirPath.Split(Path.DirectorySeparatorChar)
 
                     ' Example: parentPath "D:\Dev\" splits into 3 segments, the last one empty,
                     ' while "D:\Dev\OTHER\Download\" splits into 5, so index 2 gives "OTHER". A
                     ' stored path equal to parentPath has the same count and adds nothing.
-                    If dirPathSplit.Length > parentSplitLength.Length Then
+                    If dirPathSplit.Length > parentPathSplit.Length Then
                         ' Folder names are returned, not MirrorDirInfo objects. These include
                         ' intermediate folders that have no entry of their own, and duplicates are
                         ' dropped by exact text.
-                        If Not items.Contains(dirPathSplit(parentSplitLength.Length - 1)) Then
-                            items.Add(dirPathSplit(parentSplitLength.Length - 1))
+                        If Not items.Contains(dirPathSplit(parentPathSplit.Length - 1)) Then
+                            items.Add(dirPathSplit(parentPathSplit.Length - 1))
                         End If
                     End If
 
