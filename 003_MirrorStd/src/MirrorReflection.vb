@@ -342,7 +342,7 @@ Imports System.IO
 
         Try
 
-            Dim items As New ArrayList()
+            Dim foundDirs As New ArrayList()
 
             ' Each pass of this loop gathers one depth level. The first inner loop finds the
             ' smallest segment count among matching directories that are not yet excluded, and the
@@ -364,7 +364,7 @@ Imports System.IO
 
                         Dim parentExist As Boolean = False
                         Dim parent As MirrorDirInfo
-                        For Each parent In items
+                        For Each parent In foundDirs
 
                             ' A candidate is excluded when it is an entry already chosen or a
                             ' folder above one; a sibling such as "D:\Data" beside "D:\Data2" is
@@ -399,7 +399,7 @@ Imports System.IO
 
                         Dim parentExist As Boolean = False
                         Dim parent As MirrorDirInfo
-                        For Each parent In items
+                        For Each parent In foundDirs
 
                             If IsSameOrBelow(parent.srcDirPath, dir2.srcDirPath) Then
                                 parentExist = True
@@ -412,7 +412,7 @@ Imports System.IO
                             Dim depth As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                             If depth = shallowestDepth Then
-                                items.Add(dir2)
+                                foundDirs.Add(dir2)
                             End If
                         End If
 
@@ -422,7 +422,7 @@ Imports System.IO
             Next
 
 
-            Return items
+            Return foundDirs
 
         Catch ex As Exception
             gofer.HandleError(ex.ToString)
@@ -459,7 +459,7 @@ Imports System.IO
             ' The trailing backslash on both sides keeps "D:\Dev" from matching "D:\Devices\".
             If Not parentPath.EndsWith(Path.DirectorySeparatorChar) Then parentPath += Path.DirectorySeparatorChar
 
-            Dim items As New ArrayList
+            Dim subDirNames As New ArrayList
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
@@ -481,8 +481,8 @@ Imports System.IO
                         ' Folder names are returned, not MirrorDirInfo objects. These include
                         ' intermediate folders that have no entry of their own, and duplicates are
                         ' dropped by exact text.
-                        If Not items.Contains(dirPathSplit(parentPathSplit.Length - 1)) Then
-                            items.Add(dirPathSplit(parentPathSplit.Length - 1))
+                        If Not subDirNames.Contains(dirPathSplit(parentPathSplit.Length - 1)) Then
+                            subDirNames.Add(dirPathSplit(parentPathSplit.Length - 1))
                         End If
                     End If
 
@@ -490,7 +490,7 @@ Imports System.IO
 
             Next
 
-            Return items
+            Return subDirNames
 
         Catch ex As Exception
             ' After an exception the function returns Nothing.
