@@ -236,9 +236,9 @@ Imports System.IO
             ' trimmed.
             If drive.EndsWith("\") Then drive = drive.TrimEnd(CChar("\"))
 
-            Dim drivename As String = "win32_logicaldisk.deviceid=""" + drive + """"
+            Dim wmiPath As String = "win32_logicaldisk.deviceid=""" + drive + """"
 
-            Dim disk As System.Management.ManagementObject = New System.Management.ManagementObject(drivename)
+            Dim disk As System.Management.ManagementObject = New System.Management.ManagementObject(wmiPath)
 
             Return CInt(disk("DriveType").ToString)
 
