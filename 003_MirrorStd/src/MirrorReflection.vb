@@ -236,9 +236,9 @@ Imports System.IO
             ' trimmed.
             If drive.EndsWith("\") Then drive = drive.TrimEnd(CChar("\"))
 
-            Dim drivename As String = "win32_logicaldisk.deviceid=""" + drive + """"
+            Dim wmiPath As String = "win32_logicaldisk.deviceid=""" + drive + """"
 
-            Dim disk As System.Management.ManagementObject = New System.Management.ManagementObject(drivename)
+            Dim disk As System.Management.ManagementObject = New System.Management.ManagementObject(wmiPath)
 
             Return CInt(disk("DriveType").ToString)
 
@@ -342,16 +342,16 @@ Imports System.IO
 
         Try
 
-            Dim items As New ArrayList()
+            Dim foundDirs As New ArrayList()
 
             ' Each pass of this loop gathers one depth level. The first inner loop finds the
             ' smallest segment count among matching directories that are not yet excluded, and the
             ' second adds every such directory with exactly that count. The loop runs
             ' Directories.Count times, so matches come out shallowest first. Once all are
-            ' gathered, shallowestPath stays at Integer.MaxValue and later passes add nothing.
+            ' gathered, shallowestDepth stays at Integer.MaxValue and later passes add nothing.
             For i As Integer = 0 To Directories.Count - 1
 
-                Dim shallowestPath As Integer = Integer.MaxValue
+                Dim shallowestDepth As Integer = Integer.MaxValue
 
                 'get all directories that start with startsWithPath 
                 '------------------------------------------------
@@ -364,7 +364,7 @@ Imports System.IO
 
                         Dim parentExist As Boolean = False
                         Dim parent As MirrorDirInfo
-                        For Each parent In items
+                        For Each parent In foundDirs
 
                             ' A candidate is excluded when it is an entry already chosen or a
                             ' folder above one; a sibling such as "D:\Data" beside "D:\Data2" is
@@ -380,10 +380,10 @@ Imports System.IO
                             ' Depth is the number of backslash-separated segments. "D:\Data" gives
                             ' 2 and "D:\Data\Bin" gives 3. A trailing backslash adds one empty
                             ' segment, so "D:\" also gives 2.
-                            Dim count As Integer = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                            Dim depth As Integer = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
-                            If count <= shallowestPath Then
-                                shallowestPath = count
+                            If depth <= shallowestDepth Then
+                                shallowestDepth = depth
                             End If
                         End If
 
@@ -399,7 +399,7 @@ Imports System.IO
 
                         Dim parentExist As Boolean = False
                         Dim parent As MirrorDirInfo
-                        For Each parent In items
+                        For Each parent In foundDirs
 
                             If IsSameOrBelow(parent.srcDirPath, dir2.srcDirPath) Then
                                 parentExist = True
@@ -409,10 +409,10 @@ Imports System.IO
 
 
                         If Not parentExist Then
-                            Dim count2 As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                            Dim depth As Integer = dir2.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
-                            If count2 = shallowestPath Then
-                                items.Add(dir2)
+                            If depth = shallowestDepth Then
+                                foundDirs.Add(dir2)
                             End If
                         End If
 
@@ -422,7 +422,7 @@ Imports System.IO
             Next
 
 
-            Return items
+            Return foundDirs
 
         Catch ex As Exception
             gofer.HandleError(ex.ToString)
@@ -459,7 +459,7 @@ Imports System.IO
             ' The trailing backslash on both sides keeps "D:\Dev" from matching "D:\Devices\".
             If Not parentPath.EndsWith(Path.DirectorySeparatorChar) Then parentPath += Path.DirectorySeparatorChar
 
-            Dim items As New ArrayList
+            Dim subDirNames As New ArrayList
 
             Dim dir As MirrorDirInfo
             For Each dir In Directories.Values
@@ -471,18 +471,18 @@ Imports System.IO
                 ' lower case.
                 If dirPath.StartsWith(parentPath) Then
 
-                    Dim parentSplitLength() As String = parentPath.Split(Path.DirectorySeparatorChar)
+                    Dim parentPathSplit() As String = parentPath.Split(Path.DirectorySeparatorChar)
                     Dim dirPathSplit() As String = dirPath.Split(Path.DirectorySeparatorChar)
 
                     ' Example: parentPath "D:\Dev\" splits into 3 segments, the last one empty,
                     ' while "D:\Dev\OTHER\Download\" splits into 5, so index 2 gives "OTHER". A
                     ' stored path equal to parentPath has the same count and adds nothing.
-                    If dirPathSplit.Length > parentSplitLength.Length Then
+                    If dirPathSplit.Length > parentPathSplit.Length Then
                         ' Folder names are returned, not MirrorDirInfo objects. These include
                         ' intermediate folders that have no entry of their own, and duplicates are
                         ' dropped by exact text.
-                        If Not items.Contains(dirPathSplit(parentSplitLength.Length - 1)) Then
-                            items.Add(dirPathSplit(parentSplitLength.Length - 1))
+                        If Not subDirNames.Contains(dirPathSplit(parentPathSplit.Length - 1)) Then
+                            subDirNames.Add(dirPathSplit(parentPathSplit.Length - 1))
                         End If
                     End If
 
@@ -490,7 +490,7 @@ Imports System.IO
 
             Next
 
-            Return items
+            Return subDirNames
 
         Catch ex As Exception
             ' After an exception the function returns Nothing.
@@ -1116,8 +1116,8 @@ Imports System.IO
                     Dim allDrives As ArrayList = GetAllDrives()
                     Dim driveStr As String
 
-                    Dim maxSrcDriveLen As Integer
-                    Dim maxDestDriveLen As Integer
+                    Dim driveSegmentCount As Integer
+                    Dim dirSegmentCount As Integer
 
                     Dim newSrcDirPath As String
                     For Each driveStr In allDrives
@@ -1132,12 +1132,12 @@ Imports System.IO
                                 ' Both variables hold segment counts, not character lengths. With
                                 ' driveStr "D:" (1 segment) and "D:\Data\Work" (3 segments), the
                                 ' drive-relative part "Data\Work" is kept below.
-                                maxSrcDriveLen = driveStr.Split(Path.DirectorySeparatorChar).Length
-                                maxDestDriveLen = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
+                                driveSegmentCount = driveStr.Split(Path.DirectorySeparatorChar).Length
+                                dirSegmentCount = dir.srcDirPath.Split(Path.DirectorySeparatorChar).Length
 
                                 newSrcDirPath = dir.srcDirPath
 
-                                If maxDestDriveLen > maxSrcDriveLen Then
+                                If dirSegmentCount > driveSegmentCount Then
 
                                     Dim driveSplit() As String = dir.srcDirPath.Split(CChar(":"))
                                     If Not driveSplit Is Nothing Then
@@ -2025,19 +2025,19 @@ Imports System.IO
 
 
                                 'default archive path and name: <reflectionParendDir>\<reflectionFolderName>.zip
-                                Dim Tempzipper As String = reflectionParentDirInfo.FullName + "\" + reflectionDirectory.Name + ".zip"
+                                Dim zipFilePath As String = reflectionParentDirInfo.FullName + "\" + reflectionDirectory.Name + ".zip"
 
                                 'maybe zip file already exists (if user changed archive settings)
                                 'in such case delete old zip file
                                 Try
-                                    If File.Exists(Tempzipper) Then File.Delete(Tempzipper)
+                                    If File.Exists(zipFilePath) Then File.Delete(zipFilePath)
                                 Catch ex As Exception
 
                                 End Try
 
                                 ' With BackupLocation "E:\Backups\Refl1", the archive is
                                 ' "E:\Backups\Refl1.zip".
-                                Dim zipped As Boolean = zip.Zip(Tempzipper, _
+                                Dim zipped As Boolean = zip.Zip(zipFilePath, _
                                                                 srcDirToBeZipped, _
                                                                 Me.myMirror.ZipCompressionLevel)
                                 If zipped Then
@@ -2045,7 +2045,7 @@ Imports System.IO
                                     ' The archive path and flag are recorded first, and the folder
                                     ' is deleted only after a successful zip, so a failed zip
                                     ' leaves the reflection folder in place.
-                                    ArchiveFileName = Tempzipper
+                                    ArchiveFileName = zipFilePath
                                     Archived = True
 
                                     Try
@@ -2062,7 +2062,7 @@ Imports System.IO
                                     End Try
 
                                 Else
-                                    gofer.HandleError("The reflection could not be archived to " + Tempzipper)
+                                    gofer.HandleError("The reflection could not be archived to " + zipFilePath)
                                 End If
 
 
