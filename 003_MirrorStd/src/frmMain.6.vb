@@ -25,8 +25,8 @@ Partial Public Class frmMain
                     item.Selected = True
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -79,8 +79,8 @@ Partial Public Class frmMain
             Else
                 Me.CreateANewMirror("")
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -92,8 +92,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profile is select to which the mirror should belong." & Chr(13) & Chr(10) & "Select a profile first before loading the mirror.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -132,8 +132,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profiles exists. Create a profile first to which the mirror should belong.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -195,8 +195,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profiles exists. Create a profile first to which the mirror should belong.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -221,8 +221,8 @@ Partial Public Class frmMain
                     mirrorToEdit = Nothing
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -257,8 +257,8 @@ Partial Public Class frmMain
                 Chr(13) & Chr(10) & "This error might occur if Mirror does not have write permission for the installation directory." & _
                 Chr(13) & Chr(10) & "Please check the permissions for the installation directory or install Mirror to another location." & _
                 Chr(13) & Chr(10) & Chr(13) & Chr(10) & "See the help guide for more information or contact the Mirror support team.", "Mirror Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             ' The stream is closed and the cursor restored on every path, including after an
             ' error has been reported.
@@ -280,8 +280,8 @@ Partial Public Class frmMain
                 SettingsFil = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
                 Me.programSettings = CType(Me.gofer.LoadObjectFromFile(SettingsFil), MainProgramSettings)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             If Not SettingsFil Is Nothing Then SettingsFil.Close()
             Me.Cursor = Cursors.Default
@@ -324,8 +324,8 @@ Partial Public Class frmMain
             profileNode.SelectedImageIndex = 0
             Me.trvMyMirrors.Nodes.Add(profileNode)
 
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             Me.trvMyMirrors.EndUpdate()
         End Try
@@ -374,8 +374,8 @@ Partial Public Class frmMain
             Me.ShowProfileView()
             Me.lblTopHeader.Text = ""
             Me.lstMirrorInfo.Items.Clear()
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -398,8 +398,8 @@ Partial Public Class frmMain
                     If mir.ProfileName = oldName Then mir.ProfileName = newName : Me.mirFileMan.SaveMirror(mir)
                 Next
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -413,8 +413,8 @@ Partial Public Class frmMain
             End If
             Me.CreateNewReflection(mirrorToEdit)
             Me.mirrorToEdit.DisplayGUIElements()
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -430,8 +430,8 @@ Partial Public Class frmMain
 
             Return False
 
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Function
 
@@ -444,8 +444,8 @@ Partial Public Class frmMain
                 Me.stsbMain.Refresh()
                 reflec.RestoreFull()
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             ' The status goes back to "Idle" whether the restore succeeded or failed.
             Me.StatusBarPanelInfo.Text = "Idle"
@@ -468,8 +468,8 @@ Partial Public Class frmMain
         Catch ex1 As PathTooLongException
         Catch ex2 As IOException
         Catch ex3 As UnauthorizedAccessException
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -508,8 +508,8 @@ Partial Public Class frmMain
                     End If
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -548,8 +548,8 @@ Partial Public Class frmMain
                     MessageBox.Show("Mirror 2005 could not find the temporary CD writing area on your system. The CD writing process can not continue.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
