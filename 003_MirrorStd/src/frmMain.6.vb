@@ -227,7 +227,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SaveProgramSettingsToFile()
-        Dim SettingsFil As FileStream = Nothing
+        Dim settingsStream As FileStream = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -241,10 +241,10 @@ Partial Public Class frmMain
 
             ' The settings are written to a new file first, and the old file is replaced only
             ' once that write has succeeded.
-            SettingsFil = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.Write, FileShare.None)
+            settingsStream = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.Write, FileShare.None)
 
-            If Me.gofer.SaveObjectToFile(SettingsFil, programSettings) Then
-                SettingsFil.Close()
+            If Me.gofer.SaveObjectToFile(settingsStream, programSettings) Then
+                settingsStream.Close()
                 If File.Exists(filename) Then File.Delete(filename)
                 File.Move(filename & ".tmp", filename)
             End If
@@ -262,13 +262,13 @@ Partial Public Class frmMain
         Finally
             ' The stream is closed and the cursor restored on every path, including after an
             ' error has been reported.
-            If Not SettingsFil Is Nothing Then SettingsFil.Close()
+            If Not settingsStream Is Nothing Then settingsStream.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
 
     Private Sub LoadProgramSettingsFromFile()
-        Dim SettingsFil As FileStream = Nothing
+        Dim settingsStream As FileStream = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
             Dim filename As String = Me.programSettingsFilename
@@ -277,13 +277,13 @@ Partial Public Class frmMain
             ' and the in-memory settings stay in use.
             If Not File.Exists(filename) Then Me.SaveProgramSettingsToFile()
             If File.Exists(filename) Then
-                SettingsFil = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-                Me.programSettings = CType(Me.gofer.LoadObjectFromFile(SettingsFil), MainProgramSettings)
+                settingsStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Me.programSettings = CType(Me.gofer.LoadObjectFromFile(settingsStream), MainProgramSettings)
             End If
         Catch ex As System.Exception
             gofer.HandleError(ex.ToString)
         Finally
-            If Not SettingsFil Is Nothing Then SettingsFil.Close()
+            If Not settingsStream Is Nothing Then settingsStream.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
