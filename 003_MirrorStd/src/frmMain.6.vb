@@ -460,7 +460,7 @@ Partial Public Class frmMain
             ' rejected.
             SEI.cbSize = Marshal.SizeOf(GetType(SHELLEXECUTEINFO))
             SEI.lpFile = filename
-            SEI.nShow = 5 'SW_SHOW
+            SEI.nShow = SW_SHOW
             ' The "properties" verb is carried out only when SEE_MASK_INVOKEIDLIST is set.
             SEI.fMask = SEE_MASK_INVOKEIDLIST
             SEI.lpVerb = "properties"
