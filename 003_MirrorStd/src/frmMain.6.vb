@@ -177,7 +177,7 @@ Partial Public Class frmMain
                         'Added extra check to solve bug when loading watche based
                         'auto backup mirror after exiting it's settings have been changed
                         'bug caused it's watchers to become null and add system.object exception.
-                        If mir.BackupMethod = 1 Then
+                        If mir.BackupMethod = BackupMethods.AutoBackup Then
                             ' Assigning AutoBackupEnable its own value re-runs its setter with
                             ' the current setting, so the backup machinery is set up again for
                             ' the loaded mirror; the existing comment above describes the

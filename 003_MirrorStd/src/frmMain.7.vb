@@ -175,9 +175,9 @@ Partial Public Class frmMain
                         lstTask = New ListViewItem(currentMirrorInNode.Name)
                         ' Only 0 (manual) and 1 (automatic) add a method column. Any other value
                         ' adds no column there.
-                        If (currentMirrorInNode.BackupMethod = 0) Then
+                        If (currentMirrorInNode.BackupMethod = BackupMethods.ManuallyBackup) Then
                             lstTask.SubItems.Add("Manual")
-                        ElseIf (currentMirrorInNode.BackupMethod = 1) Then
+                        ElseIf (currentMirrorInNode.BackupMethod = BackupMethods.AutoBackup) Then
                             If currentMirrorInNode.AutoBackupEnable Then
                                 lstTask.SubItems.Add("Automatic : Enabled")
                             Else
