@@ -346,8 +346,8 @@ Partial Public Class frmMain
                 lblSelReflecNrItems.Text = currentSelectedReflection.NumberOfFilesCopied.ToString
                 Dim sizeMeasureStr As String = ""
                 Try
-                    Dim mirSize As Long = gofer.GetCorrectMeasurement(CLng(currentSelectedReflection.Size), sizeMeasureStr)
-                    size = mirSize.ToString & " " & sizeMeasureStr
+                    Dim reflecSize As Long = gofer.GetCorrectMeasurement(CLng(currentSelectedReflection.Size), sizeMeasureStr)
+                    size = reflecSize.ToString & " " & sizeMeasureStr
                     lblSelReflecSize.Text = size
                 Catch ex1 As Exception
                     lblSelReflecSize.Text = currentSelectedReflection.Size.ToString & " Bytes"
