@@ -249,10 +249,10 @@ Partial Public Class frmMain
                 File.Move(filename & ".tmp", filename)
             End If
 
-        Catch ex1 As IOException
-            gofer.HandleError(ex1.ToString)
+        Catch ex As IOException
+            gofer.HandleError(ex.ToString)
         Catch ex As PathTooLongException
-        Catch ex3 As System.UnauthorizedAccessException
+        Catch ex As System.UnauthorizedAccessException
             MessageBox.Show("The program could not save its settings file." & _
                 Chr(13) & Chr(10) & "This error might occur if Mirror does not have write permission for the installation directory." & _
                 Chr(13) & Chr(10) & "Please check the permissions for the installation directory or install Mirror to another location." & _
@@ -465,9 +465,9 @@ Partial Public Class frmMain
             SEI.fMask = SEE_MASK_INVOKEIDLIST
             SEI.lpVerb = "properties"
             ShellExecuteEX(SEI)
-        Catch ex1 As PathTooLongException
-        Catch ex2 As IOException
-        Catch ex3 As UnauthorizedAccessException
+        Catch ex As PathTooLongException
+        Catch ex As IOException
+        Catch ex As UnauthorizedAccessException
         Catch ex As System.Exception
             gofer.HandleError(ex.ToString)
         End Try
