@@ -25,8 +25,8 @@ Partial Public Class frmMain
                     item.Selected = True
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -79,8 +79,8 @@ Partial Public Class frmMain
             Else
                 Me.CreateANewMirror("")
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -92,8 +92,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profile is select to which the mirror should belong." & Chr(13) & Chr(10) & "Select a profile first before loading the mirror.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -132,8 +132,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profiles exists. Create a profile first to which the mirror should belong.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -177,7 +177,7 @@ Partial Public Class frmMain
                         'Added extra check to solve bug when loading watche based
                         'auto backup mirror after exiting it's settings have been changed
                         'bug caused it's watchers to become null and add system.object exception.
-                        If mir.BackupMethod = 1 Then
+                        If mir.BackupMethod = BackupMethods.AutoBackup Then
                             ' Assigning AutoBackupEnable its own value re-runs its setter with
                             ' the current setting, so the backup machinery is set up again for
                             ' the loaded mirror; the existing comment above describes the
@@ -195,8 +195,8 @@ Partial Public Class frmMain
             Else
                 MessageBox.Show("No profiles exists. Create a profile first to which the mirror should belong.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -221,13 +221,13 @@ Partial Public Class frmMain
                     mirrorToEdit = Nothing
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
     Private Sub SaveProgramSettingsToFile()
-        Dim SettingsFil As FileStream = Nothing
+        Dim settingsStream As FileStream = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -241,34 +241,34 @@ Partial Public Class frmMain
 
             ' The settings are written to a new file first, and the old file is replaced only
             ' once that write has succeeded.
-            SettingsFil = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.Write, FileShare.None)
+            settingsStream = New FileStream(filename & ".tmp", FileMode.Create, FileAccess.Write, FileShare.None)
 
-            If Me.gofer.SaveObjectToFile(SettingsFil, programSettings) Then
-                SettingsFil.Close()
+            If Me.gofer.SaveObjectToFile(settingsStream, programSettings) Then
+                settingsStream.Close()
                 If File.Exists(filename) Then File.Delete(filename)
                 File.Move(filename & ".tmp", filename)
             End If
 
-        Catch ex1 As IOException
-            gofer.HandleError(ex1.ToString)
+        Catch ex As IOException
+            gofer.HandleError(ex.ToString)
         Catch ex As PathTooLongException
-        Catch ex3 As System.UnauthorizedAccessException
+        Catch ex As System.UnauthorizedAccessException
             MessageBox.Show("The program could not save its settings file." & _
                 Chr(13) & Chr(10) & "This error might occur if Mirror does not have write permission for the installation directory." & _
                 Chr(13) & Chr(10) & "Please check the permissions for the installation directory or install Mirror to another location." & _
                 Chr(13) & Chr(10) & Chr(13) & Chr(10) & "See the help guide for more information or contact the Mirror support team.", "Mirror Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             ' The stream is closed and the cursor restored on every path, including after an
             ' error has been reported.
-            If Not SettingsFil Is Nothing Then SettingsFil.Close()
+            If Not settingsStream Is Nothing Then settingsStream.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
 
     Private Sub LoadProgramSettingsFromFile()
-        Dim SettingsFil As FileStream = Nothing
+        Dim settingsStream As FileStream = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
             Dim filename As String = Me.programSettingsFilename
@@ -277,13 +277,13 @@ Partial Public Class frmMain
             ' and the in-memory settings stay in use.
             If Not File.Exists(filename) Then Me.SaveProgramSettingsToFile()
             If File.Exists(filename) Then
-                SettingsFil = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-                Me.programSettings = CType(Me.gofer.LoadObjectFromFile(SettingsFil), MainProgramSettings)
+                settingsStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Me.programSettings = CType(Me.gofer.LoadObjectFromFile(settingsStream), MainProgramSettings)
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
-            If Not SettingsFil Is Nothing Then SettingsFil.Close()
+            If Not settingsStream Is Nothing Then settingsStream.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -324,8 +324,8 @@ Partial Public Class frmMain
             profileNode.SelectedImageIndex = 0
             Me.trvMyMirrors.Nodes.Add(profileNode)
 
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             Me.trvMyMirrors.EndUpdate()
         End Try
@@ -374,8 +374,8 @@ Partial Public Class frmMain
             Me.ShowProfileView()
             Me.lblTopHeader.Text = ""
             Me.lstMirrorInfo.Items.Clear()
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -398,8 +398,8 @@ Partial Public Class frmMain
                     If mir.ProfileName = oldName Then mir.ProfileName = newName : Me.mirFileMan.SaveMirror(mir)
                 Next
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -413,8 +413,8 @@ Partial Public Class frmMain
             End If
             Me.CreateNewReflection(mirrorToEdit)
             Me.mirrorToEdit.DisplayGUIElements()
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -430,8 +430,8 @@ Partial Public Class frmMain
 
             Return False
 
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Function
 
@@ -444,8 +444,8 @@ Partial Public Class frmMain
                 Me.stsbMain.Refresh()
                 reflec.RestoreFull()
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         Finally
             ' The status goes back to "Idle" whether the restore succeeded or failed.
             Me.StatusBarPanelInfo.Text = "Idle"
@@ -460,16 +460,16 @@ Partial Public Class frmMain
             ' rejected.
             SEI.cbSize = Marshal.SizeOf(GetType(SHELLEXECUTEINFO))
             SEI.lpFile = filename
-            SEI.nShow = 5 'SW_SHOW
+            SEI.nShow = SW_SHOW
             ' The "properties" verb is carried out only when SEE_MASK_INVOKEIDLIST is set.
             SEI.fMask = SEE_MASK_INVOKEIDLIST
             SEI.lpVerb = "properties"
             ShellExecuteEX(SEI)
-        Catch ex1 As PathTooLongException
-        Catch ex2 As IOException
-        Catch ex3 As UnauthorizedAccessException
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As PathTooLongException
+        Catch ex As IOException
+        Catch ex As UnauthorizedAccessException
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -508,8 +508,8 @@ Partial Public Class frmMain
                     End If
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 
@@ -548,8 +548,8 @@ Partial Public Class frmMain
                     MessageBox.Show("Mirror 2005 could not find the temporary CD writing area on your system. The CD writing process can not continue.", "Please Note", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
-        Catch generatedExceptionName As System.Exception
-            gofer.HandleError(generatedExceptionName.ToString)
+        Catch ex As System.Exception
+            gofer.HandleError(ex.ToString)
         End Try
     End Sub
 

@@ -175,9 +175,9 @@ Partial Public Class frmMain
                         lstTask = New ListViewItem(currentMirrorInNode.Name)
                         ' Only 0 (manual) and 1 (automatic) add a method column. Any other value
                         ' adds no column there.
-                        If (currentMirrorInNode.BackupMethod = 0) Then
+                        If (currentMirrorInNode.BackupMethod = BackupMethods.ManuallyBackup) Then
                             lstTask.SubItems.Add("Manual")
-                        ElseIf (currentMirrorInNode.BackupMethod = 1) Then
+                        ElseIf (currentMirrorInNode.BackupMethod = BackupMethods.AutoBackup) Then
                             If currentMirrorInNode.AutoBackupEnable Then
                                 lstTask.SubItems.Add("Automatic : Enabled")
                             Else
@@ -346,8 +346,8 @@ Partial Public Class frmMain
                 lblSelReflecNrItems.Text = currentSelectedReflection.NumberOfFilesCopied.ToString
                 Dim sizeMeasureStr As String = ""
                 Try
-                    Dim mirSize As Long = gofer.GetCorrectMeasurement(CLng(currentSelectedReflection.Size), sizeMeasureStr)
-                    size = mirSize.ToString & " " & sizeMeasureStr
+                    Dim reflecSize As Long = gofer.GetCorrectMeasurement(CLng(currentSelectedReflection.Size), sizeMeasureStr)
+                    size = reflecSize.ToString & " " & sizeMeasureStr
                     lblSelReflecSize.Text = size
                 Catch ex1 As Exception
                     lblSelReflecSize.Text = currentSelectedReflection.Size.ToString & " Bytes"
