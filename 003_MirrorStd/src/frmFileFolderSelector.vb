@@ -206,8 +206,7 @@ Public Class frmFileFolderSelector
                         Dim dResult As DirectoryInfo = CType(e.Node.Tag, DirectoryInfo)
                         For Each dirItem As DirectoryInfo In dResult.GetDirectories
                             Try
-                                Dim tNode As New TreeNode
-                                tNode = New TreeNode(dirItem.Name)
+                                Dim tNode As New TreeNode(dirItem.Name)
                                 tNode.Tag = dirItem
                                 tNode.Nodes.Add("*")
                                 tNode.ImageIndex = 0
@@ -979,8 +978,7 @@ Public Class frmFileFolderSelector
                             Try
                                 ' Only add if it has the root folder of some sub folder in user selected items
                                 If IsIncludedDirSubDirOfDir(dirItem.FullName) Then
-                                    Dim tNode As New TreeNode
-                                    tNode = New TreeNode(dirItem.Name)
+                                    Dim tNode As New TreeNode(dirItem.Name)
                                     tNode.Tag = dirItem
                                     tNode.Nodes.Add("*")
                                     tNode.ImageIndex = 0
