@@ -383,10 +383,10 @@ Public Class frmFileFolderSelector
                         ' from the tree before it is selected.
                         handletrvMyComputerExpandEvent = False
 
-                        Dim sParentrNode As TreeNode = tNode.Parent
-                        While Not sParentrNode Is Nothing
-                            sParentrNode.Expand()
-                            sParentrNode = sParentrNode.Parent
+                        Dim parentNode As TreeNode = tNode.Parent
+                        While Not parentNode Is Nothing
+                            parentNode.Expand()
+                            parentNode = parentNode.Parent
                         End While
 
                         tNode.Expand()
