@@ -375,8 +375,6 @@ Public Class frmFileFolderSelector
                 If Not lstMyComputer.SelectedItems(0).Tag Is Nothing Then
                     If lstMyComputer.SelectedItems(0).Tag.GetType Is GetType(TreeNode) Then
                         Dim tNode As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
-                        Dim dirinfo As DirectoryInfo
-                        dirinfo = CType(tNode.Tag, DirectoryInfo)
 
                         ' Expanding the ancestors below must not run AfterExpand's rebuild, which
                         ' clears a node's children and recreates them; that would detach tNode
