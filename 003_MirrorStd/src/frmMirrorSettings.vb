@@ -426,9 +426,9 @@ Public Class frmMirrorSettings
                 ' BackupMethod 0 is manual and 1 is automatic. AutoBackupMethod 0 is interval,
                 ' 1 is time of day and 2 is continual sync. Other values leave the radio
                 ' buttons as they are.
-                If mir.BackupMethod() = 0 Then
+                If mir.BackupMethod() = BackupMethods.ManuallyBackup Then
                     rbBackupManual.Checked = True
-                ElseIf mir.BackupMethod() = 1 Then
+                ElseIf mir.BackupMethod() = BackupMethods.AutoBackup Then
                     rbBackupAuto.Checked = True
                     If mir.AutoBackupMethod = 0 Then
                         rbAutoBKInterval.Checked = True
@@ -544,9 +544,9 @@ Public Class frmMirrorSettings
                 'Setting backup times
 
                 If rbBackupManual.Checked Then
-                    newMirror.BackupMethod = 0
+                    newMirror.BackupMethod = BackupMethods.ManuallyBackup
                 ElseIf rbBackupAuto.Checked Then
-                    newMirror.BackupMethod = 1
+                    newMirror.BackupMethod = BackupMethods.AutoBackup
                     ' Interval and time of day are written only for the method selected, so
                     ' the other method's stored value survives. With manual backup none of the
                     ' automatic settings are touched and they remain in the mirror.
