@@ -206,8 +206,7 @@ Public Class frmFileFolderSelector
                         Dim dResult As DirectoryInfo = CType(e.Node.Tag, DirectoryInfo)
                         For Each dirItem As DirectoryInfo In dResult.GetDirectories
                             Try
-                                Dim tNode As New TreeNode
-                                tNode = New TreeNode(dirItem.Name)
+                                Dim tNode As New TreeNode(dirItem.Name)
                                 tNode.Tag = dirItem
                                 tNode.Nodes.Add("*")
                                 tNode.ImageIndex = 0
@@ -376,18 +375,16 @@ Public Class frmFileFolderSelector
                 If Not lstMyComputer.SelectedItems(0).Tag Is Nothing Then
                     If lstMyComputer.SelectedItems(0).Tag.GetType Is GetType(TreeNode) Then
                         Dim tNode As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
-                        Dim dirinfo As DirectoryInfo
-                        dirinfo = CType(tNode.Tag, DirectoryInfo)
 
                         ' Expanding the ancestors below must not run AfterExpand's rebuild, which
                         ' clears a node's children and recreates them; that would detach tNode
                         ' from the tree before it is selected.
                         handletrvMyComputerExpandEvent = False
 
-                        Dim sParentrNode As TreeNode = tNode.Parent
-                        While Not sParentrNode Is Nothing
-                            sParentrNode.Expand()
-                            sParentrNode = sParentrNode.Parent
+                        Dim parentNode As TreeNode = tNode.Parent
+                        While Not parentNode Is Nothing
+                            parentNode.Expand()
+                            parentNode = parentNode.Parent
                         End While
 
                         tNode.Expand()
@@ -979,8 +976,7 @@ Public Class frmFileFolderSelector
                             Try
                                 ' Only add if it has the root folder of some sub folder in user selected items
                                 If IsIncludedDirSubDirOfDir(dirItem.FullName) Then
-                                    Dim tNode As New TreeNode
-                                    tNode = New TreeNode(dirItem.Name)
+                                    Dim tNode As New TreeNode(dirItem.Name)
                                     tNode.Tag = dirItem
                                     tNode.Nodes.Add("*")
                                     tNode.ImageIndex = 0
