@@ -43,7 +43,7 @@ Public Class frmRestore
                         If Me.Controls(x).GetType().BaseType Is GetType(ButtonBase) Then
                             DirectCast(Me.Controls(x), ButtonBase).FlatStyle = FlatStyle.System
                         End If
-                        RecursivelyFormatForWinXP(CType(Me.Controls(x), Control))
+                        RecursivelyFormatForWinXP(Me.Controls(x))
                     Next
                 End If
             Catch ex As Exception
@@ -91,7 +91,7 @@ Public Class frmRestore
                     DirectCast(parentControl.Controls(x), ButtonBase).FlatStyle = FlatStyle.System
                 End If
                 If parentControl.Controls.Count > 0 Then
-                    RecursivelyFormatForWinXP(CType(parentControl.Controls(x), Control))
+                    RecursivelyFormatForWinXP(parentControl.Controls(x))
                 End If
             Next
         Catch
