@@ -70,9 +70,9 @@ Public Class frmRestore
             End If
 
             ' Values other than 0 or 1 leave the designer default, Never overwrite.
-            If restoreOverwriteMethod = 0 Then
+            If restoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
                 rbOverwriteNever.Checked = True
-            ElseIf restoreOverwriteMethod = 1 Then
+            ElseIf restoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
                 rbOverwriteIfNewer.Checked = True
             End If
 
@@ -125,9 +125,9 @@ Public Class frmRestore
                     restoreUseAbsolutePaths = False
                 End If
                 If rbOverwriteNever.Checked Then
-                    restoreOverwriteMethod = 0
+                    restoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite
                 Else
-                    restoreOverwriteMethod = 1
+                    restoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite
                 End If
                 ' btnOK has no DialogResult of its own, so the dialog closes only here, after
                 ' validation passes. If validation fails, the form stays open.
