@@ -212,12 +212,12 @@ Public Class frmProgramSettings
     Private Sub btnGenBrowseDefaultMirPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenBrowseDefaultMirPath.Click
         Try
 
-            Dim im As New FolderBrowserDialog
+            Dim folderBrowser As New FolderBrowserDialog
 
             ' Cancelling the browser keeps the previous path.
-            If im.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If folderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                txtGenDefaultMirPath.Text = im.SelectedPath
+                txtGenDefaultMirPath.Text = folderBrowser.SelectedPath
 
             End If
 
