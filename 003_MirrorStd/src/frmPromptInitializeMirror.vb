@@ -19,21 +19,21 @@ Public Class frmPromptInitializeMirror
                 ' The whole version is compared: 5.1 and 6.0 qualify, while 5.0 does not. A
                 ' .manifest file next to the executable is also required.
                 If Environment.OSVersion.Version >= New Version(5, 1) And File.Exists(Application.ExecutablePath & ".manifest") Then
-                    Dim indexA As Integer
-                    For indexA = 0 To Me.Controls.Count - 1
+                    Dim i As Integer
+                    For i = 0 To Me.Controls.Count - 1
 
                         ' Matches only controls whose direct base type is ButtonBase, such as
                         ' Button and CheckBox; classes derived from those are skipped.
-                        If Me.Controls(indexA).GetType.BaseType Is GetType(System.Windows.Forms.ButtonBase) Then
-                            CType(Me.Controls(indexA), System.Windows.Forms.ButtonBase).FlatStyle = FlatStyle.System
+                        If Me.Controls(i).GetType.BaseType Is GetType(System.Windows.Forms.ButtonBase) Then
+                            CType(Me.Controls(i), System.Windows.Forms.ButtonBase).FlatStyle = FlatStyle.System
                         End If
 
                         'style child controls' as well (recursion!)
-                        RecursivelyFormatForWinXP(Me.Controls(indexA))
+                        RecursivelyFormatForWinXP(Me.Controls(i))
                     Next
                 End If
 
-            Catch exA As Exception
+            Catch ex As Exception
                 'there is a possibility in Win95, and the like, that any call to Environment.Version will have a script error
             End Try
 
@@ -45,17 +45,17 @@ Public Class frmPromptInitializeMirror
     End Sub
 
     Private Sub RecursivelyFormatForWinXP(ByVal control As Control)
-        Dim indexR As Integer
+        Dim i As Integer
         Try
-            For indexR = 0 To control.Controls.Count - 1
+            For i = 0 To control.Controls.Count - 1
 
-                If control.Controls(indexR).GetType.BaseType Is GetType(System.Windows.Forms.ButtonBase) Then
-                    CType(control.Controls(indexR), ButtonBase).FlatStyle = FlatStyle.System
+                If control.Controls(i).GetType.BaseType Is GetType(System.Windows.Forms.ButtonBase) Then
+                    CType(control.Controls(i), ButtonBase).FlatStyle = FlatStyle.System
                 End If
 
-                If control.Controls.Count > 0 Then RecursivelyFormatForWinXP(control.Controls(indexR))
+                If control.Controls.Count > 0 Then RecursivelyFormatForWinXP(control.Controls(i))
             Next
-        Catch exR As Exception
+        Catch ex As Exception
             'don't do anything here, not necessarily a vital (yet minor) bit of functionality and if the rest fails, let that handle things
         End Try
     End Sub
