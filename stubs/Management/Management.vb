@@ -65,7 +65,7 @@ Namespace System.Management
             Dim prefix As String = "win32_logicaldisk.deviceid="
             If Not path.ToLowerInvariant().StartsWith(prefix) Then Throw New ManagementException("Invalid object path")
             Dim deviceId As String = path.Substring(prefix.Length).Trim(""""c)
-            Dim driveType As Integer = 1
+            Dim driveType As Integer = IO.DriveType.NoRootDirectory
             Try
                 Dim info As New IO.DriveInfo(deviceId)
                 If info.RootDirectory.Exists Then driveType = CInt(info.DriveType)
