@@ -43,7 +43,7 @@ Public Class frmRestore
                         If Me.Controls(x).GetType().BaseType Is GetType(ButtonBase) Then
                             DirectCast(Me.Controls(x), ButtonBase).FlatStyle = FlatStyle.System
                         End If
-                        RecursivelyFormatForWinXP(CType(Me.Controls(x), Control))
+                        RecursivelyFormatForWinXP(Me.Controls(x))
                     Next
                 End If
             Catch ex As Exception
@@ -70,9 +70,9 @@ Public Class frmRestore
             End If
 
             ' Values other than 0 or 1 leave the designer default, Never overwrite.
-            If restoreOverwriteMethod = 0 Then
+            If restoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite Then
                 rbOverwriteNever.Checked = True
-            ElseIf restoreOverwriteMethod = 1 Then
+            ElseIf restoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite Then
                 rbOverwriteIfNewer.Checked = True
             End If
 
@@ -91,7 +91,7 @@ Public Class frmRestore
                     DirectCast(parentControl.Controls(x), ButtonBase).FlatStyle = FlatStyle.System
                 End If
                 If parentControl.Controls.Count > 0 Then
-                    RecursivelyFormatForWinXP(CType(parentControl.Controls(x), Control))
+                    RecursivelyFormatForWinXP(parentControl.Controls(x))
                 End If
             Next
         Catch
@@ -125,9 +125,9 @@ Public Class frmRestore
                     restoreUseAbsolutePaths = False
                 End If
                 If rbOverwriteNever.Checked Then
-                    restoreOverwriteMethod = 0
+                    restoreOverwriteMethod = RestoreFileOverwriteMethod.DoNotOverwrite
                 Else
-                    restoreOverwriteMethod = 1
+                    restoreOverwriteMethod = RestoreFileOverwriteMethod.Overwrite
                 End If
                 ' btnOK has no DialogResult of its own, so the dialog closes only here, after
                 ' validation passes. If validation fails, the form stays open.
