@@ -124,7 +124,7 @@ Public Class Mirror
             items.Add("RestoreToOriginalLocation", True)
             items.Add("RestoreKeepOriginalPaths", True)
             items.Add("RestoreToAnotherLocationPath", "")
-            items.Add("RestoreOverwriteMethod", 0) ' 0 - always
+            items.Add("RestoreOverwriteMethod", 0) ' 0 - do not overwrite
 
         Catch ex As Exception
             gofer.HandleError(ex.ToString)
