@@ -1,7 +1,7 @@
 /* Stand-in for ShellExecuteEx of the Windows shell (shell32.dll), which this machine lacks.
  * MirrorStd.exe.config maps shell32.dll to this library. It reads the verb and the file from the
- * SHELLEXECUTEINFO that frmMain hands it (laid out as frmMain.11.vb declares it, strings marshaled
- * as Ansi), prints them, and answers success. */
+ * SHELLEXECUTEINFO that frmMain hands it (laid out as frmMain.PopupAndActivation.vb declares it,
+ * strings marshaled as Ansi), prints them, and answers success. */
 #include <stdio.h>
 
 typedef struct {
