@@ -51,11 +51,11 @@ Partial Public Class frmMain
                             ElseIf currentSelectedReflection.DoesContainParentOfSourceDirectory(treeNodeTag) Then
                                 Dim parentOfSourceDirectories As ArrayList
                                 parentOfSourceDirectories = currentSelectedReflection.RetrieveParentOfSourceDirectories(treeNodeTag)
-                                Dim path As DirectoryInfo
+                                Dim selectedFolder As DirectoryInfo
                                 ' Only Name is used, the last segment of the tag, e.g. tag
                                 ' "C:\Users" and a parent entry named "Docs" give
                                 ' "D:\Restore\Users\Docs".
-                                path = New DirectoryInfo(treeNodeTag)
+                                selectedFolder = New DirectoryInfo(treeNodeTag)
 
                                 'go through the mirror parent directories
                                 For Each mirrorParentDirectory As MirrorDirInfo In parentOfSourceDirectories
@@ -67,7 +67,7 @@ Partial Public Class frmMain
                                     For Each subDirectory As MirrorDirInfo In currentSelectedReflection.Directories.Values
                                         If (subDirectory.srcDirPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar).StartsWith(mirrorParentDirectory.srcDirPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar) Then
                                             'copy the subdirectory to the location, omitting the already-existing parent path
-                                            currentSelectedReflection.CopyDirectoryAndContentsToLocation(subDirectory, mirrorParentDirectory.srcDirPath, destinationPath & path.Name & "\" & mirrorParentDirectory.info.Name)
+                                            currentSelectedReflection.CopyDirectoryAndContentsToLocation(subDirectory, mirrorParentDirectory.srcDirPath, destinationPath & selectedFolder.Name & "\" & mirrorParentDirectory.info.Name)
                                         End If
                                     Next
                                 Next
