@@ -102,10 +102,10 @@ Partial Public Class frmMain
                         '=======================================================
                         'Get the files in the directory and add them to the ListView.
                         '=======================================================
-                        Dim subFolders() As FileInfo = di.GetFiles
+                        Dim files() As FileInfo = di.GetFiles
 
 
-                        For Each fi As FileInfo In subFolders
+                        For Each fi As FileInfo In files
                             Try
                                 Dim lstItem As New ListViewItem(fi.Name)
                                 Dim unit As String = ""
