@@ -161,24 +161,24 @@ Partial Public Class frmMain
             lstMyComputer.SelectedItems(0).Tag.GetType() Is GetType(System.Windows.Forms.TreeNode)) Then
 
                 'get item selected in listview and find it in mycomputer treeview
-                Dim KeyToFind As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
+                Dim nodeToFind As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
 
                 'get directory info for selected node (item in treeview)
-                Dim di As DirectoryInfo = CType(KeyToFind.Tag, DirectoryInfo)
+                Dim di As DirectoryInfo = CType(nodeToFind.Tag, DirectoryInfo)
 
                 'do not handle expand event
                 handletrvMyComputerExpandEvent = False
 
                 'expand all parents
-                Dim treeParent As TreeNode = KeyToFind.Parent
+                Dim treeParent As TreeNode = nodeToFind.Parent
                 While treeParent IsNot Nothing
                     treeParent.Expand()
                     treeParent = treeParent.Parent
                 End While
                 'expand node
-                KeyToFind.Expand()
+                nodeToFind.Expand()
                 'select node
-                trvMyComputer.SelectedNode = KeyToFind
+                trvMyComputer.SelectedNode = nodeToFind
 
                 'set event handled property back to true
                 handletrvMyComputerExpandEvent = True
