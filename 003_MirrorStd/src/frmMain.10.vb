@@ -163,9 +163,6 @@ Partial Public Class frmMain
                 'get item selected in listview and find it in mycomputer treeview
                 Dim nodeToFind As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
 
-                'get directory info for selected node (item in treeview)
-                Dim di As DirectoryInfo = CType(nodeToFind.Tag, DirectoryInfo)
-
                 'do not handle expand event
                 handletrvMyComputerExpandEvent = False
 
