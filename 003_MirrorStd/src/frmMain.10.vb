@@ -444,12 +444,12 @@ Partial Public Class frmMain
             ' StartupPath may or may not end in a backslash, so one is added before the file name.
             ' A missing image keeps the current one, and IO, access and path-length errors are
             ' ignored without a report.
-            Dim img As String = Application.StartupPath
-            If Not img.EndsWith("\") Then img &= "\"
-            img &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
-            If File.Exists(img) Then
+            Dim imagePath As String = Application.StartupPath
+            If Not imagePath.EndsWith("\") Then imagePath &= "\"
+            imagePath &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
+            If File.Exists(imagePath) Then
                 Dim oldImage As Image = lblRefreshMyComputer.Image
-                lblRefreshMyComputer.Image = New Bitmap(img)
+                lblRefreshMyComputer.Image = New Bitmap(imagePath)
                 If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
@@ -466,12 +466,12 @@ Partial Public Class frmMain
 
     Private Sub lblRefreshMyComputer_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblRefreshMyComputer.MouseLeave
         Try
-            Dim img As String = Application.StartupPath
-            If Not img.EndsWith("\") Then img &= "\"
-            img &= "Images\mRefresh_2_20x20x32_NOshadow.png"
-            If File.Exists(img) Then
+            Dim imagePath As String = Application.StartupPath
+            If Not imagePath.EndsWith("\") Then imagePath &= "\"
+            imagePath &= "Images\mRefresh_2_20x20x32_NOshadow.png"
+            If File.Exists(imagePath) Then
                 Dim oldImage As Image = lblRefreshMyComputer.Image
-                lblRefreshMyComputer.Image = New Bitmap(img)
+                lblRefreshMyComputer.Image = New Bitmap(imagePath)
                 If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
