@@ -93,9 +93,9 @@ Partial Public Class frmMain
                                 lstItemX.ForeColor = subNode.ForeColor
                                 lstMyComputer.Items.Add(lstItemX)
 
-                            Catch er1 As PathTooLongException
-                            Catch er2 As IOException
-                            Catch er2_b As UnauthorizedAccessException
+                            Catch ePath As PathTooLongException
+                            Catch eIO As IOException
+                            Catch eUnauth As UnauthorizedAccessException
                             End Try
                         Next
 
@@ -118,9 +118,9 @@ Partial Public Class frmMain
                                 lstItem.ImageIndex = 7 'displays until selected
                                 lstItem.StateImageIndex = lstItem.ImageIndex  'for when selected
                                 lstMyComputer.Items.Add(lstItem)
-                            Catch er1 As PathTooLongException
-                            Catch er2 As IOException
-                            Catch er2_b As UnauthorizedAccessException
+                            Catch ePath As PathTooLongException
+                            Catch eIO As IOException
+                            Catch eUnauth As UnauthorizedAccessException
                             End Try
                         Next
 
@@ -129,9 +129,9 @@ Partial Public Class frmMain
                         'Set cmbAddress to path of treenode you just opened
                         '=======================================================
                         cmbAddress.Text = di.FullName
-                    Catch er1 As PathTooLongException
-                    Catch er2 As IOException
-                    Catch er2_b As UnauthorizedAccessException
+                    Catch ePath As PathTooLongException
+                    Catch eIO As IOException
+                    Catch eUnauth As UnauthorizedAccessException
                     End Try
                 End If
             End If
