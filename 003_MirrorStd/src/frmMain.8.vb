@@ -630,11 +630,11 @@ Partial Public Class frmMain
                 ' "C:" gives one part and is restored as a whole drive. "C:\Data\Docs" gives three
                 ' parts and is treated as a directory. Split always returns at least one element,
                 ' so the Length > 1 branch covers every other case.
-                Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
-                If breakOpReflecToRestore.Length = 1 Then
+                Dim pathParts() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
+                If pathParts.Length = 1 Then
 
                     Me.currentSelectedReflection.RestoreDrive(Me.reflectionDriveOrDirectoryToRestore)
-                ElseIf breakOpReflecToRestore.Length > 1 Then
+                ElseIf pathParts.Length > 1 Then
 
                     ' A path recorded as a source directory of the reflection is restored through
                     ' its MirrorDirInfo. Any other multi-part path goes to
@@ -729,10 +729,10 @@ Partial Public Class frmMain
 
                     ' Same drive or directory split as the tree menu handler. "C:" gives one part
                     ' and means a drive; "C:\Data" gives two parts and means a directory.
-                    Dim breakOpReflecToRestore() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
-                    If breakOpReflecToRestore.Length = 1 Then
+                    Dim pathParts() As String = Me.reflectionDriveOrDirectoryToRestore.Split(Path.DirectorySeparatorChar)
+                    If pathParts.Length = 1 Then
                         Me.currentSelectedReflection.RestoreDrive(Me.reflectionDriveOrDirectoryToRestore)
-                    ElseIf breakOpReflecToRestore.Length > 1 Then
+                    ElseIf pathParts.Length > 1 Then
 
                         If Me.currentSelectedReflection.DoesContainSourceDirectory(Me.reflectionDriveOrDirectoryToRestore) Then
                             Dim reflectionSourceDirInfo As MirrorDirInfo = Me.currentSelectedReflection.RetrieveSourceDirectory(reflectionDriveOrDirectoryToRestore)
