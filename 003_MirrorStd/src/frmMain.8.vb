@@ -815,11 +815,11 @@ Partial Public Class frmMain
             ' The folder's node must carry a DirectoryInfo in its Tag. Any other Tag type is
             ' ignored.
             If Me.lstMyComputerSelectedFolder IsNot Nothing AndAlso Me.lstMyComputerSelectedFolder.Tag.GetType Is GetType(IO.DirectoryInfo) Then
-                Dim temp As DirectoryInfo = CType(Me.lstMyComputerSelectedFolder.Tag, DirectoryInfo)
+                Dim folderInfo As DirectoryInfo = CType(Me.lstMyComputerSelectedFolder.Tag, DirectoryInfo)
 
                 ' A folder deleted since the list was filled is skipped quietly.
-                If temp.Exists Then
-                    ShowWindowsPropertiesDialog(temp.FullName)
+                If folderInfo.Exists Then
+                    ShowWindowsPropertiesDialog(folderInfo.FullName)
                 End If
             End If
         Catch ex As Exception
