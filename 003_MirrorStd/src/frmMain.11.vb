@@ -356,10 +356,10 @@ Friend Class ListViewItemComparer
 
             Dim str As String
             Dim strArray() As String
-            Dim int1 As Integer
-            Dim val1 As String
-            Dim int2 As Integer
-            Dim val2 As String
+            Dim xSize As Integer
+            Dim xUnit As String
+            Dim ySize As Integer
+            Dim yUnit As String
 
             If col = 1 Then
                 ' If either size is empty, the items fall back to the plain text compare.
@@ -370,39 +370,39 @@ Friend Class ListViewItemComparer
                     ' Size text is "number unit", for example "12 KB", which splits into "12" and
                     ' "KB".
                     strArray = str.Split(New Char() {" "c})
-                    val1 = strArray(1)
-                    int1 = CInt(strArray(0))
+                    xUnit = strArray(1)
+                    xSize = CInt(strArray(0))
 
                     str = CType(y, ListViewItem).SubItems(1).Text
                     strArray = str.Split(New Char() {" "c})
-                    val2 = strArray(1)
-                    int2 = CInt(strArray(0))
+                    yUnit = strArray(1)
+                    ySize = CInt(strArray(0))
 
-                    val1 = val1.Replace(" ", "")
-                    val2 = val2.Replace(" ", "")
+                    xUnit = xUnit.Replace(" ", "")
+                    yUnit = yUnit.Replace(" ", "")
 
-                    If val1 = val2 Then
-                        If int1 < int2 Then
+                    If xUnit = yUnit Then
+                        If xSize < ySize Then
                             Return -1 'return whats less
-                        ElseIf int1 = int2 Then
+                        ElseIf xSize = ySize Then
                             Return 0
-                        ElseIf (int1 > int2) Then
+                        ElseIf (xSize > ySize) Then
                             Return 1
                         End If
                     Else
                         ' Units rank Bytes < KB < MB < GB. Any other unit pair, including a
                         ' reversed one, returns 1.
-                        If (val1 = "Bytes" And val2 = "KB") Then
+                        If (xUnit = "Bytes" And yUnit = "KB") Then
                             Return -1
-                        ElseIf (val1 = "Bytes" And val2 = "MB") Then
+                        ElseIf (xUnit = "Bytes" And yUnit = "MB") Then
                             Return -1
-                        ElseIf (val1 = "Bytes" And val2 = "GB") Then
+                        ElseIf (xUnit = "Bytes" And yUnit = "GB") Then
                             Return -1
-                        ElseIf (val1 = "KB" And val2 = "MB") Then
+                        ElseIf (xUnit = "KB" And yUnit = "MB") Then
                             Return -1
-                        ElseIf (val1 = "KB" And val2 = "GB") Then
+                        ElseIf (xUnit = "KB" And yUnit = "GB") Then
                             Return -1
-                        ElseIf (val1 = "MB" And val2 = "GB") Then
+                        ElseIf (xUnit = "MB" And yUnit = "GB") Then
                             Return -1
                         Else
                             Return 1
