@@ -93,19 +93,19 @@ Partial Public Class frmMain
                                 lstItemX.ForeColor = subNode.ForeColor
                                 lstMyComputer.Items.Add(lstItemX)
 
-                            Catch er1 As PathTooLongException
-                            Catch er2 As IOException
-                            Catch er2_b As UnauthorizedAccessException
+                            Catch ePath As PathTooLongException
+                            Catch eIO As IOException
+                            Catch eUnauth As UnauthorizedAccessException
                             End Try
                         Next
 
                         '=======================================================
                         'Get the files in the directory and add them to the ListView.
                         '=======================================================
-                        Dim subFolders() As FileInfo = di.GetFiles
+                        Dim files() As FileInfo = di.GetFiles
 
 
-                        For Each fi As FileInfo In subFolders
+                        For Each fi As FileInfo In files
                             Try
                                 Dim lstItem As New ListViewItem(fi.Name)
                                 Dim unit As String = ""
@@ -118,9 +118,9 @@ Partial Public Class frmMain
                                 lstItem.ImageIndex = 7 'displays until selected
                                 lstItem.StateImageIndex = lstItem.ImageIndex  'for when selected
                                 lstMyComputer.Items.Add(lstItem)
-                            Catch er1 As PathTooLongException
-                            Catch er2 As IOException
-                            Catch er2_b As UnauthorizedAccessException
+                            Catch ePath As PathTooLongException
+                            Catch eIO As IOException
+                            Catch eUnauth As UnauthorizedAccessException
                             End Try
                         Next
 
@@ -129,9 +129,9 @@ Partial Public Class frmMain
                         'Set cmbAddress to path of treenode you just opened
                         '=======================================================
                         cmbAddress.Text = di.FullName
-                    Catch er1 As PathTooLongException
-                    Catch er2 As IOException
-                    Catch er2_b As UnauthorizedAccessException
+                    Catch ePath As PathTooLongException
+                    Catch eIO As IOException
+                    Catch eUnauth As UnauthorizedAccessException
                     End Try
                 End If
             End If
@@ -161,24 +161,21 @@ Partial Public Class frmMain
             lstMyComputer.SelectedItems(0).Tag.GetType() Is GetType(System.Windows.Forms.TreeNode)) Then
 
                 'get item selected in listview and find it in mycomputer treeview
-                Dim KeyToFind As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
-
-                'get directory info for selected node (item in treeview)
-                Dim di As DirectoryInfo = CType(KeyToFind.Tag, DirectoryInfo)
+                Dim nodeToFind As TreeNode = CType(lstMyComputer.SelectedItems(0).Tag, TreeNode)
 
                 'do not handle expand event
                 handletrvMyComputerExpandEvent = False
 
                 'expand all parents
-                Dim treeParent As TreeNode = KeyToFind.Parent
+                Dim treeParent As TreeNode = nodeToFind.Parent
                 While treeParent IsNot Nothing
                     treeParent.Expand()
                     treeParent = treeParent.Parent
                 End While
                 'expand node
-                KeyToFind.Expand()
+                nodeToFind.Expand()
                 'select node
-                trvMyComputer.SelectedNode = KeyToFind
+                trvMyComputer.SelectedNode = nodeToFind
 
                 'set event handled property back to true
                 handletrvMyComputerExpandEvent = True
@@ -447,12 +444,12 @@ Partial Public Class frmMain
             ' StartupPath may or may not end in a backslash, so one is added before the file name.
             ' A missing image keeps the current one, and IO, access and path-length errors are
             ' ignored without a report.
-            Dim img As String = Application.StartupPath
-            If Not img.EndsWith("\") Then img &= "\"
-            img &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
-            If File.Exists(img) Then
+            Dim imagePath As String = Application.StartupPath
+            If Not imagePath.EndsWith("\") Then imagePath &= "\"
+            imagePath &= "Images\mRefresh_2_20x20x32_NOshadow_MouseOver.png"
+            If File.Exists(imagePath) Then
                 Dim oldImage As Image = lblRefreshMyComputer.Image
-                lblRefreshMyComputer.Image = New Bitmap(img)
+                lblRefreshMyComputer.Image = New Bitmap(imagePath)
                 If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
@@ -469,12 +466,12 @@ Partial Public Class frmMain
 
     Private Sub lblRefreshMyComputer_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblRefreshMyComputer.MouseLeave
         Try
-            Dim img As String = Application.StartupPath
-            If Not img.EndsWith("\") Then img &= "\"
-            img &= "Images\mRefresh_2_20x20x32_NOshadow.png"
-            If File.Exists(img) Then
+            Dim imagePath As String = Application.StartupPath
+            If Not imagePath.EndsWith("\") Then imagePath &= "\"
+            imagePath &= "Images\mRefresh_2_20x20x32_NOshadow.png"
+            If File.Exists(imagePath) Then
                 Dim oldImage As Image = lblRefreshMyComputer.Image
-                lblRefreshMyComputer.Image = New Bitmap(img)
+                lblRefreshMyComputer.Image = New Bitmap(imagePath)
                 If Not oldImage Is Nothing Then oldImage.Dispose()
             End If
         Catch ex As IO.IOException
