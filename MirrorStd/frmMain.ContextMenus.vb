@@ -689,7 +689,7 @@ Partial Public Class frmMain
                                     ' The flag and the path are stored at popup time because the
                                     ' click handler gets only the menu item as sender and cannot
                                     ' see which list item was chosen.
-                                    Me.restoreDirectoryOrFile = False
+                                    Me.restoreFile = False
                                     Me.reflectionDriveOrDirectoryToRestore = CType(selNodeFromTreeView.Tag, String)
                                     lstConMenu.MenuItems.Add("Restore Me", AddressOf lstReflecExplContextMenuRestoreMeDriveOrDirectory)
 
@@ -700,7 +700,7 @@ Partial Public Class frmMain
                     ElseIf selectedListViewItem.Tag.GetType Is GetType(FileInfo) Then
                         ' A FileInfo tag marks a file inside the reflection, so the click handler
                         ' restores a single file instead of a path.
-                        Me.restoreDirectoryOrFile = True
+                        Me.restoreFile = True
                         lstConMenu.MenuItems.Add("Restore Me", AddressOf lstReflecExplContextMenuRestoreMeDriveOrDirectory)
                         Me.reflectionFileToRestore = CType(selectedListViewItem.Tag, FileInfo)
 
@@ -722,10 +722,10 @@ Partial Public Class frmMain
                 stsbMain.Refresh()
 
 
-                ' restoreDirectoryOrFile was set when the menu popped up. False means the stored
+                ' restoreFile was set when the menu popped up. False means the stored
                 ' path in reflectionDriveOrDirectoryToRestore is used. True means
                 ' reflectionFileToRestore is used.
-                If Me.restoreDirectoryOrFile = False Then
+                If Me.restoreFile = False Then
 
                     ' Same drive or directory split as the tree menu handler. "C:" gives one part
                     ' and means a drive; "C:\Data" gives two parts and means a directory.

@@ -137,7 +137,7 @@ Partial Public Class frmMain
     Public mirFileMan As New MirrorFileManager
     Private mirrorToEdit As Mirror = Nothing
     Private currentSelectedReflection As MirrorReflection = Nothing
-    Private restoreDirectoryOrFile As Boolean = False
+    Private restoreFile As Boolean = False
     Private reflectionDriveOrDirectoryToRestore As String = ""
     Private reflectionFileToRestore As IO.FileInfo = Nothing
 
