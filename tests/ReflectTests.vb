@@ -238,7 +238,8 @@ Public Class ReflectTests
             main = Start()
             node = main.trvMyMirrors.Nodes(0).Nodes(0)
             Dim copy As String = Path.Combine(root, "dst", "New Mirror", root.TrimStart("/"c), "src")
-            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30), "initialized again")
+            ' The watchers are switched on only when the initialization has ended.
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")) AndAlso Not CType(node.Tag, Mirror).busyReflecting, 30), "initialized again")
             File.WriteAllText(Path.Combine(root, "src", "d.txt"), "d")
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "d.txt")), 30))
             ' The initialization started in the form's Load ends on the forms' thread, so its popup
