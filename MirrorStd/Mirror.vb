@@ -1491,8 +1491,12 @@ Public Class Mirror
                                     ' update the included items to exclude the old file
                                     ExcludeFile(sourceFile)
 
-                                    ' copy over the old file
+                                    ' copy over the old file, into the mirror folder of its new
+                                    ' folder, which a move makes another than the old one
                                     Dim newSrcFile As New FileInfo(thePath)
+                                    sourceDir = refl.RetrieveSourceDirectory(newSrcFile.DirectoryName)
+                                    destPath = sourceDir.info.FullName
+                                    If Not destPath.EndsWith("\"c) Then destPath &= "\"c
                                     newSrcFile.CopyTo(destPath & newSrcFile.Name, True)
                                     ' update the sync reflection
                                     If Not sourceDir.files.ContainsKey(destPath & newSrcFile.Name) Then
@@ -1526,14 +1530,15 @@ Public Class Mirror
 
                                 ' get the source directory
                                 Dim sourceDir As MirrorDirInfo = refl.RetrieveSourceDirectory(e.OldFullPath)
-                                ' For a directory, the mirror folder is renamed in place with
-                                ' MoveTo, which also updates sourceDir.info to the new path.
+                                ' For a directory, the mirror folder is renamed with MoveTo, into
+                                ' the mirror folder of the new parent (another one after a move),
+                                ' which also updates sourceDir.info to the new path.
                                 ' Because Directories is keyed by that path, the entry is removed
                                 ' under the old key before the move and added back under the new
                                 ' key after it.
                                 If Not sourceDir Is Nothing AndAlso sourceDir.info.Exists Then
                                     ' get the path
-                                    Dim destPath As String = sourceDir.info.Parent.FullName
+                                    Dim destPath As String = refl.RetrieveSourceDirectory(dirObj.Parent.FullName).info.FullName
                                     If Not destPath.EndsWith("\"c) Then destPath &= "\"c
 
                                     ' remove the directory from the reflection lists

@@ -833,10 +833,11 @@ Public Class frmFileFolderSelector
             If Not node Is Nothing Then
 
                 If Directory.Exists(dirPath) Then
-                    ' If the full path to the folder does not end with a separator then add one
-                    dirPath = dirPath.ToLower
-                    If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then
-                        dirPath &= Path.DirectorySeparatorChar
+                    ' If the full path to the folder does not end with a separator then add one.
+                    ' The child nodes get dirPath as typed, for their own Directory.Exists test.
+                    Dim lowerPath As String = dirPath.ToLower
+                    If Not lowerPath.EndsWith(Path.DirectorySeparatorChar) Then
+                        lowerPath &= Path.DirectorySeparatorChar
                     End If
 
                     If Not node.Tag Is Nothing Then
@@ -853,7 +854,7 @@ Public Class frmFileFolderSelector
                             ' Both paths end in a separator and are lower-cased, so "c:\dir1\" matches
                             ' "c:\dir1\sub\" but not "c:\dir12\", and differences in case are
                             ' ignored.
-                            If dirPath.StartsWith(nodePath) Then
+                            If lowerPath.StartsWith(nodePath) Then
                                 ' begins with so expand
                                 node.Expand()
                                 ' Handles the case where the folder selected and targee folder are the same

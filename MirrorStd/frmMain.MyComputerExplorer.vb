@@ -538,19 +538,20 @@ Partial Public Class frmMain
         Try
             ' A path that does not exist leaves the tree as it is.
             If node IsNot Nothing AndAlso Directory.Exists(dirPath) Then
-                dirPath = dirPath.ToLower
+                Dim lowerPath As String = dirPath.ToLower
                 ' Both paths are lower-cased and end in a separator so the prefix test is
                 ' case-insensitive and matches whole folder names only. For example, "C:\Data\Sub"
                 ' becomes "c:\data\sub\", which starts with "c:\data\" but not with
-                ' "c:\database\".
-                If Not dirPath.EndsWith(Path.DirectorySeparatorChar) Then dirPath &= Path.DirectorySeparatorChar
+                ' "c:\database\". The child nodes get dirPath as typed, for their own
+                ' Directory.Exists test on a case-sensitive file system.
+                If Not lowerPath.EndsWith(Path.DirectorySeparatorChar) Then lowerPath &= Path.DirectorySeparatorChar
                 If node.Tag IsNot Nothing AndAlso _
                 node.Tag.GetType() Is GetType(System.IO.DirectoryInfo) Then
                     Dim di As DirectoryInfo = CType(node.Tag, DirectoryInfo)
                     Dim treePath As String = di.FullName
                     treePath = treePath.ToLower
                     If Not treePath.EndsWith(Path.DirectorySeparatorChar) Then treePath &= Path.DirectorySeparatorChar
-                    If dirPath.StartsWith(treePath) Then
+                    If lowerPath.StartsWith(treePath) Then
                         ' Selection must come before the loop below: setting SelectedNode runs
                         ' AfterSelect, which replaces the "*" placeholder with the real subfolder
                         ' nodes that the loop then walks. The deepest matching node ends up

@@ -4,12 +4,13 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The file/folder selector of the mirror settings and frmMain's My Computer explorer, on folders
-''' below "/" (src with a.txt and sub/b.txt, src2 with c.txt, docs with one.doc, in a new temp folder).
+''' below "/" (src with a.txt and sub/b.txt, src2 with c.txt, docs with one.doc, in a new temp folder
+''' whose name holds a capital letter, as typed paths often do).
 ''' </summary>
 Public Class ExplorerTests
     Implements IDisposable
 
-    Private root As String = Path.Combine(Path.GetTempPath(), "explorer" & Guid.NewGuid().ToString("N"))
+    Private root As String = Path.Combine(Path.GetTempPath(), "Explorer" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(root, "src", "sub"))

@@ -315,7 +315,7 @@ Public Class ReflectTests
         End Try
     End Sub
 
-    ' A new file, a change, a delete and a rename in src each show up in copy within seconds.
+    ' A new file, a change, a delete, a rename and two moves in src each show up in copy within seconds.
     Private Sub AssertFollows(ByVal src As String, ByVal copy As String)
         File.WriteAllText(Path.Combine(src, "c.txt"), "c")
         Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "c.txt")), 30))
@@ -327,6 +327,14 @@ Public Class ReflectTests
         Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(copy, "sub", "b.txt")), 30))
         File.Move(Path.Combine(src, "c.txt"), Path.Combine(src, "e.txt"))
         Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "e.txt")) AndAlso Not File.Exists(Path.Combine(copy, "c.txt")), 30))
+        ' A move into another folder comes as one rename across folders; the copy follows it.
+        File.Move(Path.Combine(src, "e.txt"), Path.Combine(src, "sub", "moved.txt"))
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "sub", "moved.txt")) AndAlso Not File.Exists(Path.Combine(copy, "e.txt")), 30))
+        Directory.CreateDirectory(Path.Combine(src, "new"))
+        Assert.True(WaitFor(Function() Directory.Exists(Path.Combine(copy, "new")), 30))
+        Directory.Move(Path.Combine(src, "sub"), Path.Combine(src, "new", "sub"))
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(copy, "new", "sub", "moved.txt")) AndAlso Not Directory.Exists(Path.Combine(copy, "sub")), 30))
+        Assert.False(File.Exists(Path.Combine(copy, "moved.txt")))
     End Sub
 
     ' The settings of a continual-sync mirror.
